@@ -1,0 +1,10 @@
+''' <summary>
+''' State of PersonalInfo.idCardExpirationDate; flags start False, errorMessages starts Nothing.
+''' </summary>
+Public NotInheritable Class IdCardExpirationFieldState
+    Public usable As Boolean
+    Public required As Boolean
+    Public editable As Boolean
+    Public businessImpact As Boolean
+    Public errorMessages As Object()
+End Class

@@ -1,0 +1,11 @@
+''' <summary>
+''' State of FinancialDetails.otherCostsDescription; flags start False, errorMessages starts
+''' Nothing.
+''' </summary>
+Public NotInheritable Class OtherCostsDescriptionFieldState
+    Public usable As Boolean
+    Public required As Boolean
+    Public editable As Boolean
+    Public businessImpact As Boolean
+    Public errorMessages As Object()
+End Class

@@ -1,0 +1,8 @@
+''' <summary>
+''' Groups identifier, street address and bank details; all three start Nothing.
+''' </summary>
+Public NotInheritable Class PartyRecord
+    Public identifier As PartyIdentifier
+    Public address As StreetAddress
+    Public other As BankDetails
+End Class

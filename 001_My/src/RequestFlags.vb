@@ -1,0 +1,10 @@
+''' <summary>
+''' Field state for SimulationRequest.creditUsage; flags start False, errorMessages starts Nothing.
+''' </summary>
+Public NotInheritable Class RequestFlags
+    Public usable As Boolean
+    Public required As Boolean
+    Public editable As Boolean
+    Public businessImpact As Boolean
+    Public errorMessages As Object()
+End Class

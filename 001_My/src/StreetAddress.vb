@@ -1,0 +1,10 @@
+''' <summary>
+''' Used by PartyRecord; mailbox is Object and may stay Nothing.
+''' </summary>
+Public NotInheritable Class StreetAddress
+    Public streetName As String
+    Public streetNumber As String
+    Public mailbox As Object
+    Public zipCode As String
+    Public locality As String
+End Class

@@ -1,0 +1,158 @@
+''' <summary>
+''' Newtonsoft.Json binds public fields by their names, so renaming these lowercase fields changes
+''' the JSON member read or written. errorMessages is Object() because its element type is left
+''' open.
+''' </summary>
+Public NotInheritable Class FieldStatusA
+    Public usable As Boolean
+    Public required As Boolean
+    Public editable As Boolean
+    Public businessImpact As Boolean
+    Public errorMessages() As Object
+End Class
+
+Public NotInheritable Class FieldStatusB
+    Public usable As Boolean
+    Public required As Boolean
+    Public editable As Boolean
+    Public businessImpact As Boolean
+    Public errorMessages() As Object
+End Class
+
+''' <summary>
+''' Amounts are strings and several values are Object, so the JSON value is kept without a fixed
+''' numeric type. duration is the only integer.
+''' </summary>
+Public NotInheritable Class LoanSimulationData
+    Public creditUsage As String
+    Public creditType As String
+    Public creditObject As String
+    Public creditAmount As String
+    Public duration As Integer
+    Public cashDownPayment As Object
+    Public tradeInCar As Object
+    Public tradeInCarRefinancing As Object
+    Public downPayment As Object
+    Public totalAmount As String
+    Public balloonAmount As String
+    Public rate As Object
+    Public promo As String
+    Public brand As String
+    Public model As String
+    Public firstRegistrationDate As Object
+    Public listPrice As Object
+    Public listPriceWithOption As Object
+    Public residualValueGrid As Object
+    Public kilometerPerYear As Object
+    ''' <summary>
+    ''' Starts as an empty string rather than Nothing.
+    ''' </summary>
+    Public licensePlateTradeinVehicle As String = String.Empty
+    Public description As String
+End Class
+
+Public NotInheritable Class LoanTextValues
+    Public FirstValue As String
+    Public SecondValue As String
+    Public ThirdValue As String
+    Public FourthValue As String
+    Public FifthValue As String
+    Public SixthValue As String
+End Class
+
+Public NotInheritable Class SectionStatus
+    Public usable As Boolean
+    Public required As Boolean
+    Public editable As Boolean
+    Public businessImpact As Boolean
+    Public errorMessages() As Object
+End Class
+
+Public NotInheritable Class CompanyIdentity2
+    Public nameCompany As CompanyName
+    Public kvkNumber As AmountFieldState
+    Public legalFormCompany As LegalForm
+    Public countryCodeCompany As CountryCode
+End Class
+
+Public NotInheritable Class PartStatus
+    Public usable As Boolean
+    Public required As Boolean
+    Public editable As Boolean
+    Public businessImpact As Boolean
+    Public errorMessages() As Object
+End Class
+
+Public NotInheritable Class OtherIncome
+    Public amountOtherIncome As Object
+    Public typeOtherIncome As Object
+    Public frequencyOtherIncome As String
+    Public permOtherIncome As Boolean
+    ''' <summary>
+    ''' StringResolver supplies the default, which stays until deserialization sets the field.
+    ''' </summary>
+    Public endDateOtherIncome As String = StringResolver.Resolve(309512580)
+End Class
+
+Public NotInheritable Class ItemStatus
+    Public usable As Boolean
+    Public required As Boolean
+    Public editable As Boolean
+    Public businessImpact As Boolean
+    Public errorMessages() As Object
+End Class
+
+Public NotInheritable Class EntryStatus
+    Public usable As Boolean
+    Public required As Boolean
+    Public editable As Boolean
+    Public businessImpact As Boolean
+    Public errorMessages() As Object
+End Class
+
+Public NotInheritable Class IniReader
+    ''' <summary>
+    ''' Reads into a 500-character buffer. An empty result returns aC, so a missing key and an empty
+    ''' value both give aC.
+    ''' </summary>
+    Public Shared Function ReadIniValue(ByVal str As String, ByVal aC1 As String, ByVal aC2 As String, ByVal aC As String) As String
+        Dim sb As New System.Text.StringBuilder(500)
+        Dim compLen As Integer
+        compLen = IniNative.DeCompress(aC1, aC2, "", sb, sb.Capacity, str)
+        Dim res As String = sb.ToString()
+        If Len(res) = 0 Then res = aC
+        Return res
+    End Function
+    Public Shared Function TryReadIniValue(ByVal str As String, ByVal aC1 As String, ByVal aC2 As String, ByVal aC As String) As Boolean
+        Dim ret As Boolean
+        Try
+            Dim compLen As Integer
+            ' Returns False only when this call throws. compLen is never checked.
+            compLen = IniNative.DeCompress(aC1, aC2, aC, str)
+            ret = True
+        Catch ex As Exception
+            ret = False
+        End Try
+        Return ret
+    End Function
+    ''' <summary>
+    ''' Moves each character across the 128 boundary, so 65 becomes 193 and 193 becomes 65. aC is
+    ''' passed ByVal, so the caller's string is left unchanged.
+    ''' </summary>
+    Public Shared Function FlipHighBit(ByVal aC As String) As String
+        Dim ak As String = String.Empty
+        Dim i, length As Integer
+        'dit is meer een encryptie dan een compressie
+        length = Len(aC)
+        For i = 1 To length
+            If Asc(Mid(aC, i, 1)) < 128 Then
+                ak = Asc(Mid(aC, i, 1)) + 128
+            ElseIf Asc(Mid(aC, i, 1)) > 128 Then
+                ak = Asc(Mid(aC, i, 1)) - 128
+            End If
+            ' The Mid statement overwrites the character in place in the local copy.
+            Mid(aC, i, 1) = Chr(CInt(ak))
+        Next i
+        Return aC
+    End Function
+End Class

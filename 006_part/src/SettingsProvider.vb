@@ -1,0 +1,13 @@
+<Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
+ Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _
+Friend Module SettingsProvider
+
+    <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
+    Friend ReadOnly Property Settings() As My.MySettings
+        Get
+            ' Every caller shares this one default settings instance, so changes are seen
+            ' everywhere.
+            Return My.MySettings.Default
+        End Get
+    End Property
+End Module

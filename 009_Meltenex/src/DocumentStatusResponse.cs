@@ -1,0 +1,15 @@
+using System.Collections.Generic;
+
+/// <summary>
+/// Service reply listing per-type document status plus status codes and errors.
+/// </summary>
+public sealed class DocumentStatusResponse
+{
+	public List<DocumentTypeInfo> DocumentInfoList;
+
+	public string statusCode;
+
+	public List<string> statusCodeDescription;
+
+	public List<string> Errors;
+}
