@@ -19,11 +19,12 @@ fi
 stop() { [ -z "$pgdata" ] || runuser -u postgres -- "$pgbin/pg_ctl" -D "$pgdata" -m fast stop >/dev/null; }
 trap stop EXIT
 target=${1:-Security.sln}
+log=$(mktemp)
 dotnet build "$target" -nologo -v q
 set +e
-xvfb-run -a dotnet test "$target" --no-build -nologo 2>&1 | tee /tmp/security-test.log
+xvfb-run -a dotnet test "$target" --no-build -nologo 2>&1 | tee "$log"
 status=${PIPESTATUS[0]}
 set -e
 awk '/^(Passed!|Failed!)/ { for (i = 1; i <= NF; i++) { if ($i == "Failed:") f += $(i+1)+0; if ($i == "Passed:") p += $(i+1)+0 } }
-     END { printf "%d passed, %d failed\n", p, f }' /tmp/security-test.log | tr -d ','
+     END { printf "%d passed, %d failed\n", p, f }' "$log" | tr -d ','
 exit "$status"

@@ -1,0 +1,3 @@
+Public Class Expense
+
+End Class

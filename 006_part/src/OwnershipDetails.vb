@@ -1,0 +1,3 @@
+Public Class OwnershipDetails
+
+End Class
