@@ -74,9 +74,7 @@ internal sealed class ApiClient
             }
             else if ((int)statusCode >= 500 && (int)statusCode <= 599)
             {
-                // This writes to index 0 and needs statusCodeDescription to already hold at least
-                // one entry.
-                result.statusCodeDescription[0] = "Error del servidor: " + restResponse.Content;
+                result.statusCodeDescription.Add("Error del servidor: " + restResponse.Content);
             }
         }
         else

@@ -12,6 +12,9 @@ public sealed class DocumentInfo
 	[JsonIgnore]
 	public long ChecksumValue;
 
+	[JsonIgnore]
+	public long DocumentId;
+
 	public string DocumentName;
 
 	public string DocumentType;

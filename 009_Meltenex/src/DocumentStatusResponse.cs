@@ -9,7 +9,7 @@ public sealed class DocumentStatusResponse
 
 	public string statusCode;
 
-	public List<string> statusCodeDescription;
+	public List<string> statusCodeDescription = new List<string>();
 
 	public List<string> Errors;
 }

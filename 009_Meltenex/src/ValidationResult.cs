@@ -7,7 +7,7 @@ public sealed class ValidationResult
 {
 	public string Statuscode;
 
-	public List<string> statusCodeDescription;
+	public List<string> statusCodeDescription = new List<string>();
 
 	public List<string> Errors;
 

@@ -11,7 +11,7 @@ namespace LanneDor.Meltenex
 
 		public string statusCode;
 
-		public List<string> statusCodeDescription;
+		public List<string> statusCodeDescription = new List<string>();
 
 		public List<string> Errors;
 	}
