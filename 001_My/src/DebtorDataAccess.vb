@@ -65,14 +65,14 @@ Partial Public NotInheritable Class DebtorDataAccess
         Dim lb_Selfemployed = lo_ReadEntity.debtor.professional.profession = StringResolver.Resolve(309516283)
         If lo_ReadEntity.miscellaneous.hasCoDebtor Then
             caseData.Clear()
-            lo_ReadEntity.coDebtor = New CoDebtorDetails
+            lo_ReadEntity.coDebtor = New ApplicationData
             lo_ReadEntity.coDebtor.contact = pi(as_EntityId, 2)
             lo_ReadEntity.coDebtor.personal = sk(as_EntityId, 2)
             lo_ReadEntity.coDebtor.professional = sl(as_EntityId, 2)
             lo_ReadEntity.coDebtor.financial = sm(as_EntityId, 2)
             Dim lb_Selfemployed2 = lo_ReadEntity.coDebtor.professional.profession = StringResolver.Resolve(309516283)
         Else
-            lo_ReadEntity.coDebtor = New CoDebtorDetails()
+            lo_ReadEntity.coDebtor = New ApplicationData()
         End If
         If by_EntityType = StringResolver.Resolve(309510595) Then lo_ReadEntity.partner = ry(as_EntityId, by_EntityType)
 

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Per-field state; flags start False and errorMessages starts Nothing.
 ''' </summary>
-Public NotInheritable Class ListPriceFieldState
+Public NotInheritable Class ListPriceField
     Public usable As Boolean
     Public required As Boolean
     Public editable As Boolean

@@ -53,7 +53,7 @@ Friend NotInheritable Class LoanApiClient
         Dim __Token As AuthToken = GetAuthToken()
         Dim client As New RestClient(_settings.mo)
         Dim request As New RestRequest(StringResolver.Resolve(309513853), Method.POST)
-        Dim pageObj As New SimulationLoanRequest
+        Dim pageObj As New SimulationLoanRequest2
         pageObj.token = __Token.ri
         pageObj.SimulationLoanData = param1
         Dim _sets As New Newtonsoft.Json.JsonSerializerSettings

@@ -96,7 +96,7 @@ End Class
 ''' </summary>
 Public NotInheritable Class SimulationLoanResult
     Public simulationLoanOutput As SimulationOffer
-    Public simulationLoanResultOutput As SimulationLoanResultOutput
+    Public simulationLoanResultOutput As SimulationResultWrapper
     Public miscellaneous As BankDetails2
     Public company As GuarantorRecord
     Public personal As PartyPair

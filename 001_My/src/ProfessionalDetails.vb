@@ -1,0 +1,6 @@
+''' <summary>
+''' Value counterpart of ProfessionalInfo.
+''' </summary>
+Public NotInheritable Class ProfessionalDetails
+    Public profession As String
+End Class
