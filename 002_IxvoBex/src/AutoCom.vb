@@ -116,7 +116,7 @@ Public Class AutoCom
                         If fdnData.aanvraagNr Is Nothing OrElse fdnData.aanvraagNr.Length = 0 Then
                             ' The key has no separator, so polisId 42 reads
                             ' "dc_klantbehoefte_opmerking42".
-                            Dim remarkTekst As String = norneviaData.GetSingleValue("dc_klantbehoefte_opmerking" & polisId.ToString())
+                            Dim remarkTekst As String = norneviaData.GetSetting("algemeen", "dc_klantbehoefte_opmerking" & polisId.ToString(), "")
                             If(Not remarkTekst Is Nothing AndAlso remarkTekst.Length > 0) Then
                                 Dim remarkData As New Remark With {.text = "Opmerking klant: " & remarkTekst}
 
@@ -164,7 +164,7 @@ Public Class AutoCom
                         ' -------------------------------------------------------------------------------------------------
                         If fdnData.fdnVolgNr = 1 Then
                             ' Remove fdnVerkeer
-                            norneviaData.ExecuteSql("delete from fdnverkeer where fdnverkeerid = " & fdnData.fdnVerkeerId.ToString())
+                            norneviaData.ExecuteSql("delete from fdnverkeer where fdnverkeer_nr = " & fdnData.fdnVerkeerId.ToString())
                         Else
                             ' Update fdnVerkeer
                             norneviaData.UpdateFdnverkeer(fdnData.fdnVerkeerId, 1, result.ErrorMessage, String.Empty)

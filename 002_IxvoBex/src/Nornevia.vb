@@ -252,7 +252,7 @@ Partial Public Class Nornevia
                     Dim nummerFDN As Long
                     nummerID = rc.GetValue(0)
                     rc.Close()
-                    sql = "select aanvraag_nr from fdnverkeer where fdnverkeer_id = " & fdnverkeerId.ToString
+                    sql = "select aanvraag_nr from fdnverkeer where fdnverkeer_nr = " & fdnverkeerId.ToString
                     command.CommandText = sql
                     rc = command.ExecuteReader()
                     If rc.HasRows Then
@@ -266,6 +266,7 @@ Partial Public Class Nornevia
                             command.Parameters.AddWithValue("status", "Tevengaan")
                             command.Parameters.AddWithValue("Notificatie_Id", nummerID)
                             command.Parameters.AddWithValue("fdnverkeer_id", nummerFDN)
+                            command.Parameters.AddWithValue("polis_id", polisId)
                             command.Parameters.AddWithValue("opmerking", opmerking)
                             aantalRecords = command.ExecuteNonQuery()
                             returnValue = aantalRecords > 0
@@ -410,7 +411,7 @@ Partial Public Class Nornevia
 
     Public Function InsertDossierLog(ByVal polisId As Long, ByVal dossierTekst As String) As Long
         Dim logId As Long
-        Dim sql As String = "insert into dagboek (log_id,datum_aangem,tijd_aangem,datum,tijd,ruimta1,polis_id) select mwgen('DSS_DAGBOEK_LOG_ID','001'),today,today,today,today," _
+        Dim sql As String = "insert into dagboek (log_id,datum_aangem,tijd_aangem,datum,tijd,ruimte1,polis_id) select mwgen('DSS_DAGBOEK_LOG_ID','001'),today,today,today,today," _
                 & "?,polis_id from dossier where polis_id = " & polisId.ToString
         Dim command As OdbcCommand
         command = New OdbcCommand(sql, dbC)
@@ -426,7 +427,7 @@ Partial Public Class Nornevia
     Public Function GetCredentials(ByVal polisId As Long) As Credentials
         Dim sql As String
         Dim returnValue As New Credentials
-        sql = "select endpoint, credentialstring from fdncombinatie where wijzerbdbstatus_id = " & polisId.ToString() & "order by fdncombinatie_id desc"
+        sql = "select endpoint, credentialstring from fdncombinatie where wijzerbdbstatus_id = " & polisId.ToString() & " order by fdncombinatie_id desc"
         returnValue.endpoint = String.Empty
         returnValue.businessPartnerId = GetAgentNr(polisId)
         If OpenConnection() Then
@@ -565,7 +566,7 @@ Partial Public Class Nornevia
             If ds.Tables("tabvrgrs").Rows(0)("Variabel") = 0 Then validError = validError & "Rentevariabiliteit niet ingevuld" & Chr(13) & Chr(10)
             If ds.Tables("tabvrgrs").Rows(0)("FinParams") = 0 Then validError = validError & "Er is geen financiele gegeven ingevuld" & Chr(13) & Chr(10)
             If (ds.Tables("tabvrgrs").Rows(0)("Arbeidsstatus") = 3 Or ds.Tables("tabvrgrs").Rows(0)("Arbeidsstatus") = 4) _
-            And ds.Tables("tabvrgrs").Rows(0)("Bedrijf_sd").TotalYears <= 1980 Then
+            And ds.Tables("tabvrgrs").Rows(0)("Bedrijf_sd").Year <= 1980 Then
                 validError = validError & "Ingevoerde pensioengegevens zijn niet correct" & Chr(13) & Chr(10)
             End If
         Else
