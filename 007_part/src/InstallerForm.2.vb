@@ -1,6 +1,5 @@
 Imports System.Text.RegularExpressions
 
-<Global.Microsoft.VisualBasic.CompilerServices.DesignerGenerated()>
 Partial Public NotInheritable Class InstallerForm
     Inherits System.Windows.Forms.Form
 
@@ -31,7 +30,7 @@ Partial Public NotInheritable Class InstallerForm
         Dim reg As New Regex(StringTable.gu(1143027602), regoption)
 
         ' -- handle dml files
-        matchtext = IO.File.ReadAllText(GetTargetFolderBox().Text _
+        matchtext = IO.File.ReadAllText(TargetFolderBox.Text _
                                             & StringTable.gu(1143027628))
         ' This starting text is extended once per table and written at the end only if there was
         ' at least one match.
@@ -70,17 +69,17 @@ Partial Public NotInheritable Class InstallerForm
                     ' into a second file, and the appended text refers to that file.
                     If Not tablename = StringTable.gu(1143027702) Then
 
-                        regextext = regextext & StringTable.gu(1143027685) & tablename & StringTable.gu(1143027474) & GetTargetFolderBox().Text _
+                        regextext = regextext & StringTable.gu(1143027685) & tablename & StringTable.gu(1143027474) & TargetFolderBox.Text _
                                 & StringTable.gu(1143027456) & myMatch.Groups(2).Value & StringTable.gu(1143027464)
 
                     Else
 
-                        filter = GetTargetFolderBox().Text & StringTable.gu(1143027456) & myMatch.Groups(2).Value & StringTable.gu(1143027532)
+                        filter = TargetFolderBox.Text & StringTable.gu(1143027456) & myMatch.Groups(2).Value & StringTable.gu(1143027532)
                         filetext = IO.File.ReadAllText(filter)
 
                         filetext = filetext.Replace(StringTable.gu(1143027575), StringTable.gu(1143027553))
 
-                        filter = GetTargetFolderBox().Text & StringTable.gu(1143027456) & myMatch.Groups(2).Value & StringTable.gu(1143027563)
+                        filter = TargetFolderBox.Text & StringTable.gu(1143027456) & myMatch.Groups(2).Value & StringTable.gu(1143027563)
 
                         If System.IO.File.Exists(filter) Then
                             System.IO.File.Delete(filter)
@@ -89,7 +88,7 @@ Partial Public NotInheritable Class InstallerForm
                         System.IO.File.WriteAllText(filter,
                                                     filetext)
 
-                        regextext = regextext & StringTable.gu(1143027685) & tablename & StringTable.gu(1143027474) & GetTargetFolderBox().Text _
+                        regextext = regextext & StringTable.gu(1143027685) & tablename & StringTable.gu(1143027474) & TargetFolderBox.Text _
                                 & StringTable.gu(1143027456) & myMatch.Groups(2).Value & StringTable.gu(1143026839)
 
                     End If
@@ -114,11 +113,11 @@ Partial Public NotInheritable Class InstallerForm
         '
         ' enable buttons
         '
-        GetStep1Button().Enabled = True
-        GetStep2Button().Enabled = True
-        GetStep3Button().Enabled = True
-        GetStep4Button().Enabled = True
-        GetRunAllButton().Enabled = True
+        Step1Button.Enabled = True
+        Step2Button.Enabled = True
+        Step3Button.Enabled = True
+        Step4Button.Enabled = True
+        RunAllButton.Enabled = True
 
     End Sub
 
@@ -160,7 +159,7 @@ Partial Public NotInheritable Class InstallerForm
         ' lowercases the body.
         Dim regvb As New Regex(StringTable.gu(1143027096))
 
-        matchtext = IO.File.ReadAllText(GetTargetFolderBox().Text _
+        matchtext = IO.File.ReadAllText(TargetFolderBox.Text _
                                         & StringTable.gu(1143027628))
 
         Dim text_create_table As String
@@ -349,7 +348,8 @@ Partial Public NotInheritable Class InstallerForm
 
         ' The next step starts even when no statement matched.
         StartProcess(StringTable.gu(1143025203), String.Empty)
-        GetPrepareButton().Enabled = True
+        PrepareButton.Enabled = True
+        SkipButton.Enabled = True
 
     End Sub
 

@@ -3,7 +3,7 @@ Imports System.Threading
 Imports System.Data.Odbc
 Imports System.Text.RegularExpressions
 
-Public Class InstallerForm
+Partial Public Class InstallerForm
 
     ''' <summary>
     ''' Filled by LoadConfigFile, one entry per ENV_ line. A later line with the same key overwrites
@@ -213,7 +213,7 @@ Public Class InstallerForm
                 If line.Length > 4 Then
                     If line.ToUpper.Substring(0, 4) = "ENV_" Then
 
-                        parts = line.Substring(5).Split("="c)
+                        parts = line.Substring(4).Split("="c)
                         ' A value that contains '=' keeps only the part before its next '='.
                         _environmentVariables(parts(0)) = parts(1)
 

@@ -8,6 +8,7 @@
 #include <stdlib.h>
 #include <string.h>
 #include <strings.h>
+#include <sys/stat.h>
 
 static char *unix_path(const char *file)
 {
@@ -29,10 +30,11 @@ static char *trim(char *s)
 /* Reads the whole file; NULL when it cannot be opened. */
 static char *read_all(const char *path)
 {
-    FILE *f = fopen(path, "rb");
+    FILE *f;
     char *text;
     long size;
-    if (!f) return NULL;
+    struct stat st;
+    if (stat(path, &st) != 0 || !S_ISREG(st.st_mode) || !(f = fopen(path, "rb"))) return NULL;
     fseek(f, 0, SEEK_END);
     size = ftell(f);
     fseek(f, 0, SEEK_SET);
@@ -49,7 +51,7 @@ static int is_section(const char *line, const char *section)
     char buf[1024], want[512], *name, *close;
     snprintf(buf, sizeof buf, "%s", line);
     name = trim(buf);
-    if (*name != '[' || !(close = strchr(name, ']'))) return 0;
+    if (*name != '[' || !(close = strrchr(name, ']'))) return 0;
     *close = 0;
     if (section == NULL) return 1;
     snprintf(want, sizeof want, "%s", section);
