@@ -925,7 +925,7 @@ Partial Public Class InstallerForm
 
         Dim options As RegexOptions = RegexOptions.Singleline
 
-        Dim pattern As New Regex("""(.+)"":.+path=""(.+)(<datum_start>)", options)
+        Dim pattern As New Regex("""([^""]+)"":.+?path=""(.+?)(<datum_start>)", options)
 
         Me.LogBox.Clear()
         Me.StatusBox.Clear()

@@ -30,6 +30,7 @@ Public Class InstallerFormTests
         Directory.CreateDirectory(Path.Combine(_work, "pg", "tf", "FODs"))
         Directory.CreateDirectory(Path.Combine(_work, "logs"))
         File.Copy(Sample("cms_live.log"), Path.Combine(_work, "logs", "cms_live.log"))
+        File.Copy(Sample("cms_ak.log"), Path.Combine(_work, "logs", "cms_ak.log"))
         Environment.CurrentDirectory = _work
         ' The code's own spelling of the path: under MONO_IOMAP=all it lands in pg/tf/FODs.
         File.Copy(Sample("forwarder_cms_fm_to_gs.wab"), _work & "/pg\tf\FODs\forwarder_cms_fm_to_gs.wab")
@@ -143,8 +144,9 @@ Public Class InstallerFormTests
         Show()
         Click(_form.LogTab, _form.ImportButton)
 
-        Assert.Equal("cms_live: AK wird in Datei 'logs/cms_live.log' geWABt." & vbCrLf, _form.LogBox.Text)
-        Assert.Equal(1, _form.ImportProgress.Value)
+        Assert.Equal("cms_live: AK wird in Datei 'logs/cms_live.log' geWABt." & vbCrLf &
+                     "cms_ak: AK wird in Datei 'logs/cms_ak.log' NICHT geWABt!" & vbCrLf, _form.LogBox.Text)
+        Assert.Equal(2, _form.ImportProgress.Value)
     End Sub
 
     <Fact>
