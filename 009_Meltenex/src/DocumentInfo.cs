@@ -12,7 +12,6 @@ public sealed class DocumentInfo
 	[JsonIgnore]
 	public long ChecksumValue;
 
-	[JsonIgnore]
 	public long DocumentId;
 
 	public string DocumentName;

@@ -98,10 +98,12 @@ public sealed class MeltenexTests : IClassFixture<StandInFixture>
 		string number = Send();
 		string submission = Path.GetTempFileName();
 		File.WriteAllText(submission, File.ReadAllText(Sample("submission.json")).Replace("\"1001\"", "\"" + number + "\""));
+		string copy = AppDomain.CurrentDomain.BaseDirectory + "LOG_JSON\\" + number + "_501.json";
+		File.Delete(copy);
 		JObject result = Run(Url, "broker", "s3cret", "x", "upload", submission);
 		Assert.Equal("200", (string)result["Statuscode"]);
 		Assert.True((bool)result["AllDocumentsAreOK"]);
-		Assert.True(File.Exists(AppDomain.CurrentDomain.BaseDirectory + "LOG_JSON\\" + number + "_0.json"));
+		Assert.Equal(502, (int)JObject.Parse(File.ReadAllText(copy))["DocumentList"][1]["DocumentId"]);
 	}
 
 	[Fact]
