@@ -18,10 +18,10 @@ create table instell (sectie varchar(40), naam varchar(60), waarde varchar(255))
 create table fdncombinatie (fdncombinatie_id integer, wijzerbdbstatus_id integer, endpoint varchar(255),
   credentialstring varchar(255));
 create table fdnverkeer (fdnverkeer_nr bigint, dossierid integer, loopid integer, status_kode integer,
-  status_number varchar(255), aanvraag_nr varchar(40), logid_nr bigint);
+  status_number text, aanvraag_nr varchar(40), logid_nr bigint);
 create table fdnbnd (dossierid integer, aanvraag_nr varchar(40));
 create table notificatie (notificatie_id varchar(20), datum timestamp, status varchar(20),
-  fdnverkeer_id bigint, polis_id integer, opmerking varchar(255));
+  fdnverkeer_id bigint, polis_id integer, opmerking text);
 create table dagboek (log_id bigint, datum_aangem date, tijd_aangem timestamp, datum date, tijd timestamp,
   ruimte1 text, polis_id integer, gebruikerid varchar(20));
 

@@ -101,6 +101,16 @@ Public Class AutoComTests
                      "primaryApplicant.mainAddress.postalCode is required primaryApplicant.mainAddress.postalCode " &
                      "primaryApplicant.income is required primaryApplicant.income ", result.ErrorMessage)
         Assert.Equal(0L, CLng(Scalar("select count(*) from fdnverkeer where dossierid = ?", 43)))
+
+        ' A later send that is refused keeps its traffic row, with status 1 and the lender's messages.
+        Assert.True(Send(46).ResponseValid)
+        Scalar("update relatie set achternaam = null, geboortedatum = null where polis_id = ?", 46)
+        Scalar("delete from adres where relatie_id = ?", 4601)
+        Scalar("delete from inkomen where relatie_id = ?", 4601)
+        Dim later = Send(46)
+        Assert.Equal("101", later.ErrorCode)
+        Assert.Contains("primaryApplicant.personalDetails.dateOfBirth is required", later.ErrorMessage)
+        Assert.Equal("1|" & later.ErrorMessage & " gestuurd", Scalar("select status_kode || '|' || status_number from fdnverkeer where dossierid = ? and loopid = 2", 46), ignoreCase:=True)
     End Sub
 
     <Fact>
