@@ -26,5 +26,5 @@ xvfb-run -a dotnet test "$target" --no-build -nologo 2>&1 | tee "$log"
 status=${PIPESTATUS[0]}
 set -e
 awk '/^(Passed!|Failed!)/ { for (i = 1; i <= NF; i++) { if ($i == "Failed:") f += $(i+1)+0; if ($i == "Passed:") p += $(i+1)+0 } }
-     END { printf "%d passed, %d failed\n", p, f }' "$log" | tr -d ','
+     END { printf "%d passed, %d failed\n", p, f }' "$log"
 exit "$status"
