@@ -71,6 +71,7 @@ public class ModelsTests(OcktoFixture ockto) : IClassFixture<OcktoFixture>
         Assert.Equal(SignatureAlgorithm.RSASHA256, parsed.Algorithm);
         Assert.Equal("(request-target) date digest", parsed.Headers);
         Assert.Equal(header, parsed.ToString());
+        Assert.EndsWith(",signature=\"" + parsed.Signature + "\"", header);
         using var rsa = RSA.Create();
         rsa.ImportFromPem(key);
         var signed = "(request-target): POST /V2/X\ndate: Tue, 01 Dec 2026 10:00:00 GMT\ndigest: SHA-256=" + digest + "\n";

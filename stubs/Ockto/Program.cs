@@ -5,7 +5,7 @@
 //     and the Authorization signature against the public key PUBLIC_KEY_FILE;
 //   - a token is issued only for USERNAME, PASSWORD and PROVIDER, and only issued tokens are taken;
 //   - a session's deep link and QR data (the deep link's UTF-8 bytes as ints) come from the request;
-//   - data and availability answers are built from the request body.
+//   - data and availability answers are built from the request body (a data request's BirthDate must be YYYY-MM-DD).
 // Settings come from the environment or the command line (--USERNAME u --PASSWORD p ...).
 using System.Collections.Concurrent;
 using System.Security.Cryptography;
@@ -62,6 +62,7 @@ app.MapPost("/V2/GetOcktoData", async (HttpRequest request) =>
     var cdid = (string?)body?["ClientConsumerDataId"];
     var person = (string?)body?["DataRequestPersons"]?[0]?["ID"];
     if (string.IsNullOrEmpty(cdid) || string.IsNullOrEmpty(person)) return Results.Text("ClientConsumerDataId or person ID missing", statusCode: 400);
+    if (!DateOnly.TryParseExact((string?)body!["DataRequestPersons"]![0]!["BirthDate"], "yyyy-MM-dd", out _)) return Results.Text("BirthDate is not YYYY-MM-DD", statusCode: 400);
     var documents = body!["RequestedDocuments"]!.AsArray().Select(d => new
     {
         Url = $"{url}/documents/{Uri.EscapeDataString(cdid)}/{Uri.EscapeDataString(person)}/{d}",

@@ -82,8 +82,7 @@ namespace Ockto.RequestSigning
         /// <returns></returns>
         public override string ToString()
         {
-            // The algorithm and headers values are quoted, but the signature value is not.
-            return $"algorithm=\"{HttpSignatureHelpers.SignatureAlgorithmToString(Algorithm)}\",headers=\"{Headers}\",signature={Signature}";
+            return $"algorithm=\"{HttpSignatureHelpers.SignatureAlgorithmToString(Algorithm)}\",headers=\"{Headers}\",signature=\"{Signature}\"";
         }
     }
 

@@ -100,6 +100,7 @@ public class OcktoClient
                     var result = responseJson.Result;
                     if (result != null)
                     {
+                        response.ErrorMessage = result.ResultMessage;
                         if (result.QrCode != null)
                         {
                             int length = result.QrCode.Length;
@@ -114,7 +115,6 @@ public class OcktoClient
                             response.HasError = responseJson.Result.HasError;
                             response.DeepLinkUrl = responseJson.Result.DeepLinkUrl as string;
                             response.QrCode = converted;
-                            response.ErrorMessage = responseJson.Result.ResultMessage as string;
                         }
                     }
                  }

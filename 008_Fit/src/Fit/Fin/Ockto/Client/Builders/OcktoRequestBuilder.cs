@@ -21,7 +21,7 @@ class OcktoRequestBuilder
                 {
                     // Every data request carries the same fixed birth date, initials and surname,
                     // so only the person ID and cdid vary between calls.
-                    BirthDate= "01-01-1970",
+                    BirthDate= "1970-01-01",
                     ID = personId,
                     Initials = "A.B.",
                     SurName = "Normaal",
