@@ -63,9 +63,14 @@ Friend Class ApiClient
                 Dim validationMessages = New List(Of String)
 
                 'deserialize bad request error(s)
-                Dim ApiErrorList As ApiResponse = JsonConvert.DeserializeObject(Of ApiResponse)(restResponse.Content)
+                ' An empty or non-JSON body leaves the list Nothing; the body is in the log.
+                Dim ApiErrorList As ApiResponse = Nothing
+                Try
+                    ApiErrorList = JsonConvert.DeserializeObject(Of ApiResponse)(restResponse.Content)
+                Catch ex As JsonException
+                End Try
 
-                If ApiErrorList.type = "validation_errors" Then
+                If ApiErrorList IsNot Nothing AndAlso ApiErrorList.type = "validation_errors" AndAlso ApiErrorList.errors IsNot Nothing Then
                     For Each [error] In ApiErrorList.errors
                         validationMessages.Add([error].message)
                     Next
@@ -86,8 +91,8 @@ Friend Class ApiClient
                 apiResult._errorDetails = ApiErrors
         End Select
 
-        'store the general status code, whether the request fails or works
-        apiResult.StatusCode = restResponse.StatusCode
+        'store the general status code, whether the request fails or works; no answer keeps TeC-001
+        If restResponse.StatusCode <> 0 Then apiResult.StatusCode = restResponse.StatusCode
         Return apiResult
     End Function
 

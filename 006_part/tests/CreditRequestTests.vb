@@ -82,6 +82,13 @@ Public Class CreditRequestTests
     End Sub
 
     <Fact>
+    Public Sub AnAnswerWithoutErrorListKeepsItsStatus()
+        Dim result = JObject.Parse(Start("http://127.0.0.1:5103/v1", "s3cret", sample).Out)
+        Assert.Equal("404", result("StatusCode").ToString())
+        Assert.Equal(JTokenType.Null, result("_validationMessages").Type)
+    End Sub
+
+    <Fact>
     Public Sub ARefusedTokenStopsWithTheTokenError()
         Dim run = Start("http://127.0.0.1:5103", "wrong", sample)
         Assert.NotEqual(0, run.Code)
@@ -89,9 +96,9 @@ Public Class CreditRequestTests
     End Sub
 
     <Fact>
-    Public Sub NoAnswerGivesStatusZeroWithTheTransportError()
+    Public Sub NoAnswerGivesTeC001WithTheTransportError()
         Dim result = JObject.Parse(Start("http://127.0.0.1:5199", "s3cret", sample).Out)
-        Assert.Equal("0", result("StatusCode").ToString())
+        Assert.Equal("TeC-001", result("StatusCode").ToString())
         Assert.Contains("Connection refused", result("_errorDetails")(0).ToString())
     End Sub
 End Class
