@@ -108,7 +108,7 @@ internal sealed class ApiClient
         }
         else if ((int)statusCode >= 400 && (int)statusCode <= 499)
         {
-            result = JsonConvert.DeserializeObject<DocumentStatusResponse>(restResponse.Content);
+            result = JsonConvert.DeserializeObject<DocumentStatusResponse>(restResponse.Content) ?? result;
         }
         else if ((int)statusCode == 0)
         {
@@ -119,7 +119,7 @@ internal sealed class ApiClient
         }
         else if ((int)statusCode >= 500 && (int)statusCode <= 599)
         {
-            result = JsonConvert.DeserializeObject<DocumentStatusResponse>(restResponse.Content);
+            result = JsonConvert.DeserializeObject<DocumentStatusResponse>(restResponse.Content) ?? result;
         }
         else
         {
@@ -161,7 +161,7 @@ internal sealed class ApiClient
         }
         else if ((int)statusCode >= 400 && (int)statusCode <= 499)
         {
-            result = JsonConvert.DeserializeObject<ValidationResult>(restResponse.Content);
+            result = JsonConvert.DeserializeObject<ValidationResult>(restResponse.Content) ?? result;
         }
         else if ((int)statusCode == 0)
         {
@@ -170,7 +170,7 @@ internal sealed class ApiClient
         }
         else if ((int)statusCode >= 500 && (int)statusCode <= 599)
         {
-            result = JsonConvert.DeserializeObject<ValidationResult>(restResponse.Content);
+            result = JsonConvert.DeserializeObject<ValidationResult>(restResponse.Content) ?? result;
         }
         // Statuscode is always replaced with the raw HTTP code, which makes the "0" assignment
         // above redundant.

@@ -17,6 +17,6 @@ internal sealed class AppHelpers
 		processStartInfo.FileName = basePath + StringTable.cs(1989649939);
 		processStartInfo.WorkingDirectory = basePath + StringTable.cs(1989650115);
 		processStartInfo.Arguments = firstArgument + StringTable.cs(1989650149) + secondArgument;
-		Process.Start(processStartInfo);
+		Process.Start(processStartInfo)?.Dispose();
 	}
 }

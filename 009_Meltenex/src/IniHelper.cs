@@ -23,15 +23,14 @@ public sealed class IniHelper
 	}
 
 	/// <summary>
-	/// Returns true even when the native write reports failure, since its return value is ignored.
+	/// Returns false when the native write reports failure.
 	/// </summary>
 	public static bool WriteIniValue(string fileName, string section, string key, string value)
 	{
 		bool result = default(bool);
 		try
 		{
-			IniNative.WritePrivateProfileString(section, key, value, fileName);
-			return true;
+			return IniNative.WritePrivateProfileString(section, key, value, fileName);
 		}
 		catch (Exception ex)
 		{

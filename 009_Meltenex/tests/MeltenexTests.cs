@@ -130,6 +130,14 @@ public sealed class MeltenexTests : IClassFixture<StandInFixture>
 	}
 
 	[Fact]
+	public void EmptyErrorBody_KeepsTheStatus()
+	{
+		const string url = "http://127.0.0.1:5104/v1/";
+		Assert.Equal("404", (string)Run(url, "broker", "s3cret", "x", "query", "1001")["statusCode"]);
+		Assert.Equal("404", (string)Run(url, "broker", "s3cret", "x", "upload", Sample("submission.json"))["Statuscode"]);
+	}
+
+	[Fact]
 	public void IniValues_GoThroughKernel32StandIn()
 	{
 		string file = Path.GetTempFileName();
