@@ -153,7 +153,7 @@ Partial Public NotInheritable Class DebtorDataAccess
         Dim lcmd_sql As OdbcCommand
         Dim ls_Sql As String
 
-        If Not IsDBNull(ao_value) Then
+        If Not IsDBNull(ao_value) AndAlso OpenConnection() Then
             Try
                 Select Case as_table
                     Case StringResolver.Resolve(309517486)
@@ -177,7 +177,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                 End If
                 lr_log.Close()
                 lcmd_sql.Dispose()
-            Catch ex As Exception
+            Catch ex As InvalidCastException
             End Try
         Else
             ReadScalar = Nothing
@@ -248,7 +248,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                 lcmd_sql.CommandText = ls_Sql
                 lcmd_sql.Parameters.Clear()
                 lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309522774), as_EntityId)
-                lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309522858), 12)
+                lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309522858), as_address)
                 lcmd_sql.ExecuteNonQuery()
             End If
         End If
@@ -314,6 +314,9 @@ Partial Public NotInheritable Class DebtorDataAccess
                                 Case StringResolver.Resolve(309497078)
                                     li_ClaimPercentage = 20
                                     ls_ClaimResult = lo_claim.status
+                                Case Else
+                                    li_ClaimPercentage = 0
+                                    ls_ClaimResult = lo_claim.status
                             End Select
                         Else
                             li_ClaimPercentage = 0
@@ -347,6 +350,8 @@ Partial Public NotInheritable Class DebtorDataAccess
                                     li_ClaimPercentage = 30
                                 Case StringResolver.Resolve(309497078)
                                     li_ClaimPercentage = 20
+                                Case Else
+                                    li_ClaimPercentage = 0
                             End Select
                             ls_ClaimResult = lo_claim.status
                         Else
@@ -502,6 +507,7 @@ Partial Public NotInheritable Class DebtorDataAccess
         lr_log.Read()
 
         GetLastInsertId = lr_log.GetValue(0)
+        lr_log.Close()
         If GetLastInsertId = 0 Then Throw New Exception(StringResolver.Resolve(309495330) + as_yzEntity + StringResolver.Resolve(309522479))
 
         Return GetLastInsertId
@@ -537,6 +543,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                     myWebResponse.Close()
                 End If
             End If
+            lr_log.Close()
         End If
     End Sub
 
@@ -578,6 +585,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                 End If
             End If
         End If
+        logreader.Close()
 
     End Function
 
@@ -607,7 +615,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                     If Not IsDBNull(lr_log.GetValue(2)) Then
                         ls_Array = Split(lr_log.GetValue(2), StringResolver.Resolve(309510209))
                         For Each element In ls_Array
-                            If element.Substring(0, ls_firstname.Length) = ls_firstname Then
+                            If element.StartsWith(ls_firstname, StringComparison.Ordinal) Then
                                 ls_lastname = element.Substring(ls_firstname.Length + 1).Trim
                                 Exit For
                             End If
@@ -630,7 +638,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                         If Not IsDBNull(lr_log.GetValue(2)) Then
                             ls_Array = Split(lr_log.GetValue(2), StringResolver.Resolve(309510209))
                             For Each element In ls_Array
-                                If element.Substring(0, ls_firstname.Length) = ls_firstname Then
+                                If element.StartsWith(ls_firstname, StringComparison.Ordinal) Then
                                     ls_lastname = element.Substring(ls_firstname.Length + 1).Trim
                                     Exit For
                                 End If
@@ -712,7 +720,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                     If ai_field < lr_log.GetValue(0) Then ls_wdb &= StringResolver.Resolve(309493779) + lr_log.GetValue(0).ToString + StringResolver.Resolve(309494257)
                 End If
                 If Not IsDBNull(lr_log.GetValue(1)) Then
-                    If ai_field > lr_log.GetValue(1) Then ls_wdb &= StringResolver.Resolve(309494234) + lr_log.GetValue(0).ToString + StringResolver.Resolve(309494257)
+                    If ai_field > lr_log.GetValue(1) Then ls_wdb &= StringResolver.Resolve(309494234) + lr_log.GetValue(1).ToString + StringResolver.Resolve(309494257)
                 End If
             End If
             lr_log.Close()
@@ -732,9 +740,9 @@ Partial Public NotInheritable Class DebtorDataAccess
                 lr_log.Read()
                 If Not IsDBNull(lr_log.GetValue(0)) Then
                     GetFieldText = lr_log.GetValue(0)
-                    lr_log.Close()
                 End If
             End If
+            lr_log.Close()
         End If
         Return GetFieldText
 
@@ -759,7 +767,7 @@ Partial Public NotInheritable Class DebtorDataAccess
         Dim lcmd_sql As New OdbcCommand(String.Empty, dbConnection)
         Dim ls_Sql As String
         Dim lr_log As OdbcDataReader
-        If OpenConnection() Then
+        If lo_Offer IsNot Nothing AndAlso OpenConnection() Then
             ls_Sql = StringResolver.Resolve(309494111) + as_EntityId.ToString + StringResolver.Resolve(309501513)
             lcmd_sql.CommandText = ls_Sql
             lr_log = lcmd_sql.ExecuteReader()
@@ -832,7 +840,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                 lcmd_sql.Parameters.Clear()
                 lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309500974), ll_entityId)
                 lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309500951), as_cf_id)
-                lcmd_sql.ExecuteNonQuery()
+                SaveAssignedUser = lcmd_sql.ExecuteNonQuery() > 0
             End If
         End If
     End Function
@@ -854,6 +862,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                     End If
                 Next
             End If
+            lr_log.Close()
         End If
         Return ls_ids
 

@@ -208,10 +208,10 @@ Module OfferWorkflow
                     Dim apiClient As New LoanApiClient(apiBaseUrl, password, username, apiBaseUrl)
                     Dim offerContact As OfferLookup = sqlControl.LoadOfferContact(mortgageId)
 
-                    ' The lookup needs an email, a birthdate and a positive offer number. A zero
-                    ' offer number gets its own notice, while any other gap, including a negative
-                    ' number, gets the general one.
-                    If offerContact.emailaddress IsNot Nothing AndAlso offerContact.birthdate IsNot Nothing AndAlso offerContact.offerNumber > 0L Then
+                    ' The lookup needs an email, a birthdate and a positive offer number. A missing
+                    ' offer or a zero offer number gets its own notice, while any other gap,
+                    ' including a negative number, gets the general one.
+                    If offerContact IsNot Nothing AndAlso offerContact.emailaddress IsNot Nothing AndAlso offerContact.birthdate IsNot Nothing AndAlso offerContact.offerNumber > 0L Then
                         Dim evidences As EvidenceBatch = apiClient.LookupOffer(offerContact)
 
                         If evidences.ResultCode = StringResolver.Resolve(309513731) Then
@@ -219,7 +219,7 @@ Module OfferWorkflow
                         Else
                             LaunchNotifier(StringResolver.Resolve(309500173), StringResolver.Resolve(309498940))
                         End If
-                    ElseIf offerContact.offerNumber = 0L Then
+                    ElseIf offerContact Is Nothing OrElse offerContact.offerNumber = 0L Then
                         LaunchNotifier(StringResolver.Resolve(309500173), StringResolver.Resolve(309498905))
                     Else
                         LaunchNotifier(StringResolver.Resolve(309500173), StringResolver.Resolve(309499344))
@@ -230,91 +230,104 @@ Module OfferWorkflow
                     LaunchNotifier(StringResolver.Resolve(309500173), ex.Message)
                 End Try
             Case StringResolver.Resolve(309499602)
-                ' Uploads use the separate upload URL as the client's base, while the regular base
-                ' URL is still passed as the last argument.
-                Dim apiClient As New LoanApiClient(AppConfig.Current.ApiUploadUrl, password, username, apiBaseUrl)
+                Try
+                    ' Uploads use the separate upload URL as the client's base, while the regular base
+                    ' URL is still passed as the last argument.
+                    Dim apiClient As New LoanApiClient(AppConfig.Current.ApiUploadUrl, password, username, apiBaseUrl)
 
-                Dim documentPath As String
-                Dim documents As New List(Of FileUpload)
-                Dim documentErrors As String = String.Empty
+                    Dim documentPath As String
+                    Dim documents As New List(Of FileUpload)
+                    Dim documentErrors As String = String.Empty
 
-                documents = sqlControl.LoadDocuments(mortgageId, username)
+                    documents = sqlControl.LoadDocuments(mortgageId, username)
 
-                For Each document As FileUpload In documents
-                    Dim statusCode As Integer
+                    For Each document As FileUpload In documents
+                        Dim statusCode As Integer
 
-                    documentPath = apiClient.UploadDocument(document)
+                        documentPath = apiClient.UploadDocument(document)
 
-                    ' Status 70 is recorded only when the upload returns the expected value and
-                    ' the offer decision then returns the success code. Every other outcome
-                    ' records 200.
-                    If documentPath = StringResolver.Resolve(309499231) Then
-                        documentPath = apiClient.SubmitOfferDecision(document)
+                        ' Status 70 is recorded only when the upload returns the expected value and
+                        ' the offer decision then returns the success code. Every other outcome
+                        ' records 200.
+                        If documentPath = StringResolver.Resolve(309499231) Then
+                            documentPath = apiClient.SubmitOfferDecision(document)
 
-                        If documentPath = StringResolver.Resolve(309513731) Then
-                            statusCode = 70
+                            If documentPath = StringResolver.Resolve(309513731) Then
+                                statusCode = 70
+                            Else
+                                statusCode = 200
+                                documentErrors &= document.Description & StringResolver.Resolve(309498534) & documentPath & StringResolver.Resolve(309513740)
+                            End If
                         Else
                             statusCode = 200
+                            documentErrors &= document.Description & StringResolver.Resolve(309498534) & documentPath & StringResolver.Resolve(309513740)
+                        End If
+
+                        sqlControl.UpdateDocumentStatus(document, statusCode)
+                    Next
+
+                    If documentErrors.Length = 0 Then
+                        LaunchNotifier(StringResolver.Resolve(309499586), StringResolver.Resolve(309499221))
+                    Else
+                        sqlControl.SaveAssignedUser(mortgageId, StringResolver.Resolve(309499197) & documentErrors)
+                        LaunchNotifier(StringResolver.Resolve(309515902), StringResolver.Resolve(309499174))
+                    End If
+                Catch ex As Exception
+                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309499781) & mortgageId.ToString & StringResolver.Resolve(309500207) & ex.Message & StringResolver.Resolve(309513740))
+                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & obj_GetExceptionToString(ex) & StringResolver.Resolve(309513740))
+                    LaunchNotifier(StringResolver.Resolve(309500173), ex.Message)
+                End Try
+            Case StringResolver.Resolve(309499594)
+                Try
+                    ' Offer documents are downloaded only when this setting matches. Otherwise the run
+                    ' just reports that downloading is off.
+                    If sqlControl.GetFieldText(StringResolver.Resolve(309524717), StringResolver.Resolve(309498600), StringResolver.Resolve(309511336)) = StringResolver.Resolve(309510295) Then
+                        Dim apiClass As New LoanApiClient(apiBaseUrl, password, username, apiBaseUrl)
+                        Dim dataClass As OfferLookup = sqlControl.LoadOfferContact(mortgageId)
+                        Dim apiDocuments As New ItemGroup
+
+                        apiDocuments = apiClass.GetItemList(dataClass.offerNumber.ToString())
+
+                        If apiDocuments.Title = StringResolver.Resolve(309513731) Then
+                            If apiDocuments.Items.Count > 0 Then
+                                ' The first entry returned for the case is the target folder. An empty
+                                ' result throws here.
+                                Dim defaultLocation As String = sqlControl.GetPhoneNumbers(mortgageId)(0)
+
+                                For Each document As DocumentInfo In apiDocuments.Items
+                                    Dim downloadDocument As TextLines = apiClass.GetRecord(dataClass.offerNumber.ToString(), document.documentType, document.documentCode)
+
+                                    If downloadDocument.FirstLine = StringResolver.Resolve(309513731) Then
+                                        ' The third line of the response carries the document as
+                                        ' Base64. Text that is not valid Base64 throws
+                                        ' FormatException.
+                                        Dim bytes As Byte() = Convert.FromBase64String(downloadDocument.ThirdLine)
+
+                                        ' The file name is cleaned of invalid characters and then made
+                                        ' unique, so an existing file in the folder is never
+                                        ' overwritten.
+                                        File.WriteAllBytes(defaultLocation & StringResolver.Resolve(309498575) & GetUniqueFileName(defaultLocation, StringResolver.Resolve(309498567) & ToFileNamePart(document.description) & StringResolver.Resolve(309498545)), bytes)
+                                    Else
+                                        LaunchNotifier(StringResolver.Resolve(309500173), document.description & StringResolver.Resolve(309498534) & apiDocuments.Note)
+                                    End If
+                                Next
+                            Else
+                                LaunchNotifier(StringResolver.Resolve(309499586), StringResolver.Resolve(309498505))
+                            End If
+                        ElseIf apiDocuments.Title <> StringResolver.Resolve(309498463) Then
+                            LaunchNotifier(StringResolver.Resolve(309500173), StringResolver.Resolve(309498453) & apiDocuments.Note)
                         End If
                     Else
-                        statusCode = 200
-                        documentErrors &= String.Empty
+                        LaunchNotifier(StringResolver.Resolve(309499586), StringResolver.Resolve(309498416))
                     End If
-
-                    sqlControl.UpdateDocumentStatus(document, statusCode)
-                Next
-
-                If documentErrors.Length = 0 Then
-                    LaunchNotifier(StringResolver.Resolve(309499586), StringResolver.Resolve(309499221))
-                Else
-                    sqlControl.SaveAssignedUser(mortgageId, StringResolver.Resolve(309499197) & documentErrors)
-                    LaunchNotifier(StringResolver.Resolve(309515902), StringResolver.Resolve(309499174))
-                End If
-            Case StringResolver.Resolve(309499594)
-                ' Offer documents are downloaded only when this setting matches. Otherwise the run
-                ' just reports that downloading is off.
-                If sqlControl.GetFieldText(StringResolver.Resolve(309524717), StringResolver.Resolve(309498600), StringResolver.Resolve(309511336)) = StringResolver.Resolve(309510295) Then
-                    Dim apiClass As New LoanApiClient(apiBaseUrl, password, username, apiBaseUrl)
-                    Dim dataClass As OfferLookup = sqlControl.LoadOfferContact(mortgageId)
-                    Dim apiDocuments As New ItemGroup
-
-                    apiDocuments = apiClass.GetItemList(dataClass.offerNumber.ToString())
-
-                    If apiDocuments.Title = StringResolver.Resolve(309513731) Then
-                        If apiDocuments.Items.Count > 0 Then
-                            ' The first entry returned for the case is the target folder. An empty
-                            ' result throws here.
-                            Dim defaultLocation As String = sqlControl.GetPhoneNumbers(mortgageId)(0)
-
-                            For Each document As DocumentInfo In apiDocuments.Items
-                                Dim downloadDocument As TextLines = apiClass.GetRecord(dataClass.offerNumber.ToString(), document.documentType, document.documentCode)
-
-                                If downloadDocument.FirstLine = StringResolver.Resolve(309513731) Then
-                                    ' The third line of the response carries the document as
-                                    ' Base64. Text that is not valid Base64 throws
-                                    ' FormatException.
-                                    Dim bytes As Byte() = Convert.FromBase64String(downloadDocument.ThirdLine)
-
-                                    ' The file name is cleaned of invalid characters and then made
-                                    ' unique, so an existing file in the folder is never
-                                    ' overwritten.
-                                    File.WriteAllBytes(defaultLocation & StringResolver.Resolve(309498575) & GetUniqueFileName(defaultLocation, StringResolver.Resolve(309498567) & ToFileNamePart(document.description) & StringResolver.Resolve(309498545)), bytes)
-                                Else
-                                    LaunchNotifier(StringResolver.Resolve(309500173), document.description & StringResolver.Resolve(309498534) & apiDocuments.Note)
-                                End If
-                            Next
-                        Else
-                            LaunchNotifier(StringResolver.Resolve(309499586), StringResolver.Resolve(309498505))
-                        End If
-                    ElseIf apiDocuments.Title <> StringResolver.Resolve(309498463) Then
-                        LaunchNotifier(StringResolver.Resolve(309500173), StringResolver.Resolve(309498453) & apiDocuments.Note)
-                    End If
-                Else
-                    LaunchNotifier(StringResolver.Resolve(309499586), StringResolver.Resolve(309498416))
-                End If
+                Catch ex As Exception
+                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309499781) & mortgageId.ToString & StringResolver.Resolve(309500207) & ex.Message & StringResolver.Resolve(309513740))
+                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & obj_GetExceptionToString(ex) & StringResolver.Resolve(309513740))
+                    LaunchNotifier(StringResolver.Resolve(309500173), ex.Message)
+                End Try
         End Select
 
-        ' Reached on every path that does not End early or throw out of an unguarded branch.
+        ' Reached on every path that does not End early or throw outside a Try.
         sqlControl.CloseConnection()
 
     End Sub
