@@ -110,7 +110,7 @@ Public Class AutoCom
                         ' including "200", goes to the error branch.
                         result.ResponseValid = True
                         ' Update fdnVerkeer
-                        norneviaData.UpdateFdnverkeer(fdnData.fdnVerkeerId, 2, "202 ok", apiResult.applicationId)
+                        norneviaData.UpdateFdnverkeer(fdnData.fdnVerkeerId, 2, "204 ok", apiResult.applicationId)
 
                         ' Toevoeging van remark als het een nieuwe aanvraag is (aanvraagnummer is leeg)
                         If fdnData.aanvraagNr Is Nothing OrElse fdnData.aanvraagNr.Length = 0 Then

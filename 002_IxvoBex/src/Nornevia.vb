@@ -83,6 +83,7 @@ Partial Public Class Nornevia
             If rc.HasRows Then
                 If Not IsDBNull(rc.GetValue(0)) Then noLoops = rc.GetValue(0)
             End If
+            rc.Close()
         End If
         Return noLoops
     End Function
@@ -227,7 +228,7 @@ Partial Public Class Nornevia
                 command.Dispose()
 
             Catch ex As Exception
-                If ex.Message.Substring(0, 4) = "NORNEVIA" Then Throw New Exception(ex.Message)
+                Throw New Exception(ex.Message)
             End Try
         Else
             retValue = String.Empty
@@ -250,7 +251,7 @@ Partial Public Class Nornevia
                 If Not IsDBNull(rc.GetValue(0)) Then
                     Dim nummerID As Long
                     Dim nummerFDN As Long
-                    nummerID = rc.GetValue(0)
+                    nummerID = rc.GetValue(0) + 100
                     rc.Close()
                     sql = "select aanvraag_nr from fdnverkeer where fdnverkeer_nr = " & fdnverkeerId.ToString
                     command.CommandText = sql
@@ -406,6 +407,7 @@ Partial Public Class Nornevia
         rc = command.ExecuteReader()
         rc.Read()
         Dim logId As Long = rc.GetValue(0)
+        rc.Close()
         Return logId
     End Function
 
@@ -721,14 +723,15 @@ Partial Public Class Nornevia
                         responsLogId = rc.GetValue(0)
                         rc.Close()
                         sql = "update dagboek set ruimte1 = ruimte1 || ?" _
-                            & ", gebruikerid = ? where log_id = (select max(log_id) from dagboek)"
+                            & ", gebruikerid = ? where log_id = (select max(log_id) from dagboek where polis_id = ?)"
                         command.CommandText = sql
                         command.Parameters.Clear()
                         command.Parameters.AddWithValue("ruimte1", responsLogId.ToString & " " & dossierTekst)
                         command.Parameters.AddWithValue("gebruikerid", fdnverkeerData.gebruikerId.ToString)
+                        command.Parameters.AddWithValue("polis_id", polisId)
                         command.ExecuteNonQuery()
                         command.Parameters.Clear()
-                        statusId = GenerateLogId("(select max(polis_id) from dossier where polis_id > 0)")
+                        statusId = GenerateLogId(polisId)
                         sql = "update fdnverkeer set logid_nr = " & statusId.ToString & " where fdnverkeer_nr = " & fdnverkeerData.fdnVerkeerId.ToString
                         command.CommandText = sql
                         command.ExecuteNonQuery()

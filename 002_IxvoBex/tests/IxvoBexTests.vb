@@ -86,7 +86,7 @@ Public Class AutoComTests
     Public Sub ANewApplicationIsPostedWithTheCustomersRemark()
         Dim result = Send(42)
         Assert.True(result.ResponseValid, result.ErrorMessage)
-        Assert.Equal("202 ok gestuurd", Scalar("select status_number from fdnverkeer where dossierid = ? and loopid = 1", 42))
+        Assert.Equal("204 ok gestuurd", Scalar("select status_number from fdnverkeer where dossierid = ? and loopid = 1", 42))
         Dim applicationId = Scalar("select aanvraag_nr from fdnverkeer where dossierid = ? and loopid = 1", 42)
         Assert.Equal({"Opmerking klant: Wil de oude lening oversluiten"}, Received(applicationId)("remarks").ToObject(Of String()))
         Assert.Equal("Opmerking aangeboden aan Savenport", Scalar("select ruimte1 from dagboek where polis_id = ?", 42))
@@ -101,6 +101,9 @@ Public Class AutoComTests
                      "primaryApplicant.mainAddress.postalCode is required primaryApplicant.mainAddress.postalCode " &
                      "primaryApplicant.income is required primaryApplicant.income ", result.ErrorMessage)
         Assert.Equal(0L, CLng(Scalar("select count(*) from fdnverkeer where dossierid = ?", 43)))
+        ' A code missing from its look-up table stops the application before it is sent.
+        Scalar("update relatie set burg_staat = '9' where relatie_id = ?", 4301)
+        Assert.Equal("Eigenschap MBRECHT niet gevonden in Nornevia", Send(43).ErrorMessage)
 
         ' A later send that is refused keeps its traffic row, with status 1 and the lender's messages.
         Assert.True(Send(46).ResponseValid)
@@ -142,7 +145,17 @@ Public Class AutoComTests
     Public Sub ANotificationIsStoredForTheTrafficRowsApplication()
         Dim nornevia As New Nornevia("ixvobex", 47, True)
         Assert.True(nornevia.InsertNotification(9001, "Klant gebeld"))
+        Assert.True(nornevia.InsertNotification(9001, "Terugbellen"))
         Assert.Equal(700123L, CLng(Scalar("select fdnverkeer_id from notificatie where polis_id = ? and opmerking = ?", 47, "Klant gebeld")))
+        Assert.Equal(3L, CLng(Scalar("select count(distinct notificatie_id) from notificatie")))
+    End Sub
+
+    <Fact>
+    Public Sub AResponseIsNotedInItsOwnDossiersLog()
+        Scalar("insert into dagboek (log_id, polis_id, ruimte1) values (800, 47, 'Aanvraag'), (900000, 48, 'Ander dossier')")
+        Scalar("update fdnverkeer set logid_nr = 800 where fdnverkeer_nr = ?", 9001)
+        Assert.True(New Nornevia("ixvobex", 47, True).UpdateDossierLog(New FdnVerkeerData With {.fdnVerkeerId = 9001}, "Geweigerd gestuurd"))
+        Assert.Equal("Aanvraag800 Geweigerd ontvangen", Scalar("select ruimte1 from dagboek where log_id = ?", 800))
     End Sub
 End Class
 
