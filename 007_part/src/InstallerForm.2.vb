@@ -155,9 +155,8 @@ Partial Public NotInheritable Class InstallerForm
         matchstyle2 = RegexOptions.IgnoreCase Or RegexOptions.Multiline
 
         Dim reg As New Regex(StringTable.gu(1143026760), matchstyle)
-        ' This pattern gets no options, so it is case-sensitive, even though the check before it
-        ' lowercases the body.
-        Dim regvb As New Regex(StringTable.gu(1143027096))
+        ' Case-insensitive, like the key check below, which lowercases the body.
+        Dim regvb As New Regex(StringTable.gu(1143027096), RegexOptions.IgnoreCase)
 
         matchtext = IO.File.ReadAllText(TargetFolderBox.Text _
                                         & StringTable.gu(1143027628))

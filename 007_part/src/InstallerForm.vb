@@ -139,7 +139,7 @@ Partial Public Class InstallerForm
 
             value = "C:\fod\postgresql\8.2\bin"
 
-            If Not IO.File.Exists(value) Then
+            If Not IO.Directory.Exists(value) Then
                 value = String.Empty
             End If
 
@@ -370,15 +370,17 @@ Partial Public Class InstallerForm
         Dim host As String
         Dim result As Boolean
 
-        ' This needs a path in ConfigFileBox. The batch file and its working directory are located
-        ' relative to the folder of the selected DLL.
-        Dim workingDirectory As String = System.IO.Path.GetDirectoryName(ConfigFileBox.Text) & "\tf\FODs"
+        Dim workingDirectory As String
         host = ServerNameBox.Text
         Dim port As String = PortBox.Text
 
         ' Nothing is started without a password. The message goes to StatusBox and the function
         ' returns False.
         If Me.PasswordBox.Text.Length > 0 Then
+
+            ' This needs a path in ConfigFileBox. The batch file and its working directory are located
+            ' relative to the folder of the selected DLL.
+            workingDirectory = System.IO.Path.GetDirectoryName(ConfigFileBox.Text) & "\tf\FODs"
 
             Me.LogBox.Clear()
             Me.StatusBox.Clear()
@@ -507,17 +509,17 @@ Partial Public Class InstallerForm
         Dim yearPattern As Regex
         Dim answer As System.Windows.Forms.DialogResult
 
-        yearPattern = New Regex("^[0-9]{4}")
+        yearPattern = New Regex("^[0-9]{4}$")
 
         ' If the answer is No, neither the configuration nor the boxes change.
         answer = MessageBox.Show("Sind Sie sicher?", "Kopiervorgang", MessageBoxButtons.YesNo)
 
         If answer = System.Windows.Forms.DialogResult.Yes Then
 
-            ' The pattern is anchored only at the start, so the text must begin with four digits.
+            ' The pattern is anchored at both ends, so the text must be exactly four digits.
             If yearPattern.Match(yearFrom).Success And yearPattern.Match(yearTo).Success Then
 
-                If CInt(yearFrom) <= 2022 And CInt(yearTo) <= 2022 Then
+                If CInt(yearFrom) >= 1990 And CInt(yearFrom) <= 2022 And CInt(yearTo) >= 1990 And CInt(yearTo) <= 2022 Then
 
                     ' The years are saved before any database work, so they are kept even if the
                     ' connection fails.
@@ -647,10 +649,10 @@ Partial Public Class InstallerForm
 
         content = System.IO.File.ReadAllText(fileName)
 
-        ' Without Multiline, ^ matches only at the very start of the file, and Singleline lets .+
-        ' run across newlines. So if the file starts with ALTER DATABASE, the whole content
-        ' becomes this one statement; otherwise the file is written back unchanged.
-        content = Regex.Replace(content, "^ALTER DATABASE.+", statement, RegexOptions.IgnoreCase Or RegexOptions.Singleline)
+        ' Without Multiline, ^ matches only at the very start of the file, and .+ stops at the end
+        ' of the line. So if the file starts with ALTER DATABASE, that first line becomes this
+        ' statement and the rest is kept; otherwise the file is written back unchanged.
+        content = Regex.Replace(content, "^ALTER DATABASE.+", statement, RegexOptions.IgnoreCase)
         System.IO.File.WriteAllText(fileName, content)
 
         Me.LogBox.Text = "Datenbank umbenannt"
@@ -771,28 +773,34 @@ Partial Public Class InstallerForm
             MsgBox("Die Verbindung auf Server 'localhost', Datenbank 'cms_dev', " & password & errorText)
         Else
 
-            ' first and second are Object; & turns them into strings before the ';' is added.
-            first = first & ";"
-            second = second & ";"
+            Try
 
-            sql = CStr("use " & first)
+                ' first and second are Object; & turns them into strings before the ';' is added.
+                first = first & ";"
+                second = second & ";"
 
-            command = New OdbcCommand(sql, connection)
+                sql = CStr("use " & first)
 
-            box = Me.LogBox
-            box.Text = box.Text & "begin" & vbCrLf
-            command.ExecuteNonQuery()
+                command = New OdbcCommand(sql, connection)
 
-            sql = CStr("DROP SCHEMA IF EXISTS  " & second)
+                box = Me.LogBox
+                box.Text = box.Text & "begin" & vbCrLf
+                command.ExecuteNonQuery()
 
-            command.CommandText = sql
+                sql = CStr("DROP SCHEMA IF EXISTS  " & second)
 
-            box = Me.LogBox
-            box.Text = box.Text & "commit" & vbCrLf
+                command.CommandText = sql
 
-            command.ExecuteNonQuery()
+                box = Me.LogBox
+                box.Text = box.Text & "commit" & vbCrLf
 
-            Me.CurrentStepBox.Text = "OK"
+                command.ExecuteNonQuery()
+
+                Me.CurrentStepBox.Text = "OK"
+
+            Catch ex As Exception
+                Me.AppendStatus("Fehler: " & ex.Message)
+            End Try
 
             ' Close and Dispose run only for an open connection.
             If connection.State.ToString() = "Open" Then
@@ -866,29 +874,35 @@ Partial Public Class InstallerForm
             MsgBox("Die Verbindung auf Server 'localhost', Datenbank 'cms_dev', " & password & errorText)
         Else
 
-            command = New OdbcCommand(String.Empty, connection)
+            Try
 
-            For Each statement In _pendingStatements
+                command = New OdbcCommand(String.Empty, connection)
 
-                ' Each pending entry needs at least one ';', as in "name;schema". For "a;b",
-                ' sourceName is "a" and schema is "b". Text after a second ';' is ignored.
-                parts = statement.Split(";"c)
-                sourceName = parts(0)
-                schema = parts(1)
+                For Each statement In _pendingStatements
 
-                ' DROP ... CASCADE followed by CREATE leaves an empty schema with the same name.
-                ' Every object that was in it is removed.
-                sql = "/* " & sourceName & " */ DROP SCHEMA IF EXISTS " & schema & " CASCADE; CREATE SCHEMA " & schema & ";"
+                    ' Each pending entry needs at least one ';', as in "name;schema". For "a;b",
+                    ' sourceName is "a" and schema is "b". Text after a second ';' is ignored.
+                    parts = statement.Split(";"c)
+                    sourceName = parts(0)
+                    schema = parts(1)
 
-                command.CommandText = sql
+                    ' DROP ... CASCADE followed by CREATE leaves an empty schema with the same name.
+                    ' Every object that was in it is removed.
+                    sql = "/* " & sourceName & " */ DROP SCHEMA IF EXISTS " & schema & " CASCADE; CREATE SCHEMA " & schema & ";"
 
-                box = Me.LogBox
-                box.Text = box.Text & vbTab & "drop schema " & sourceName & " from " & schema & vbCrLf
-                command.ExecuteNonQuery()
+                    command.CommandText = sql
 
-            Next
+                    box = Me.LogBox
+                    box.Text = box.Text & vbTab & "drop schema " & sourceName & " from " & schema & vbCrLf
+                    command.ExecuteNonQuery()
 
-            Me.CurrentStepBox.Text = "OK"
+                Next
+
+                Me.CurrentStepBox.Text = "OK"
+
+            Catch ex As Exception
+                Me.AppendStatus("Fehler: " & ex.Message)
+            End Try
 
             If connection.State.ToString() = "Open" Then
 
@@ -925,7 +939,7 @@ Partial Public Class InstallerForm
 
         Dim options As RegexOptions = RegexOptions.Singleline
 
-        Dim pattern As New Regex("""([^""]+)"":.+?path=""(.+?)(<datum_start>)", options)
+        Dim pattern As New Regex("""([^""]+)"":.+?path=""(.+?(<datum_start>)[^""]*)""", options)
 
         Me.LogBox.Clear()
         Me.StatusBox.Clear()
@@ -1021,37 +1035,43 @@ Partial Public Class InstallerForm
             MsgBox("Die Verbindung auf Server 'localhost', Datenbank 'cms_dev', " & password & errorText)
         Else
 
-            sql = "use baseline; go drop table ""b_to_gs_32""; go"
+            Try
 
-            command = New OdbcCommand(sql, connection)
+                sql = "use baseline; go drop table ""b_to_gs_32""; go"
 
-            box = Me.LogBox
-            box.Text = box.Text & "begin" & vbCrLf
-            command.ExecuteNonQuery()
+                command = New OdbcCommand(sql, connection)
 
-            sql = "DROP SCHEMA IF EXISTS  ein_ig cascade"
+                box = Me.LogBox
+                box.Text = box.Text & "begin" & vbCrLf
+                command.ExecuteNonQuery()
 
-            command.CommandText = sql
+                sql = "DROP SCHEMA IF EXISTS  ein_ig cascade"
 
-            box = Me.LogBox
-            box.Text = box.Text & "commit" & vbCrLf
+                command.CommandText = sql
 
-            command.ExecuteNonQuery()
+                box = Me.LogBox
+                box.Text = box.Text & "commit" & vbCrLf
 
-            sql = "DROP SCHEMA IF EXISTS  ein_ig cascade" &
-                  "; CREATE SCHEMA ein_ig;" &
-                  "ALTER SCHEMA ein_ig OWNER TO postgres;" &
-                  "create table ein_ig.ein (id bigint);" &
-                  "select * from ein_ig.ein;"
+                command.ExecuteNonQuery()
 
-            command.CommandText = sql
+                sql = "DROP SCHEMA IF EXISTS  ein_ig cascade" &
+                      "; CREATE SCHEMA ein_ig;" &
+                      "ALTER SCHEMA ein_ig OWNER TO postgres;" &
+                      "create table ein_ig.ein (id bigint);" &
+                      "select * from ein_ig.ein;"
 
-            box = Me.LogBox
-            box.Text = box.Text & "bla" & vbCrLf
+                command.CommandText = sql
 
-            command.ExecuteNonQuery()
+                box = Me.LogBox
+                box.Text = box.Text & "bla" & vbCrLf
 
-            Me.CurrentStepBox.Text = "OK"
+                command.ExecuteNonQuery()
+
+                Me.CurrentStepBox.Text = "OK"
+
+            Catch ex As Exception
+                Me.AppendStatus("Fehler: " & ex.Message)
+            End Try
 
             If connection.State.ToString() = "Open" Then
 

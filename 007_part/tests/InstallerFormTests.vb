@@ -29,8 +29,8 @@ Public Class InstallerFormTests
         File.Copy(Path.Combine(_root, "stubs", "Batch", "Kitchen.bat"), Path.Combine(_work, "bin", "Kitchen.bat"))
         Directory.CreateDirectory(Path.Combine(_work, "pg", "tf", "FODs"))
         Directory.CreateDirectory(Path.Combine(_work, "logs"))
-        File.Copy(Sample("cms_live.log"), Path.Combine(_work, "logs", "cms_live.log"))
-        File.Copy(Sample("cms_ak.log"), Path.Combine(_work, "logs", "cms_ak.log"))
+        File.Copy(Sample("cms_live_100001010101.log"), Path.Combine(_work, "logs", "cms_live_100001010101.log"))
+        File.Copy(Sample("cms_ak_100001010101.log"), Path.Combine(_work, "logs", "cms_ak_100001010101.log"))
         Environment.CurrentDirectory = _work
         ' The code's own spelling of the path: under MONO_IOMAP=all it lands in pg/tf/FODs.
         File.Copy(Sample("forwarder_cms_fm_to_gs.wab"), _work & "/pg\tf\FODs\forwarder_cms_fm_to_gs.wab")
@@ -94,10 +94,14 @@ Public Class InstallerFormTests
         Show()
         ' ProcessLinks_Click enables the step buttons; it stops at its hidden file name here.
         _form.Step3Button.Enabled = True
+        ' With no library path set, the missing password is still what is reported.
+        Dim library As String = _form.ConfigFileBox.Text
+        _form.ConfigFileBox.Text = ""
         Click(_form.SqlTab, _form.Step3Button)
         Assert.Equal("Kein Password angegeben!", _form.StatusBox.Text)
         Assert.Equal("", _form.LogBox.Text)
 
+        _form.ConfigFileBox.Text = library
         _form.PasswordBox.Text = "postgres"
         Click(_form.SqlTab, _form.Step3Button)
 
@@ -131,12 +135,28 @@ Public Class InstallerFormTests
     End Sub
 
     <Fact>
-    Public Sub FinalizeEndsInTheServersErrorOnItsUseStatement()
+    Public Sub FinalizeShowsTheServersErrorOnItsUseStatement()
         CreateCmsDev()
         Show()
+        Click(_form.FinalizeTab, _form.FinalizeButton)
 
-        Dim failure As Odbc.OdbcException = Assert.Throws(Of Odbc.OdbcException)(Sub() Click(_form.FinalizeTab, _form.FinalizeButton))
-        Assert.Contains("syntax error", failure.Message)
+        Assert.Equal("begin" & vbCrLf, _form.LogBox.Text)
+        Assert.Contains("syntax error", _form.StatusBox.Text)
+        Assert.Equal("", _form.CurrentStepBox.Text)
+    End Sub
+
+    <Fact>
+    Public Sub MigrationStartChecksTheYearsAndShowsTheServersError()
+        CreateCmsDev()
+        Show()
+        _form.YearFromBox.Text = "2019a"
+        Assert.Equal({"Sind Sie sicher?", "Eingabe der Jahreszahlen als Zahlen nötig (z.B. '2020')"}, Answer(Sub() Click(_form.GeneralTab, _form.ValidateYearsButton)))
+
+        ' The given "use 2019;" is no PostgreSQL statement: the server's error shows in the Error box.
+        _form.YearFromBox.Text = "2019"
+        Assert.Equal({"Sind Sie sicher?"}, Answer(Sub() Click(_form.GeneralTab, _form.ValidateYearsButton)))
+        Assert.Equal("begin" & vbCrLf, _form.LogBox.Text)
+        Assert.Contains("syntax error", _form.StatusBox.Text)
     End Sub
 
     <Fact>
@@ -144,8 +164,8 @@ Public Class InstallerFormTests
         Show()
         Click(_form.LogTab, _form.ImportButton)
 
-        Assert.Equal("cms_live: AK wird in Datei 'logs/cms_live.log' geWABt." & vbCrLf &
-                     "cms_ak: AK wird in Datei 'logs/cms_ak.log' NICHT geWABt!" & vbCrLf, _form.LogBox.Text)
+        Assert.Equal("cms_live: AK wird in Datei 'logs/cms_live_100001010101.log' geWABt." & vbCrLf &
+                     "cms_ak: AK wird in Datei 'logs/cms_ak_100001010101.log' NICHT geWABt!" & vbCrLf, _form.LogBox.Text)
         Assert.Equal(2, _form.ImportProgress.Value)
     End Sub
 
@@ -167,7 +187,7 @@ Public Class InstallerFormTests
             _form.DataDirBox.Text = "cms_2021"
             Click(_form.ConfigTab, _form.ApplyButton)
 
-            Assert.Equal("ALTER DATABASE cms_dev RENAME TO cms_2021;", File.ReadAllText(script))
+            Assert.Equal("ALTER DATABASE cms_dev RENAME TO cms_2021;" & vbLf & "-- more" & vbLf, File.ReadAllText(script))
             Assert.Equal("[[database]]" & vbLf & "database=postgres" & vbLf & "[database]=cms_2021" & vbLf, File.ReadAllText(_dataRoot))
             Assert.Equal("Datenbank umbenannt", _form.LogBox.Text)
         Finally
@@ -187,6 +207,25 @@ Public Class InstallerFormTests
         Application.DoEvents()
         button.PerformClick()
     End Sub
+
+    ' Answers each message box the action opens with Yes (or OK) and returns their texts, which
+    ' Mono's message box keeps in msgbox_text.
+    Private Function Answer(ByVal action As Action) As String()
+        Dim texts As New List(Of String)
+        Using timer As New Timer With {.Interval = 50}
+            AddHandler timer.Tick, Sub()
+                                       For Each box As Form In Application.OpenForms.Cast(Of Form)().ToArray()
+                                           If box IsNot _form And box.DialogResult = DialogResult.None Then
+                                               texts.Add(CStr(box.GetType().GetField("msgbox_text", Reflection.BindingFlags.NonPublic Or Reflection.BindingFlags.Instance).GetValue(box)))
+                                               box.DialogResult = DialogResult.Yes
+                                           End If
+                                       Next
+                                   End Sub
+            timer.Start()
+            action()
+        End Using
+        Return texts.ToArray()
+    End Function
 
     Private Sub WaitFor(ByVal condition As Func(Of Boolean))
         Dim limit As DateTime = DateTime.Now.AddSeconds(10)
