@@ -1,5 +1,3 @@
-Imports ns = System
-
 Namespace Meltenex
    ''' <summary>
    ''' Shared by Company and Supplier. houseNumber is an Integer, so any letter or suffix must go
@@ -67,10 +65,10 @@ Namespace Meltenex
        Public CocNumber As String
        Public LegalForm As String
        ''' <summary>
-       ''' ns is the alias for System. Newtonsoft writes a DateTime in ISO 8601 form by default,
+       ''' Newtonsoft writes a DateTime in ISO 8601 form by default,
        ''' unlike the String dates elsewhere. An unset value is DateTime.MinValue.
        ''' </summary>
-       Public DateFounded As ns.DateTime
+       Public DateFounded As DateTime
        Public Email As String
        Public PhoneNumber As String
        Public BankAccountNumber As String
@@ -192,7 +190,7 @@ Namespace Meltenex
        Public Initials As String
        Public LastNamePrefix
        Public LastName As String
-       Public DateOfBirth As ns.DateTime
+       Public DateOfBirth As DateTime
    End Class
 
    ''' <summary>
