@@ -2,7 +2,7 @@ Public Class util
     Public Shared Function ReadINI(ByVal sFile As String, ByVal sSection As String, ByVal sKey As String, ByVal sDefault As String) As String
         ' Values longer than the 500-character buffer come back cut short.
         Dim sRet As Text.StringBuilder = New Text.StringBuilder(500)
-        Dim lsize As Integer = WinApi.GetPrivateProfileString(sSection, sKey, "", sRet, sRet.Capacity, sFile)
+        WinApi.GetPrivateProfileString(sSection, sKey, "", sRet, sRet.Capacity, sFile)
         Dim returnValue As String = sRet.ToString()
 
         ' A key that exists but is blank also yields the default.
