@@ -39,11 +39,11 @@ Friend Class ApiClient
         restRequest.AddHeader("content-type", "application/json")
         restRequest.AddHeader("Authorization", "Bearer " & authToken)
 
-        Dim iSo As New JsonSerializerSettings
-        iSo.NullValueHandling = NullValueHandling.Ignore
+        Dim serializerSettings As New JsonSerializerSettings
+        serializerSettings.NullValueHandling = NullValueHandling.Ignore
 
         'define parameter
-        restRequest.AddParameter("application/json", JsonConvert.SerializeObject(request, iSo), ParameterType.RequestBody)
+        restRequest.AddParameter("application/json", JsonConvert.SerializeObject(request, serializerSettings), ParameterType.RequestBody)
 
         Dim ApiErrors = New List(Of String) 'errors from the BE Api or RestSharp
 
@@ -103,12 +103,12 @@ Friend Class ApiClient
         Dim restClient As New RestClient(authRequest.TokenUrl)
         Dim restRequest As New RestRequest("/token", Method.POST)
 
-        Dim iSo As New JsonSerializerSettings
-        iSo.NullValueHandling = NullValueHandling.Ignore
+        Dim serializerSettings As New JsonSerializerSettings
+        serializerSettings.NullValueHandling = NullValueHandling.Ignore
 
         restRequest.Parameters.Clear()
         ' JsonIgnore keeps both URLs out, so only credentials, audience and grant type are posted.
-        restRequest.AddParameter("application/json", JsonConvert.SerializeObject(authRequest, iSo), ParameterType.RequestBody)
+        restRequest.AddParameter("application/json", JsonConvert.SerializeObject(authRequest, serializerSettings), ParameterType.RequestBody)
         restRequest.AddHeader("content-type", "application/json")
 
         'Execute
