@@ -113,7 +113,6 @@ Friend Class ApiClient
 
         'Execute
         Dim restResponse As IRestResponse = restClient.Execute(restRequest)
-        Dim restResult = New AccessTokenResponse()
 
         ' Only 201 Created passes; even a 200 carrying a token throws.
         If restResponse.StatusCode = HttpStatusCode.Created Then
