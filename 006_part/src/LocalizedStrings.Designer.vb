@@ -15,8 +15,7 @@ Friend Module LocalizedStrings
     '''</summary>
     Friend Function GetResourceManager() As Global.System.Resources.ResourceManager
         If Object.ReferenceEquals(resourceMan, Nothing) Then
-            Dim temp As Global.System.Resources.ResourceManager = New Global.System.Resources.ResourceManager("TelriLin.Resources", GetType(LocalizedStrings).Assembly)
-            resourceMan = temp
+            resourceMan = New Global.System.Resources.ResourceManager("TelriLin.Resources", GetType(LocalizedStrings).Assembly)
         End If
         Return resourceMan
     End Function
