@@ -1,6 +1,6 @@
 <Global.Microsoft.VisualBasic.HideModuleNameAttribute(), _
  Global.System.Diagnostics.DebuggerNonUserCodeAttribute()> _
-Friend Module SettingsProvider
+Friend Module MySettingsProperty
 
     <Global.System.ComponentModel.Design.HelpKeywordAttribute("My.Settings")> _
     Friend ReadOnly Property Settings() As My.MySettings
