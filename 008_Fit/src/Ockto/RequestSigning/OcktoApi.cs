@@ -60,7 +60,7 @@ namespace Ockto.RequestSigning
             {
                 // Each line is "name: value" followed by a newline, including the last line, and
                 // only the name is lowercased.
-                header_to_be_signed.Append($"{val.Key.ToString()?.ToLowerInvariant()}: {val.Value }\n");
+                header_to_be_signed.Append($"{val.Key.ToLowerInvariant()}: {val.Value }\n");
             }
 
             using var rsa = RSA.Create();
@@ -77,7 +77,7 @@ namespace Ockto.RequestSigning
 
             // The headers list joins the sorted keys with single spaces, for example
             // "(request-target) date digest", in the same order as the signing string.
-            return new HttpSignature(algorithm, allheaders.Keys.Cast<string>().Aggregate((x, y) => x.ToLowerInvariant() + " " + y.ToLowerInvariant()), System.Convert.ToBase64String(signature));
+            return new HttpSignature(algorithm, allheaders.Keys.Aggregate((x, y) => x.ToLowerInvariant() + " " + y.ToLowerInvariant()), System.Convert.ToBase64String(signature));
         }
     }
 }

@@ -87,7 +87,7 @@ public class OcktoClient
             request.Headers.Add("Digest", key + "=" + digest);            
             // The signed path must match the request URL path exactly. Accept is in the header
             // collection too, so it is signed.
-            request.Headers.TryAddWithoutValidation("Authorization", OcktoApi.GenerateSignature("POST", "/V2/StartOcktoSession", request.Headers.ToDictionary(x => x.Key, x => x.Value.First().ToString()), algo, Config.sshPrivateKey).ToString());
+            request.Headers.TryAddWithoutValidation("Authorization", OcktoApi.GenerateSignature("POST", "/V2/StartOcktoSession", request.Headers.ToDictionary(x => x.Key, x => x.Value.First()), algo, Config.sshPrivateKey).ToString());
 
 
             var httpResponse = await client.SendAsync(request);
@@ -113,7 +113,7 @@ public class OcktoClient
                             }
 
                             response.HasError = responseJson.Result.HasError;
-                            response.DeepLinkUrl = responseJson.Result.DeepLinkUrl as string;
+                            response.DeepLinkUrl = responseJson.Result.DeepLinkUrl;
                             response.QrCode = converted;
                         }
                     }
@@ -174,7 +174,7 @@ public class OcktoClient
             request.Headers.Add("Accept", "application/json");
             request.Headers.Add("Date", DateTime.UtcNow.ToString("R"));
             request.Headers.Add("Digest", key + "=" + digest);            
-            request.Headers.TryAddWithoutValidation("Authorization", OcktoApi.GenerateSignature("POST", "/V2/GetTokenForUserNamePassword", request.Headers.ToDictionary(x => x.Key, x => x.Value.First().ToString()), algo, Config.sshPrivateKey).ToString());
+            request.Headers.TryAddWithoutValidation("Authorization", OcktoApi.GenerateSignature("POST", "/V2/GetTokenForUserNamePassword", request.Headers.ToDictionary(x => x.Key, x => x.Value.First()), algo, Config.sshPrivateKey).ToString());
 
 
             var httpResponse = await client.SendAsync(request);
