@@ -101,10 +101,10 @@ namespace Ockto.RequestSigning
         {
             // Finds the enum member with the same name and reads its EnumMember value. A member
             // without that value throws.
-            var valString = typeof(SignatureAlgorithm).GetTypeInfo().DeclaredMembers.SingleOrDefault(x => x.Name == algorithm.ToString())?.GetCustomAttribute<EnumMemberAttribute>(false);
-            if (!string.IsNullOrEmpty(valString?.Value))
+            var attribute = typeof(SignatureAlgorithm).GetTypeInfo().DeclaredMembers.SingleOrDefault(x => x.Name == algorithm.ToString())?.GetCustomAttribute<EnumMemberAttribute>(false);
+            if (!string.IsNullOrEmpty(attribute?.Value))
             {
-                return valString.Value;
+                return attribute.Value;
             }
 
             throw new Exception("Invalid signature algorithm");
@@ -121,10 +121,10 @@ namespace Ockto.RequestSigning
 
             // This is an exact, case-sensitive match on the EnumMember value. An unknown string
             // throws.
-            var valString = typeof(SignatureAlgorithm).GetTypeInfo().DeclaredMembers.SingleOrDefault(x => x.GetCustomAttribute<EnumMemberAttribute>(false)?.Value == algorithm);
-            if (valString != null)
+            var member = typeof(SignatureAlgorithm).GetTypeInfo().DeclaredMembers.SingleOrDefault(x => x.GetCustomAttribute<EnumMemberAttribute>(false)?.Value == algorithm);
+            if (member != null)
             {
-                return (SignatureAlgorithm)Enum.Parse(typeof(SignatureAlgorithm), valString.Name);
+                return (SignatureAlgorithm)Enum.Parse(typeof(SignatureAlgorithm), member.Name);
             }
 
             throw new Exception("Not supported signature algorithm");
