@@ -33,7 +33,7 @@ public class Config
             throw new Exception("SSH_PRIVATE_KEY_FILE not found");
         }
 
-        var cfg = new Config()
+        return new Config()
         {
             apiBaseUrl = GetEnvVar("API_BASE_URL"),
             apiUser = GetEnvVar("USERNAME"),
@@ -41,8 +41,6 @@ public class Config
             apiProvider = GetEnvVar("PROVIDER"),
             sshPrivateKey = System.IO.File.ReadAllText(pkeyFile)
         };
-
-        return cfg;
 
     }
 }
