@@ -26,15 +26,13 @@ internal class Program
                 OcktoClient ocktoClient = new OcktoClient(meinConfig);
                 SessionResponse sessieResponse = await ocktoClient.StartSession(request.ExternalReference, request.ReturnUrl, request.ReturnUrlText, request.IsTestMode);
 
-                var response = new BronDataResponse
+                return new BronDataResponse
                 {
                     DeepLinkUrl = sessieResponse.DeepLinkUrl ?? "",
                     QrCode = sessieResponse.QrCode ?? [],
                     HasError = sessieResponse.HasError,
                     ErrorMessage = sessieResponse.ErrorMessage ?? "",
                 };
-
-                return response;
             })
             .WithName("StartBronDataSession");
 
@@ -43,9 +41,7 @@ internal class Program
             {
                 Config meinConfig = Config.FromEnvironment();
                 OcktoClient ocktoClient = new OcktoClient(meinConfig);
-                var data = await ocktoClient.GetData(dataRequest.CDID, dataRequest.ID);
-
-                return data;
+                return await ocktoClient.GetData(dataRequest.CDID, dataRequest.ID);
             })
             .WithName("GetData");
 
@@ -54,9 +50,7 @@ internal class Program
             {
                 Config meinConfig = Config.FromEnvironment();
                 OcktoClient ocktoClient = new OcktoClient(meinConfig);
-                var data = await ocktoClient.GetDatasourceAvailabilities();
-
-                return data;
+                return await ocktoClient.GetDatasourceAvailabilities();
             });
 
         webApplication.Run();
