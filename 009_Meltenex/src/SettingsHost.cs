@@ -16,7 +16,7 @@ internal sealed class SettingsHost
 	{
 		get
 		{
-			return LanneDor.My.MySettings.fa();
+			return LanneDor.My.MySettings.GetDefault();
 		}
 	}
 }

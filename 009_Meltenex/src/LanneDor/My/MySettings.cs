@@ -13,7 +13,7 @@ namespace LanneDor.My
 	{
 		private static MySettings defaultInstance = (MySettings)ApplicationSettingsBase.Synchronized(new MySettings());
 
-		public static MySettings fa()
+		public static MySettings GetDefault()
 		{
 			return defaultInstance;
 		}
