@@ -20,10 +20,10 @@ internal sealed class ApiClient
         // keeps writing to the previous day's file, for example LOG\20240131.log.
         this.log_file = string.Format(AppDomain.CurrentDomain.BaseDirectory + "LOG\\{0}.log", DateTime.Today.ToString("yyyyMMdd"));
         this._Setting = new ContactInfo();
-        this._Setting.FirstValue = url;
-        this._Setting.SecondValue = user;
-        this._Setting.ThirdValue = password;
-        this._Setting.FourthValue = extra;
+        this._Setting.Url = url;
+        this._Setting.User = user;
+        this._Setting.Password = password;
+        this._Setting.Extra = extra;
     }
     public LanneDor.Meltenex.Response SendMeltenexRequest(MeltenexRequest Aplicacion)
     {
@@ -33,11 +33,11 @@ internal sealed class ApiClient
         ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12;
         // Basic authentication expects "user:password" in Base64, so a user "a" with password "b"
         // gives the header "Basic YTpi".
-        string text = this._Setting.SecondValue + ":" + this._Setting.ThirdValue;
+        string text = this._Setting.User + ":" + this._Setting.Password;
         byte[] bytes = Encoding.UTF8.GetBytes(text);
         string text2 = Convert.ToBase64String(bytes);
-        RestClient restClient = new RestClient(this._Setting.FirstValue);
-        RestRequest restRequest = new RestRequest(this._Setting.FirstValue + "api/Application", Method.POST);
+        RestClient restClient = new RestClient(this._Setting.Url);
+        RestRequest restRequest = new RestRequest(this._Setting.Url + "api/Application", Method.POST);
         restRequest.AddHeader("Content-Type", "application/json");
         restRequest.AddHeader("Authorization", "Basic " + text2);
         JsonSerializerSettings settings = new JsonSerializerSettings();
@@ -88,10 +88,10 @@ internal sealed class ApiClient
     {
         DocumentStatusResponse result = new DocumentStatusResponse();
         ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12;
-        string credentials = this._Setting.SecondValue + ":" + this._Setting.ThirdValue;
+        string credentials = this._Setting.User + ":" + this._Setting.Password;
         string encoded = Convert.ToBase64String(Encoding.UTF8.GetBytes(credentials));
-        RestClient restClient = new RestClient(this._Setting.FirstValue);
-        RestRequest restRequest = new RestRequest(this._Setting.FirstValue + "api/Application/" + reference, Method.GET);
+        RestClient restClient = new RestClient(this._Setting.Url);
+        RestRequest restRequest = new RestRequest(this._Setting.Url + "api/Application/" + reference, Method.GET);
         restRequest.AddHeader("Content-Type", "application/json");
         restRequest.AddHeader("Authorization", "Basic " + encoded);
         JsonSerializerSettings settings = new JsonSerializerSettings();
@@ -134,10 +134,10 @@ internal sealed class ApiClient
     {
         ValidationResult result = new ValidationResult();
         ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12;
-        string credentials = this._Setting.SecondValue + ":" + this._Setting.ThirdValue;
+        string credentials = this._Setting.User + ":" + this._Setting.Password;
         string encoded = Convert.ToBase64String(Encoding.UTF8.GetBytes(credentials));
-        RestClient restClient = new RestClient(this._Setting.FirstValue);
-        RestRequest restRequest = new RestRequest(this._Setting.FirstValue + "api/Document", Method.POST);
+        RestClient restClient = new RestClient(this._Setting.Url);
+        RestRequest restRequest = new RestRequest(this._Setting.Url + "api/Document", Method.POST);
         restRequest.AddHeader("Content-Type", "application/json");
         restRequest.AddHeader("Authorization", "Basic " + encoded);
         JsonSerializerSettings settings = new JsonSerializerSettings();

@@ -1,13 +1,13 @@
 /// <summary>
-/// Four-string record whose meaning is set only by the field order.
+/// The service address, the Basic credentials and the extra value a client is created with.
 /// </summary>
 public sealed class ContactInfo
 {
-	public string FirstValue;
+	public string Url;
 
-	public string SecondValue;
+	public string User;
 
-	public string ThirdValue;
+	public string Password;
 
-	public string FourthValue;
+	public string Extra;
 }
