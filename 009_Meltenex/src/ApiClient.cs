@@ -33,13 +33,12 @@ internal sealed class ApiClient
         ServicePointManager.SecurityProtocol = SecurityProtocolType.Tls12;
         // Basic authentication expects "user:password" in Base64, so a user "a" with password "b"
         // gives the header "Basic YTpi".
-        string text = this._Setting.User + ":" + this._Setting.Password;
-        byte[] bytes = Encoding.UTF8.GetBytes(text);
-        string text2 = Convert.ToBase64String(bytes);
+        string credentials = this._Setting.User + ":" + this._Setting.Password;
+        string encoded = Convert.ToBase64String(Encoding.UTF8.GetBytes(credentials));
         RestClient restClient = new RestClient(this._Setting.Url);
         RestRequest restRequest = new RestRequest(this._Setting.Url + "api/Application", Method.POST);
         restRequest.AddHeader("Content-Type", "application/json");
-        restRequest.AddHeader("Authorization", "Basic " + text2);
+        restRequest.AddHeader("Authorization", "Basic " + encoded);
         JsonSerializerSettings settings = new JsonSerializerSettings();
         // Null members are left out of the JSON instead of being sent as explicit nulls.
         settings.NullValueHandling = NullValueHandling.Ignore;
@@ -50,8 +49,8 @@ internal sealed class ApiClient
             // The JSON file is named after salesChannel.externalReference, so two applications
             // with the same reference overwrite each other's file. The LOG_JSON folder is assumed
             // to exist already.
-            string text3 = string.Format(AppDomain.CurrentDomain.BaseDirectory + "LOG_JSON\\{0}.json", Aplicacion.salesChannel.externalReference);
-            File.WriteAllText(text3, JsonConvert.SerializeObject(Aplicacion, settings));
+            string jsonPath = string.Format(AppDomain.CurrentDomain.BaseDirectory + "LOG_JSON\\{0}.json", Aplicacion.salesChannel.externalReference);
+            File.WriteAllText(jsonPath, JsonConvert.SerializeObject(Aplicacion, settings));
             File.AppendAllText(this.log_file, Convert.ToString(DateTime.Now) + " Status Creación :" + restResponse.StatusCode.ToString() + " Detalle : " + restResponse.Content + Environment.NewLine);
         }
         HttpStatusCode statusCode = restResponse.StatusCode;
@@ -63,8 +62,7 @@ internal sealed class ApiClient
             {
                 // A 4xx body is read as a Response, so an empty or non-JSON body gives null or
                 // throws.
-                LanneDor.Meltenex.Response response = JsonConvert.DeserializeObject<LanneDor.Meltenex.Response>(restResponse.Content);
-                result = response;
+                result = JsonConvert.DeserializeObject<LanneDor.Meltenex.Response>(restResponse.Content);
             }
             else if ((int)statusCode == 0)
             {
@@ -79,8 +77,7 @@ internal sealed class ApiClient
         }
         else
         {
-            LanneDor.Meltenex.Response response = JsonConvert.DeserializeObject<LanneDor.Meltenex.Response>(restResponse.Content);
-            result = response;
+            result = JsonConvert.DeserializeObject<LanneDor.Meltenex.Response>(restResponse.Content);
         }
         return result;
     }
