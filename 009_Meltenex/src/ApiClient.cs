@@ -56,7 +56,7 @@ internal sealed class ApiClient
         HttpStatusCode statusCode = restResponse.StatusCode;
         // Only 200 and 201 count as success; any other code outside the ranges below returns the
         // empty Response created at the start.
-        if ((int)statusCode != 200 && (int)statusCode != 201)
+        if (statusCode != HttpStatusCode.OK && statusCode != HttpStatusCode.Created)
         {
             if ((int)statusCode >= 400 && (int)statusCode <= 499)
             {
@@ -99,7 +99,7 @@ internal sealed class ApiClient
             File.AppendAllText(this.log_file, Convert.ToString(DateTime.Now) + " Status Consulta :" + restResponse.StatusCode.ToString() + " Detalle : " + restResponse.Content + Environment.NewLine);
         }
         HttpStatusCode statusCode = restResponse.StatusCode;
-        if ((int)statusCode == 200 || (int)statusCode == 201)
+        if (statusCode == HttpStatusCode.OK || statusCode == HttpStatusCode.Created)
         {
             result = JsonConvert.DeserializeObject<DocumentStatusResponse>(restResponse.Content);
         }
@@ -152,7 +152,7 @@ internal sealed class ApiClient
             File.AppendAllText(this.log_file, Convert.ToString(DateTime.Now) + " Status Creación :" + restResponse.StatusCode.ToString() + " Detalle : " + restResponse.Content + Environment.NewLine);
         }
         HttpStatusCode statusCode = restResponse.StatusCode;
-        if ((int)statusCode == 200 || (int)statusCode == 201)
+        if (statusCode == HttpStatusCode.OK || statusCode == HttpStatusCode.Created)
         {
             result = JsonConvert.DeserializeObject<ValidationResult>(restResponse.Content);
         }
