@@ -27,7 +27,6 @@ public sealed class IniHelper
 	/// </summary>
 	public static bool WriteIniValue(string fileName, string section, string key, string value)
 	{
-		bool result = default(bool);
 		try
 		{
 			return IniNative.WritePrivateProfileString(section, key, value, fileName);
@@ -35,9 +34,8 @@ public sealed class IniHelper
 		catch (Exception ex)
 		{
 			ProjectData.SetProjectError(ex);
-			result = false;
 			ProjectData.ClearProjectError();
-			return result;
+			return false;
 		}
 	}
 
