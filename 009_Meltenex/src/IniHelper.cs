@@ -46,22 +46,19 @@ public sealed class IniHelper
 	public static string FlipHighBit(string text)
 	{
 		string code = string.Empty;
-		checked
+		int length = Strings.Len(text);
+		for (int position = 1; position <= length; position++)
 		{
-			int length = Strings.Len(text);
-			for (int position = 1; position <= length; position++)
+			if (Strings.Asc(Strings.Mid(text, position, 1)) < 128)
 			{
-				if (Strings.Asc(Strings.Mid(text, position, 1)) < 128)
-				{
-					code = Conversions.ToString(Strings.Asc(Strings.Mid(text, position, 1)) + 128);
-				}
-				else if (Strings.Asc(Strings.Mid(text, position, 1)) > 128)
-				{
-					code = Conversions.ToString(Strings.Asc(Strings.Mid(text, position, 1)) - 128);
-				}
-				StringType.MidStmtStr(ref text, position, 1, Conversions.ToString(Strings.Chr(Conversions.ToInteger(code))));
+				code = Conversions.ToString(Strings.Asc(Strings.Mid(text, position, 1)) + 128);
 			}
-			return text;
+			else if (Strings.Asc(Strings.Mid(text, position, 1)) > 128)
+			{
+				code = Conversions.ToString(Strings.Asc(Strings.Mid(text, position, 1)) - 128);
+			}
+			StringType.MidStmtStr(ref text, position, 1, Conversions.ToString(Strings.Chr(Conversions.ToInteger(code))));
 		}
+		return text;
 	}
 }
