@@ -17,6 +17,6 @@ namespace LanneDor.Meltenex
 
 		public string supplierPhoneNumber;
 
-		public Salespersondata1 salesPersonData;
+		public Suppliersalespersondata salesPersonData;
 	}
 }

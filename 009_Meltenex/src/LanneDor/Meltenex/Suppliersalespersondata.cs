@@ -3,7 +3,7 @@ namespace LanneDor.Meltenex
 	/// <summary>
 	/// Same fields as Salespersondata, used for the supplier's salesperson.
 	/// </summary>
-	public class Salespersondata1
+	public class Suppliersalespersondata
 	{
 		public string salesPersonId;
 
