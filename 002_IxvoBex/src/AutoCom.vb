@@ -32,7 +32,7 @@ Public Class AutoCom
     ''' </summary>
     Public Function CreateAanvraag(polisId As Long, kredietAanvraagData As KredietAanvraagData) As Response
 
-        Dim apiCredentials As New Credentials
+        Dim apiCredentials As Credentials
         Dim norneviaData As New Nornevia(fDsn, polisId, fApi)
         Dim result As New Response
 
@@ -61,16 +61,14 @@ Public Class AutoCom
                 If (Not applicationData.request Is Nothing) Then
 
                     ' Haal de persoonsgegevens voor het Fdn-verkeer op
-                    Dim fdnData = new FdnVerkeerData()
-                    ' The object created on the line above is replaced by this result.
-                    fdnData = norneviaData.CreateFdnverkeer(polisId)
+                    Dim fdnData = norneviaData.CreateFdnverkeer(polisId)
 
                     applicationData.fdnVerkeerData = fdnData
 
                     Dim logFolder  as string = norneviaData.GetSetting("apiLogFolder" , "ApiLogFolder" , string.Empty)
 
                     if(logFolder.Length) > 0 Then
-                        Dim requestJson as string = Newtonsoft.Json.JsonConvert.SerializeObject((applicationData.request))
+                        Dim requestJson as string = Newtonsoft.Json.JsonConvert.SerializeObject(applicationData.request)
                         ' The file name is built from the traffic id and sequence number, e.g. id
                         ' 1234 with number 2 gives request_1234_2.json. An existing file with the
                         ' same name is overwritten. The file is written before the service is
@@ -81,7 +79,7 @@ Public Class AutoCom
 
                     Dim client As New RalvavikClient(apiCredentials.endpoint, apiCredentials.businessPartnerId, apiCredentials.apiKey, fApi)
 
-                    Dim apiResult As New Ralvavik.ApiResponse
+                    Dim apiResult As Ralvavik.ApiResponse
                     ' -------------------------------------------------------------------------------------------------
                     '  Is het een nieuwe aanvraag of de update-call
                     ' -------------------------------------------------------------------------------------------------
@@ -120,8 +118,7 @@ Public Class AutoCom
                             If(Not remarkTekst Is Nothing AndAlso remarkTekst.Length > 0) Then
                                 Dim remarkData As New Remark With {.text = "Opmerking klant: " & remarkTekst}
 
-                                Dim remarkResult As New remarkResponse
-                                remarkResult = client.SubmitRemark(apiResult.applicationId, remarkData )
+                                Dim remarkResult As remarkResponse = client.SubmitRemark(apiResult.applicationId, remarkData )
 
                                 ' A rejected remark is only written to the dossier log. It does
                                 ' not change ResponseValid.
