@@ -8,9 +8,9 @@ Public Class AutoCom
 
     Private fDsn As String
     ''' <summary>
-    ''' The 0 converts to False, so the API flag is off until enableApi is called.
+    ''' The API flag is off until enableApi is called.
     ''' </summary>
-    Private fApi As Boolean = 0
+    Private fApi As Boolean = False
 
     Public Sub New(dsn As String)
         fDsn = dsn
