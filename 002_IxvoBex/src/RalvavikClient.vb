@@ -81,11 +81,11 @@ Friend Class RalvavikClient
         restRequest.AddHeader("apiKey", access.apiKey)
         restRequest.AddHeader("businessPartnerId", access.businessPartnerId)
 
-        Dim iSo As New JsonSerializerSettings
-        iSo.NullValueHandling = NullValueHandling.Ignore
+        Dim serializerSettings As New JsonSerializerSettings
+        serializerSettings.NullValueHandling = NullValueHandling.Ignore
 
         'define parameter
-        restRequest.AddParameter("application/json", JsonConvert.SerializeObject(body, iSo), ParameterType.RequestBody)
+        restRequest.AddParameter("application/json", JsonConvert.SerializeObject(body, serializerSettings), ParameterType.RequestBody)
         Return restClient.Execute(restRequest)
     End Function
 
