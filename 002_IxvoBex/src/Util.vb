@@ -40,10 +40,9 @@ Public Class IniReader
     ''' Writes string to INI
     ''' </summary>
     Public Shared Function WriteIni(ByVal sFile As String, ByVal sSection As String,
- ByVal sKey As String, ByVal sDefault As String) As Boolean
+ ByVal sKey As String, ByVal sValue As String) As Boolean
         Try
-            ' Despite its name, sDefault is the value that gets written.
-            IniFile.WritePrivateProfileString(sSection, sKey, sDefault, sFile)
+            IniFile.WritePrivateProfileString(sSection, sKey, sValue, sFile)
             WriteIni = True
         Catch
             ' False only when the call throws.
