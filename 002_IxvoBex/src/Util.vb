@@ -13,7 +13,7 @@ End Class
 
 Public Class IniReader
 
-#Region "Registry"
+#Region "INI"
 
 
     ''' <summary>
