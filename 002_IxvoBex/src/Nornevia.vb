@@ -34,7 +34,6 @@ Partial Public Class Nornevia
                     dbC.Open()
                     gelukt = True
                 Catch ex As Exception
-                    Dim fout As String = ex.Message
                     gelukt = False
                 End Try
             End While
@@ -89,9 +88,7 @@ Partial Public Class Nornevia
     End Function
 
     Private Function GetData(Of T)(ByVal tables As String, ByVal columns As String, ByVal row As Integer) As T
-        Dim rowCount As Integer
         Dim value As T
-        rowCount = ds.Tables(tables).Rows.Count()
         If IsDBNull(ds.Tables(tables).Rows(row)(columns)) Then
             value = Nothing
         Else
@@ -106,8 +103,8 @@ Partial Public Class Nornevia
     Private Sub ConvertDbNullValues(ByVal tablename As String)
         Dim dbValue As Object
         Dim valueType As String
-        For Each row In ds.Tables((tablename)).Rows
-            For Each column In ds.Tables((tablename)).Columns
+        For Each row In ds.Tables(tablename).Rows
+            For Each column In ds.Tables(tablename).Columns
                 If IsDBNull(row(column)) Then
                     dbValue = ds.Tables(tablename).Columns.Item(column.ColumnName)
                     valueType = dbValue.DataType.ToString
@@ -129,9 +126,7 @@ Partial Public Class Nornevia
     End Sub
 
     Private Function GetData(ByVal tables As String, ByVal columns As String, ByVal row As Integer, ByVal defaultValue As String) As String
-        Dim rowCount As Integer
         Dim value As String
-        rowCount = ds.Tables(tables).Rows.Count()
         If IsDBNull(ds.Tables(tables).Rows(row)(columns)) Then
             value = defaultValue
         Else
@@ -144,9 +139,7 @@ Partial Public Class Nornevia
     End Function
 
     Private Function GetData(ByVal tables As String, ByVal columns As String, ByVal row As Integer, ByVal length As Integer, ByVal defaultValue As String) As String
-        Dim rowCount As Integer
         Dim value As String
-        rowCount = ds.Tables(tables).Rows.Count()
         If IsDBNull(ds.Tables(tables).Rows(row)(columns)) Then
             value = defaultValue
         Else
@@ -180,10 +173,8 @@ Partial Public Class Nornevia
     End Function
 
     Private Function GetDateData(ByVal tables As String, ByVal columns As String, ByVal row As Integer, ByVal defaultValue As String) As String
-        Dim rowCount As Integer
         Dim value As String
 
-        rowCount = ds.Tables(tables).Rows.Count()
         If IsDBNull(ds.Tables(tables).Rows(row)(columns)) Then
             value = defaultValue
         Else
@@ -461,7 +452,6 @@ Partial Public Class Nornevia
             sql = "select beheerder_ from dossier where dossier_nr = " & polisId.ToString & " fetch first 1 rows only;"
             Dim command As OdbcCommand
             command = New OdbcCommand(sql, dbC)
-            command.CommandText = sql
             rc = command.ExecuteReader()
             If rc.HasRows Then
                 If Not IsDBNull(rc.GetValue(0)) Then
