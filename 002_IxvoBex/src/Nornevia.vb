@@ -18,7 +18,7 @@ Partial Public Class Nornevia
     End Sub
 
     Private Function OpenConnection() As Boolean
-        Dim noCur As Integer
+        Dim attempts As Integer
         Dim gelukt As Boolean
         Dim strUserId As String
         Dim strPassword As String = "Ralvavik"
@@ -28,8 +28,8 @@ Partial Public Class Nornevia
         If dbC.State <> ConnectionState.Open Then
             If testRalvavik Then strUserId = "maq"
             dbC.ConnectionString = "DSN=" & strConn & ";READONLY=0;UserID=" & strUserId & "; Password=" & strPassword & ";"
-            While noCur < 9 And gelukt = False
-                noCur += 1
+            While attempts < 9 And gelukt = False
+                attempts += 1
                 Try
                     dbC.Open()
                     gelukt = True
