@@ -6,13 +6,13 @@ Partial Public Class Nornevia
     Dim dbC As OdbcConnection = New OdbcConnection
     Dim ds As DataSet = New DataSet
     Dim polisId As Long
-    Dim strConn As String
+    Dim dsnName As String
     Dim appReq As KredietAanvraagData = New KredietAanvraagData
     Dim readViaApi As Boolean = False
     Dim testRalvavik As Boolean = (IniReader.ReadINI(System.AppDomain.CurrentDomain.BaseDirectory.Substring(0, 2) & "\Data\MD\IxvoBex.ini", "Settings", "Omgeving", "") = "Test")
 
     Public Sub New(ByVal dsn As String, ByVal polisId As Long, viaApi As Boolean)
-        strConn = dsn
+        dsnName = dsn
         Me.polisId = polisId
         readViaApi = viaApi
     End Sub
@@ -27,7 +27,7 @@ Partial Public Class Nornevia
         gelukt = False
         If dbC.State <> ConnectionState.Open Then
             If testRalvavik Then strUserId = "maq"
-            dbC.ConnectionString = "DSN=" & strConn & ";READONLY=0;UserID=" & strUserId & "; Password=" & strPassword & ";"
+            dbC.ConnectionString = "DSN=" & dsnName & ";READONLY=0;UserID=" & strUserId & "; Password=" & strPassword & ";"
             While attempts < 9 And gelukt = False
                 attempts += 1
                 Try
