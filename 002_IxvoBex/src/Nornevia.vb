@@ -384,7 +384,7 @@ Partial Public Class Nornevia
         Return rc
     End Function
 
-    Private Function GenerateLogId(ByVal primaryId As Object) As Long
+    Private Function GetLastLogId(ByVal primaryId As Object) As Long
         Dim rc As OdbcDataReader
         Dim sql As String
         Dim command As OdbcCommand
@@ -411,7 +411,7 @@ Partial Public Class Nornevia
         command.Parameters.AddWithValue("ruimta1", dossierTekst & String.Empty)
 
         If command.ExecuteNonQuery() > 0 Then
-            logId = GenerateLogId("MWGEN('DSS_DAGBOEK_LOG_ID', '000')")
+            logId = GetLastLogId("MWGEN('DSS_DAGBOEK_LOG_ID', '000')")
         End If
 
         Return logId
@@ -721,7 +721,7 @@ Partial Public Class Nornevia
                         command.Parameters.AddWithValue("polis_id", polisId)
                         command.ExecuteNonQuery()
                         command.Parameters.Clear()
-                        statusId = GenerateLogId(polisId)
+                        statusId = GetLastLogId(polisId)
                         sql = "update fdnverkeer set logid_nr = " & statusId.ToString & " where fdnverkeer_nr = " & fdnverkeerData.fdnVerkeerId.ToString
                         command.CommandText = sql
                         command.ExecuteNonQuery()
