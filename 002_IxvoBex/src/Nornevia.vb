@@ -408,7 +408,7 @@ Partial Public Class Nornevia
                 & "?,polis_id from dossier where polis_id = " & polisId.ToString
         Dim command As OdbcCommand
         command = New OdbcCommand(sql, dbC)
-        command.Parameters.AddWithValue("ruimta1", dossierTekst & String.Empty)
+        command.Parameters.AddWithValue("ruimte1", dossierTekst & String.Empty)
 
         If command.ExecuteNonQuery() > 0 Then
             logId = GetLastLogId("MWGEN('DSS_DAGBOEK_LOG_ID', '000')")
