@@ -510,17 +510,17 @@ Partial Public Class Nornevia
 
             If appReq.looptijd > 0 And appReq.looptijd < ds.Tables("algproduct").Rows(0)("MinimimLoopTijd") Then
                 validError = validError & "De gewenste looptijd " & ds.Tables("algproduct").Rows(0)("MinimimLoopTijd").ToString _
-                & " van het krediet is groter dan toegestaan volgens de eigenschappen van het Zendeno-product" & Chr(13) & Chr(10)
+                & " van het krediet is groter dan toegestaan volgens de eigenschappen van het Zendeno-product" & vbCrLf
             End If
             If appReq.looptijd > 0 And appReq.looptijd > ds.Tables("algproduct").Rows(0)("MaximumLooptijd") Then
                 validError = validError & "De gewenste looptijd " & ds.Tables("algproduct").Rows(0)("MaximumLooptijd").ToString _
-                & " van het krediet is kleiner dan toegestaan volgens de eigenschappen van het Zendeno-product" & Chr(13) & Chr(10)
+                & " van het krediet is kleiner dan toegestaan volgens de eigenschappen van het Zendeno-product" & vbCrLf
             End If
 
             geboorteDatum = CType(ds.Tables("tabvrgrs").Rows(0)("Geboortedatum"), DateTime)
             If GetAge(geboorteDatum, Today) < ds.Tables("algproduct").Rows(0)("MinimumLeeftijd") Or GetAge(geboorteDatum, Today) > ds.Tables("algproduct").Rows(0)("MaximumLeeftijdAanvraag") Then
                 validError = validError & "Geboortedatum is ongeldig, de leeftijd moet liggen tussen " & ds.Tables("algproduct").Rows(0)("MinimumLeeftijd").ToString _
-                & " en " & ds.Tables("algproduct").Rows(0)("MaximumLeeftijdAanvraag").ToString & " jaar." & Chr(13) & Chr(10)
+                & " en " & ds.Tables("algproduct").Rows(0)("MaximumLeeftijdAanvraag").ToString & " jaar." & vbCrLf
             End If
             If meerAanvragers Then
                 geboorteDatum = CType(ds.Tables("tabvrgrs").Rows(1)("Geboortedatum"), DateTime)
@@ -531,23 +531,23 @@ Partial Public Class Nornevia
             ' Hier gaat de check van minimum en maximum in
             If appReq.leenBedrag < ds.Tables("algproduct").Rows(0)("MinimumLeenBedrag") Then
                 validError = validError & "Het bedrag " & ds.Tables("algproduct").Rows(0)("MinimumLeenBedrag").ToString _
-                & " voor het krediet is groter dan toegestaan volgens de eigenschappen van het Zendeno-product" & Chr(13) & Chr(10)
+                & " voor het krediet is groter dan toegestaan volgens de eigenschappen van het Zendeno-product" & vbCrLf
             End If
             If appReq.leenBedrag > ds.Tables("algproduct").Rows(0)("MaximumLeenBedrag") Then
                 validError = validError & "Het bedrag " & ds.Tables("algproduct").Rows(0)("MaximumLeenBedrag").ToString _
-                & " voor het krediet is kleiner dan toegestaan volgens de eigenschappen van het Zendeno-product" & Chr(13) & Chr(10)
+                & " voor het krediet is kleiner dan toegestaan volgens de eigenschappen van het Zendeno-product" & vbCrLf
             End If
             If ds.Tables("algproduct").Rows(0)("Aanfinancieren") < ds.Tables("algproduct").Rows(0)("MinimumAanfinancieren") Then
                 validError = validError & "De gewenste ""Aanfinanciering"" met ' " _
                     & ds.Tables("algproduct").Rows(0)("MinimumAanfinancieren").ToString _
-                    & "' is minder dan toegestaan." & Chr(13) & Chr(10)
+                    & "' is minder dan toegestaan." & vbCrLf
             End If
             Dim maxLeeftijd As Integer = ds.Tables("algproduct").Rows(0)("MaximumLeeftijd")
 
             geboorteDatum = CType(ds.Tables("tabvrgrs").Rows(0)("Geboortedatum"), DateTime)
             If geboorteDatum.AddYears(maxLeeftijd) > Today.AddMonths(appReq.looptijd) Then
             Else
-                validError = validError & " De aanvrager wordt 80 jaar binnen de looptijd van het krediet" & Chr(13) & Chr(10)
+                validError = validError & " De aanvrager wordt 80 jaar binnen de looptijd van het krediet" & vbCrLf
             End If
             If meerAanvragers Then
                 maxLeeftijd = ds.Tables("algproduct").Rows(0)("MaximumLeeftijd")
@@ -555,14 +555,14 @@ Partial Public Class Nornevia
                 If geboorteDatum.AddYears(maxLeeftijd) > Today.AddMonths(appReq.looptijd) Then
                 End If
             End If
-            If ds.Tables("tabvrgrs").Rows(0)("Variabel") = 0 Then validError = validError & "Rentevariabiliteit niet ingevuld" & Chr(13) & Chr(10)
-            If ds.Tables("tabvrgrs").Rows(0)("FinParams") = 0 Then validError = validError & "Er is geen financiele gegeven ingevuld" & Chr(13) & Chr(10)
+            If ds.Tables("tabvrgrs").Rows(0)("Variabel") = 0 Then validError = validError & "Rentevariabiliteit niet ingevuld" & vbCrLf
+            If ds.Tables("tabvrgrs").Rows(0)("FinParams") = 0 Then validError = validError & "Er is geen financiele gegeven ingevuld" & vbCrLf
             If (ds.Tables("tabvrgrs").Rows(0)("Arbeidsstatus") = 3 Or ds.Tables("tabvrgrs").Rows(0)("Arbeidsstatus") = 4) _
             And ds.Tables("tabvrgrs").Rows(0)("Bedrijf_sd").Year <= 1980 Then
-                validError = validError & "Ingevoerde pensioengegevens zijn niet correct" & Chr(13) & Chr(10)
+                validError = validError & "Ingevoerde pensioengegevens zijn niet correct" & vbCrLf
             End If
         Else
-            validError = validError & "Kan Nornevia database niet openen" & Chr(13) & Chr(10)
+            validError = validError & "Kan Nornevia database niet openen" & vbCrLf
 
         End If
 
