@@ -734,9 +734,9 @@ Partial Public Class Nornevia
     End Function
 
     Public Sub SendMetrics()
-        Dim cmd As System.Net.WebRequest
+        Dim request As System.Net.WebRequest
         Dim rc As OdbcDataReader
-        Dim sql As String
+        Dim url As String
         Dim command As OdbcCommand
         command = New OdbcCommand(String.Empty, dbC)
         Dim credCache As System.Net.CredentialCache
@@ -746,15 +746,15 @@ Partial Public Class Nornevia
             rc = command.ExecuteReader()
             If rc.HasRows Then
                 If Not IsDBNull(rc.GetValue(0)) Then
-                    sql = "https://acceptatie.zallanor-vut.nl/thema_xpa/nl.gov.dgir.bot.dss.bedrijfswijze.wrapper.web.controller.NorneviaPortaalWrapperServlet?commando=website&lienr=9999&nornevia=" & rc.GetValue(0)
-                    cmd = Nothing
-                    cmd = System.Net.WebRequest.Create(sql)
+                    url = "https://acceptatie.zallanor-vut.nl/thema_xpa/nl.gov.dgir.bot.dss.bedrijfswijze.wrapper.web.controller.NorneviaPortaalWrapperServlet?commando=website&lienr=9999&nornevia=" & rc.GetValue(0)
+                    request = Nothing
+                    request = System.Net.WebRequest.Create(url)
                     Dim myCredentials As New System.Net.NetworkCredential("nornevia2", "dss2012")
                     credCache = New System.Net.CredentialCache()
-                    credCache.Add(New Uri(sql), "Basic", myCredentials)
-                    cmd.PreAuthenticate = True
-                    cmd.Credentials = credCache
-                    Dim response As System.Net.WebResponse = cmd.GetResponse()
+                    credCache.Add(New Uri(url), "Basic", myCredentials)
+                    request.PreAuthenticate = True
+                    request.Credentials = credCache
+                    Dim response As System.Net.WebResponse = request.GetResponse()
                     response.Close()
                 End If
             End If
