@@ -747,7 +747,6 @@ Partial Public Class Nornevia
             If rc.HasRows Then
                 If Not IsDBNull(rc.GetValue(0)) Then
                     url = "https://acceptatie.zallanor-vut.nl/thema_xpa/nl.gov.dgir.bot.dss.bedrijfswijze.wrapper.web.controller.NorneviaPortaalWrapperServlet?commando=website&lienr=9999&nornevia=" & rc.GetValue(0)
-                    request = Nothing
                     request = System.Net.WebRequest.Create(url)
                     Dim myCredentials As New System.Net.NetworkCredential("nornevia2", "dss2012")
                     credCache = New System.Net.CredentialCache()
