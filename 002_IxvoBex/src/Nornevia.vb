@@ -87,12 +87,12 @@ Partial Public Class Nornevia
         Return noLoops
     End Function
 
-    Private Function GetData(Of T)(ByVal tables As String, ByVal columns As String, ByVal row As Integer) As T
+    Private Function GetData(Of T)(ByVal tableName As String, ByVal columnName As String, ByVal row As Integer) As T
         Dim value As T
-        If IsDBNull(ds.Tables(tables).Rows(row)(columns)) Then
+        If IsDBNull(ds.Tables(tableName).Rows(row)(columnName)) Then
             value = Nothing
         Else
-            value = ds.Tables(tables).Rows(row)(columns)
+            value = ds.Tables(tableName).Rows(row)(columnName)
             If value.GetType.ToString = "System.String" Then
                 If value.ToString.Trim.Length = 0 Then value = Nothing
             End If
@@ -125,12 +125,12 @@ Partial Public Class Nornevia
         Next
     End Sub
 
-    Private Function GetData(ByVal tables As String, ByVal columns As String, ByVal row As Integer, ByVal defaultValue As String) As String
+    Private Function GetData(ByVal tableName As String, ByVal columnName As String, ByVal row As Integer, ByVal defaultValue As String) As String
         Dim value As String
-        If IsDBNull(ds.Tables(tables).Rows(row)(columns)) Then
+        If IsDBNull(ds.Tables(tableName).Rows(row)(columnName)) Then
             value = defaultValue
         Else
-            value = ds.Tables(tables).Rows(row)(columns)
+            value = ds.Tables(tableName).Rows(row)(columnName)
             If value.GetType.ToString = "System.String" Then
                 If value.ToString.Trim.Length = 0 Then value = defaultValue
             End If
@@ -138,12 +138,12 @@ Partial Public Class Nornevia
         Return value
     End Function
 
-    Private Function GetData(ByVal tables As String, ByVal columns As String, ByVal row As Integer, ByVal length As Integer, ByVal defaultValue As String) As String
+    Private Function GetData(ByVal tableName As String, ByVal columnName As String, ByVal row As Integer, ByVal length As Integer, ByVal defaultValue As String) As String
         Dim value As String
-        If IsDBNull(ds.Tables(tables).Rows(row)(columns)) Then
+        If IsDBNull(ds.Tables(tableName).Rows(row)(columnName)) Then
             value = defaultValue
         Else
-            value = ds.Tables(tables).Rows(row)(columns)
+            value = ds.Tables(tableName).Rows(row)(columnName)
             If value.GetType.ToString = "System.String" Then
                 If value.ToString.Trim.Length = 0 Then value = defaultValue
                 If Not value Is Nothing AndAlso value.Length > length Then value = value.Substring(0, length)
@@ -153,32 +153,32 @@ Partial Public Class Nornevia
         Return value
     End Function
 
-    Private Function GetData(ByVal tables As String, ByVal columns As String, ByVal row As Integer, ByVal type As String, ByVal defaultValue As String) As String
+    Private Function GetData(ByVal tableName As String, ByVal columnName As String, ByVal row As Integer, ByVal type As String, ByVal defaultValue As String) As String
         Dim value As String
-        If IsDBNull(ds.Tables(tables).Rows(row)(columns)) Then
+        If IsDBNull(ds.Tables(tableName).Rows(row)(columnName)) Then
             value = defaultValue
         Else
             Select Case type
                 Case "date"
-                    value = CType(ds.Tables(tables).Rows(row)(columns), Date).ToString("yyyy-MM-dd")
+                    value = CType(ds.Tables(tableName).Rows(row)(columnName), Date).ToString("yyyy-MM-dd")
                 Case "money"
-                    Dim money As Decimal = CType(ds.Tables(tables).Rows(row)(columns), Decimal)
+                    Dim money As Decimal = CType(ds.Tables(tableName).Rows(row)(columnName), Decimal)
                     value = Format(money, "###########0.00").Replace(",", ".")
                 Case Else
-                    value = ds.Tables(tables).Rows(row)(columns)
+                    value = ds.Tables(tableName).Rows(row)(columnName)
             End Select
             If value.ToString.Trim.Length = 0 Then value = defaultValue
         End If
         Return value
     End Function
 
-    Private Function GetDateData(ByVal tables As String, ByVal columns As String, ByVal row As Integer, ByVal defaultValue As String) As String
+    Private Function GetDateData(ByVal tableName As String, ByVal columnName As String, ByVal row As Integer, ByVal defaultValue As String) As String
         Dim value As String
 
-        If IsDBNull(ds.Tables(tables).Rows(row)(columns)) Then
+        If IsDBNull(ds.Tables(tableName).Rows(row)(columnName)) Then
             value = defaultValue
         Else
-            value = CType(ds.Tables(tables).Rows(row)(columns), Date).ToString("yyyy-MM-dd")
+            value = CType(ds.Tables(tableName).Rows(row)(columnName), Date).ToString("yyyy-MM-dd")
         End If
         Return value
     End Function
