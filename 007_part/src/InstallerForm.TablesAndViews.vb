@@ -8,7 +8,7 @@ Partial Public NotInheritable Class InstallerForm
     ''' <summary>
     '''     handle dml/dql -- separating tables and views
     ''' </summary>
-    Private Sub ProcessLinks_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub HandleDmlFiles(ByVal sender As Object, ByVal e As EventArgs)
 
         Dim file_lines() As String = IO.File.ReadAllLines(StringTable.gu(1143027268))
 
@@ -128,7 +128,7 @@ Partial Public NotInheritable Class InstallerForm
     ''' <summary>
     ''' handle table/view -- chars as (using) pk/seq columns (from) views extract
     ''' </summary>
-    Private Sub ProcessPages_Click(ByVal sender As Object, ByVal e As EventArgs)
+    Private Sub HandleTables(ByVal sender As Object, ByVal e As EventArgs)
 
         ' The same list as in the link step decides here which matched names are tables, so both
         ' steps sort names the same way.

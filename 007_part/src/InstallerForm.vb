@@ -31,8 +31,8 @@ Partial Public Class InstallerForm
 
         InitializeComponent()
 
-        AddHandler SkipButton.Click, AddressOf ProcessLinks_Click
-        AddHandler ResetButton.Click, AddressOf ProcessPages_Click
+        AddHandler SkipButton.Click, AddressOf HandleDmlFiles
+        AddHandler ResetButton.Click, AddressOf HandleTables
 
     End Sub
 

@@ -92,7 +92,7 @@ Public Class InstallerFormTests
     <Fact>
     Public Sub StepStartsTheBatchOnlyWithAPassword()
         Show()
-        ' ProcessLinks_Click enables the step buttons; it stops at its hidden file name here.
+        ' HandleDmlFiles enables the step buttons; it stops at its hidden file name here.
         _form.Step3Button.Enabled = True
         ' With no library path set, the missing password is still what is reported.
         Dim library As String = _form.ConfigFileBox.Text
