@@ -59,10 +59,10 @@ Partial Class InstallerForm
         Me.MainTabs = New System.Windows.Forms.TabControl()
         Me.OptionsTab = New System.Windows.Forms.TabPage()
         Me.OptionsLabel = New System.Windows.Forms.Label()
-        Me.InstallDirBox = New System.Windows.Forms.TextBox()
-        Me.InstallDirLabel = New System.Windows.Forms.Label()
-        Me.DataDirLabel = New System.Windows.Forms.Label()
-        Me.DataDirBox = New System.Windows.Forms.TextBox()
+        Me.ServerPasswordBox = New System.Windows.Forms.TextBox()
+        Me.ServerPasswordLabel = New System.Windows.Forms.Label()
+        Me.DatabaseNameLabel = New System.Windows.Forms.Label()
+        Me.DatabaseNameBox = New System.Windows.Forms.TextBox()
         Me.GeneralTab = New System.Windows.Forms.TabPage()
         Me.DescriptionBox = New System.Windows.Forms.TextBox()
         Me.ValidateYearsButton = New System.Windows.Forms.Button()
@@ -429,10 +429,10 @@ Partial Class InstallerForm
         '
         Me.OptionsTab.BackColor = System.Drawing.Color.WhiteSmoke
         Me.OptionsTab.Controls.Add(Me.OptionsLabel)
-        Me.OptionsTab.Controls.Add(Me.InstallDirBox)
-        Me.OptionsTab.Controls.Add(Me.InstallDirLabel)
-        Me.OptionsTab.Controls.Add(Me.DataDirLabel)
-        Me.OptionsTab.Controls.Add(Me.DataDirBox)
+        Me.OptionsTab.Controls.Add(Me.ServerPasswordBox)
+        Me.OptionsTab.Controls.Add(Me.ServerPasswordLabel)
+        Me.OptionsTab.Controls.Add(Me.DatabaseNameLabel)
+        Me.OptionsTab.Controls.Add(Me.DatabaseNameBox)
         Me.OptionsTab.Location = New System.Drawing.Point(4, 25)
         Me.OptionsTab.Name = "TabPage4"
         Me.OptionsTab.Padding = New System.Windows.Forms.Padding(3)
@@ -450,41 +450,41 @@ Partial Class InstallerForm
         Me.OptionsLabel.TabIndex = 38
         Me.OptionsLabel.Text = "(cms_dev: Tabellen & Schema 'public'  legen cms_dev_sys)"
         '
-        'InstallDirBox
+        'ServerPasswordBox
         '
-        Me.InstallDirBox.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.InstallDirBox.Location = New System.Drawing.Point(359, 40)
-        Me.InstallDirBox.Name = "TextBox7"
-        Me.InstallDirBox.Size = New System.Drawing.Size(124, 22)
-        Me.InstallDirBox.TabIndex = 37
+        Me.ServerPasswordBox.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ServerPasswordBox.Location = New System.Drawing.Point(359, 40)
+        Me.ServerPasswordBox.Name = "TextBox7"
+        Me.ServerPasswordBox.Size = New System.Drawing.Size(124, 22)
+        Me.ServerPasswordBox.TabIndex = 37
         '
-        'InstallDirLabel
+        'ServerPasswordLabel
         '
-        Me.InstallDirLabel.AutoSize = True
-        Me.InstallDirLabel.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.InstallDirLabel.Location = New System.Drawing.Point(40, 40)
-        Me.InstallDirLabel.Name = "Label9"
-        Me.InstallDirLabel.Size = New System.Drawing.Size(292, 16)
-        Me.InstallDirLabel.TabIndex = 36
-        Me.InstallDirLabel.Text = "Passwort für postgresql-Server 'postgres'"
+        Me.ServerPasswordLabel.AutoSize = True
+        Me.ServerPasswordLabel.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ServerPasswordLabel.Location = New System.Drawing.Point(40, 40)
+        Me.ServerPasswordLabel.Name = "Label9"
+        Me.ServerPasswordLabel.Size = New System.Drawing.Size(292, 16)
+        Me.ServerPasswordLabel.TabIndex = 36
+        Me.ServerPasswordLabel.Text = "Passwort für postgresql-Server 'postgres'"
         '
-        'DataDirLabel
+        'DatabaseNameLabel
         '
-        Me.DataDirLabel.AutoSize = True
-        Me.DataDirLabel.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.DataDirLabel.Location = New System.Drawing.Point(40, 93)
-        Me.DataDirLabel.Name = "Label10"
-        Me.DataDirLabel.Size = New System.Drawing.Size(249, 16)
-        Me.DataDirLabel.TabIndex = 34
-        Me.DataDirLabel.Text = "existierende Datenbank von cms_dev umbenennen"
+        Me.DatabaseNameLabel.AutoSize = True
+        Me.DatabaseNameLabel.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DatabaseNameLabel.Location = New System.Drawing.Point(40, 93)
+        Me.DatabaseNameLabel.Name = "Label10"
+        Me.DatabaseNameLabel.Size = New System.Drawing.Size(249, 16)
+        Me.DatabaseNameLabel.TabIndex = 34
+        Me.DatabaseNameLabel.Text = "existierende Datenbank von cms_dev umbenennen"
         '
-        'DataDirBox
+        'DatabaseNameBox
         '
-        Me.DataDirBox.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.DataDirBox.Location = New System.Drawing.Point(359, 93)
-        Me.DataDirBox.Name = "TextBox8"
-        Me.DataDirBox.Size = New System.Drawing.Size(124, 22)
-        Me.DataDirBox.TabIndex = 35
+        Me.DatabaseNameBox.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DatabaseNameBox.Location = New System.Drawing.Point(359, 93)
+        Me.DatabaseNameBox.Name = "TextBox8"
+        Me.DatabaseNameBox.Size = New System.Drawing.Size(124, 22)
+        Me.DatabaseNameBox.TabIndex = 35
         '
         'GeneralTab
         '
@@ -873,10 +873,10 @@ Partial Class InstallerForm
     Friend WithEvents ConfigTab As System.Windows.Forms.TabPage
     Friend WithEvents OptionsTab As System.Windows.Forms.TabPage
     Friend WithEvents OptionsLabel As System.Windows.Forms.Label
-    Friend WithEvents InstallDirBox As System.Windows.Forms.TextBox
-    Friend WithEvents InstallDirLabel As System.Windows.Forms.Label
-    Friend WithEvents DataDirLabel As System.Windows.Forms.Label
-    Friend WithEvents DataDirBox As System.Windows.Forms.TextBox
+    Friend WithEvents ServerPasswordBox As System.Windows.Forms.TextBox
+    Friend WithEvents ServerPasswordLabel As System.Windows.Forms.Label
+    Friend WithEvents DatabaseNameLabel As System.Windows.Forms.Label
+    Friend WithEvents DatabaseNameBox As System.Windows.Forms.TextBox
     Friend WithEvents MessageLabel As System.Windows.Forms.Label
     Friend WithEvents RunAllButton As System.Windows.Forms.Button
     Friend WithEvents TargetDriveLabel As System.Windows.Forms.Label

@@ -89,13 +89,13 @@ Partial Public Class InstallerForm
         If ConfigFile.ReadValue(_configPath, "[database]", "password", "dev.user") = "dev.user" Then
             _savedTargetPath = ConfigFile.ReadValue(_dataRoot, "[database]", "[database]", "dev.user")
             ConfigFile.WriteValue(_configPath, "[database]", "password", CStr(_savedTargetPath))
-            InstallDirBox.Text = CStr(_savedTargetPath)
+            ServerPasswordBox.Text = CStr(_savedTargetPath)
         End If
 
-        ' Setting the text fires SaveInstallDir, which writes the value straight back under
+        ' Setting the text fires SaveServerPassword, which writes the value straight back under
         ' [database]/password.
-        InstallDirBox.Text = ConfigFile.ReadValue(_configPath, "[database]", "password", "dev.user")
-        DataDirBox.Text = ConfigFile.ReadValue(_configPath, "[database]", "database", String.Empty)
+        ServerPasswordBox.Text = ConfigFile.ReadValue(_configPath, "[database]", "password", "dev.user")
+        DatabaseNameBox.Text = ConfigFile.ReadValue(_configPath, "[database]", "database", String.Empty)
 
         ' ApplyDatabaseName writes this marker into the _dataRoot configuration. On the next start
         ' the form shows the instructions and ends the application with End, so the rest of the
@@ -265,7 +265,7 @@ Partial Public Class InstallerForm
         ConfigFile.WriteValue(_configPath, "[fod]", "pdi_path", SourceFileBox.Text)
         ConfigFile.WriteValue(_configPath, "[fod]", "postgresql80_path", ConfigFileBox.Text)
 
-        ConfigFile.WriteValue(_configPath, "[database]", "database", Me.DataDirBox.Text)
+        ConfigFile.WriteValue(_configPath, "[database]", "database", Me.DatabaseNameBox.Text)
 
     End Sub
 
@@ -611,14 +611,14 @@ Partial Public Class InstallerForm
 
         text = vbCrLf & "-- Verschiebt die Systemtabellen"
         text &= vbCrLf
-        text = text & "create schema " & DataDirBox.Text
+        text = text & "create schema " & DatabaseNameBox.Text
 
         Me.SummaryBox.Text = text
 
         text = "-- ALTER SCRIPT FÜR ""cms_dev"""
         text &= vbCrLf
         text &= vbCrLf
-        text = text & "CREATE DATABASE " & DataDirBox.Text & ";"
+        text = text & "CREATE DATABASE " & DatabaseNameBox.Text & ";"
 
         Me.ExtraOutputBox.Text = text
 
@@ -635,13 +635,13 @@ Partial Public Class InstallerForm
         ' This sets the marker that OnFormLoad checks, so from the next start on the application
         ' only shows the instructions and exits.
         ConfigFile.WriteValue(_dataRoot, "[database]", "database", "postgres")
-        ConfigFile.WriteValue(_dataRoot, "[database]", "[database]", DataDirBox.Text)
+        ConfigFile.WriteValue(_dataRoot, "[database]", "[database]", DatabaseNameBox.Text)
 
         Dim statement As String
         Dim fileName As String
         Dim content As String
 
-        statement = "ALTER DATABASE cms_dev RENAME TO " & DataDirBox.Text & ";"
+        statement = "ALTER DATABASE cms_dev RENAME TO " & DatabaseNameBox.Text & ";"
 
         ' Substring(0, 2) keeps the drive letter and colon: a base directory of "D:\Tools\" gives
         ' "D:\tf\cms_to_postgresql_init.sql".
@@ -661,9 +661,9 @@ Partial Public Class InstallerForm
 
     End Sub
 
-    Private Sub SaveInstallDir(ByVal sender As Object, ByVal e As EventArgs) Handles InstallDirBox.TextChanged
+    Private Sub SaveServerPassword(ByVal sender As Object, ByVal e As EventArgs) Handles ServerPasswordBox.TextChanged
 
-        ConfigFile.WriteValue(_configPath, "[database]", "password", InstallDirBox.Text)
+        ConfigFile.WriteValue(_configPath, "[database]", "password", ServerPasswordBox.Text)
 
     End Sub
 
@@ -671,9 +671,9 @@ Partial Public Class InstallerForm
     ''' This runs on every keystroke: the configuration is rewritten and both previews are rebuilt
     ''' each time.
     ''' </summary>
-    Private Sub SaveDataDir(ByVal sender As Object, ByVal e As EventArgs) Handles DataDirBox.TextChanged
+    Private Sub SaveDatabaseName(ByVal sender As Object, ByVal e As EventArgs) Handles DatabaseNameBox.TextChanged
 
-        ConfigFile.WriteValue(_configPath, "[database]", "database", DataDirBox.Text)
+        ConfigFile.WriteValue(_configPath, "[database]", "database", DatabaseNameBox.Text)
         Me.BuildSummary()
 
     End Sub

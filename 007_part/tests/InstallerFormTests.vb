@@ -47,8 +47,8 @@ Public Class InstallerFormTests
     Public Sub LoadFillsTheWindowFromTheConfig()
         Show()
 
-        Assert.Equal("postgres", _form.InstallDirBox.Text)
-        Assert.Equal("cms_neu", _form.DataDirBox.Text)
+        Assert.Equal("postgres", _form.ServerPasswordBox.Text)
+        Assert.Equal("cms_neu", _form.DatabaseNameBox.Text)
         Assert.Equal(_work & "/bin/Kitchen.bat", _form.SourceFileBox.Text)
         Assert.Equal("2019", _form.YearFromBox.Text)
         Assert.Equal("cms_live;cms_live_sys" & vbCrLf & "cms_ak;cms_ak_sys" & vbCrLf, _form.ScriptBox.Text)
@@ -68,7 +68,7 @@ Public Class InstallerFormTests
     <Fact>
     Public Sub EditsAndCloseAreWrittenBack()
         Show()
-        _form.DataDirBox.Text = "cms_2021"
+        _form.DatabaseNameBox.Text = "cms_2021"
         _form.ConfigFileBox.Text = "other.dll"
         _form.Close()
 
@@ -184,7 +184,7 @@ Public Class InstallerFormTests
         File.WriteAllText(script, "ALTER DATABASE cms_dev RENAME TO cms_alt;" & vbLf & "-- more" & vbLf)
         Try
             Show()
-            _form.DataDirBox.Text = "cms_2021"
+            _form.DatabaseNameBox.Text = "cms_2021"
             Click(_form.ConfigTab, _form.ApplyButton)
 
             Assert.Equal("ALTER DATABASE cms_dev RENAME TO cms_2021;" & vbLf & "-- more" & vbLf, File.ReadAllText(script))
