@@ -32,13 +32,13 @@ Partial Class InstallerForm
         Me.BrowseSourceButton = New System.Windows.Forms.Button()
         Me.SourceFileDialog = New System.Windows.Forms.OpenFileDialog()
         Me.RunButton = New System.Windows.Forms.Button()
-        Me.SkipButton = New System.Windows.Forms.Button()
+        Me.DefaultFlowButton = New System.Windows.Forms.Button()
         Me.Step1Button = New System.Windows.Forms.Button()
         Me.Step2Button = New System.Windows.Forms.Button()
         Me.ConfigFileBox = New System.Windows.Forms.TextBox()
         Me.BrowseConfigButton = New System.Windows.Forms.Button()
         Me.ConfigFileLabel = New System.Windows.Forms.Label()
-        Me.ResetButton = New System.Windows.Forms.Button()
+        Me.InputPqButton = New System.Windows.Forms.Button()
         Me.LogBox = New System.Windows.Forms.TextBox()
         Me.LogLabel = New System.Windows.Forms.Label()
         Me.StatusBox = New System.Windows.Forms.TextBox()
@@ -175,16 +175,16 @@ Partial Class InstallerForm
         Me.RunButton.Text = "Kitchen"
         Me.RunButton.UseVisualStyleBackColor = True
         '
-        'SkipButton
+        'DefaultFlowButton
         '
-        Me.SkipButton.Enabled = False
-        Me.SkipButton.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.SkipButton.Location = New System.Drawing.Point(699, 162)
-        Me.SkipButton.Name = "UPI_Default_Flow_Start"
-        Me.SkipButton.Size = New System.Drawing.Size(231, 38)
-        Me.SkipButton.TabIndex = 11
-        Me.SkipButton.Text = "Ausführen flow_manager_default"
-        Me.SkipButton.UseVisualStyleBackColor = True
+        Me.DefaultFlowButton.Enabled = False
+        Me.DefaultFlowButton.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.DefaultFlowButton.Location = New System.Drawing.Point(699, 162)
+        Me.DefaultFlowButton.Name = "UPI_Default_Flow_Start"
+        Me.DefaultFlowButton.Size = New System.Drawing.Size(231, 38)
+        Me.DefaultFlowButton.TabIndex = 11
+        Me.DefaultFlowButton.Text = "Ausführen flow_manager_default"
+        Me.DefaultFlowButton.UseVisualStyleBackColor = True
         '
         'Step1Button
         '
@@ -238,16 +238,16 @@ Partial Class InstallerForm
         Me.ConfigFileLabel.TabIndex = 18
         Me.ConfigFileLabel.Text = "PostgreSQL-DLL:"
         '
-        'ResetButton
+        'InputPqButton
         '
-        Me.ResetButton.Enabled = False
-        Me.ResetButton.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ResetButton.Location = New System.Drawing.Point(43, 162)
-        Me.ResetButton.Name = "UPI_pq_flow_Start"
-        Me.ResetButton.Size = New System.Drawing.Size(231, 38)
-        Me.ResetButton.TabIndex = 10
-        Me.ResetButton.Text = "Input PQ.DLL"
-        Me.ResetButton.UseVisualStyleBackColor = True
+        Me.InputPqButton.Enabled = False
+        Me.InputPqButton.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.InputPqButton.Location = New System.Drawing.Point(43, 162)
+        Me.InputPqButton.Name = "UPI_pq_flow_Start"
+        Me.InputPqButton.Size = New System.Drawing.Size(231, 38)
+        Me.InputPqButton.TabIndex = 10
+        Me.InputPqButton.Text = "Input PQ.DLL"
+        Me.InputPqButton.UseVisualStyleBackColor = True
         '
         'LogBox
         '
@@ -717,8 +717,8 @@ Partial Class InstallerForm
         Me.SqlTab.Controls.Add(Me.BrowseConfigButton)
         Me.SqlTab.Controls.Add(Me.ConfigFileBox)
         Me.SqlTab.Controls.Add(Me.ConfigFileLabel)
-        Me.SqlTab.Controls.Add(Me.SkipButton)
-        Me.SqlTab.Controls.Add(Me.ResetButton)
+        Me.SqlTab.Controls.Add(Me.DefaultFlowButton)
+        Me.SqlTab.Controls.Add(Me.InputPqButton)
         Me.SqlTab.Location = New System.Drawing.Point(4, 25)
         Me.SqlTab.Name = "TabPage3"
         Me.SqlTab.Padding = New System.Windows.Forms.Padding(3)
@@ -837,13 +837,13 @@ Partial Class InstallerForm
     Friend WithEvents BrowseSourceButton As System.Windows.Forms.Button
     Friend WithEvents SourceFileDialog As System.Windows.Forms.OpenFileDialog
     Friend WithEvents RunButton As System.Windows.Forms.Button
-    Friend WithEvents SkipButton As System.Windows.Forms.Button
+    Friend WithEvents DefaultFlowButton As System.Windows.Forms.Button
     Friend WithEvents Step1Button As System.Windows.Forms.Button
     Friend WithEvents Step2Button As System.Windows.Forms.Button
     Friend WithEvents ConfigFileBox As System.Windows.Forms.TextBox
     Friend WithEvents BrowseConfigButton As System.Windows.Forms.Button
     Friend WithEvents ConfigFileLabel As System.Windows.Forms.Label
-    Friend WithEvents ResetButton As System.Windows.Forms.Button
+    Friend WithEvents InputPqButton As System.Windows.Forms.Button
     Friend WithEvents LogBox As System.Windows.Forms.TextBox
     Friend WithEvents LogLabel As System.Windows.Forms.Label
     Friend WithEvents StatusBox As System.Windows.Forms.TextBox

@@ -348,7 +348,7 @@ Partial Public NotInheritable Class InstallerForm
         ' The next step starts even when no statement matched.
         StartProcess(StringTable.gu(1143025203), String.Empty)
         PrepareButton.Enabled = True
-        SkipButton.Enabled = True
+        DefaultFlowButton.Enabled = True
 
     End Sub
 

@@ -31,8 +31,8 @@ Partial Public Class InstallerForm
 
         InitializeComponent()
 
-        AddHandler SkipButton.Click, AddressOf HandleDmlFiles
-        AddHandler ResetButton.Click, AddressOf HandleTables
+        AddHandler DefaultFlowButton.Click, AddressOf HandleDmlFiles
+        AddHandler InputPqButton.Click, AddressOf HandleTables
 
     End Sub
 
@@ -149,7 +149,7 @@ Partial Public Class InstallerForm
 
         RunButton.Enabled = TargetFolderBox.Text.Length > 0 And SourceFileBox.Text.Length > 0
         ' This needs the DLL path as well as both conditions for RunButton.
-        Me.ResetButton.Enabled = ConfigFileBox.Text.Length > 0 And RunButton.Enabled
+        Me.InputPqButton.Enabled = ConfigFileBox.Text.Length > 0 And RunButton.Enabled
         Me.ValidateYearsButton.Enabled = True
 
         ' This runs before host and port are read from the configuration below, so the
@@ -248,7 +248,7 @@ Partial Public Class InstallerForm
             TargetFolderBox.Text = Me.FolderDialog.SelectedPath
 
             Me.RunButton.Enabled = TargetFolderBox.Text.Length > 0 And SourceFileBox.Text.Length > 0
-            Me.ResetButton.Enabled = ConfigFileBox.Text.Length > 0 And RunButton.Enabled
+            Me.InputPqButton.Enabled = ConfigFileBox.Text.Length > 0 And RunButton.Enabled
             Me.ValidateYearsButton.Enabled = Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "\tf\cms_to_postgresql_pdi.bat") And Me.RunButton.Enabled
 
         End If
@@ -340,7 +340,7 @@ Partial Public Class InstallerForm
 
             ConfigFileBox.Text = dialog.FileName
 
-            Me.ResetButton.Enabled = RunButton.Enabled
+            Me.InputPqButton.Enabled = RunButton.Enabled
             Me.LoadConfigFile(ConfigFileBox.Text)
 
         End If

@@ -53,7 +53,7 @@ Public Class InstallerFormTests
         Assert.Equal("2019", _form.YearFromBox.Text)
         Assert.Equal("cms_live;cms_live_sys" & vbCrLf & "cms_ak;cms_ak_sys" & vbCrLf, _form.ScriptBox.Text)
         Assert.Contains("create schema cms_neu", _form.SummaryBox.Text)
-        Assert.True(_form.RunButton.Enabled And _form.ResetButton.Enabled)
+        Assert.True(_form.RunButton.Enabled And _form.InputPqButton.Enabled)
     End Sub
 
     <Fact>
