@@ -41,8 +41,8 @@ Partial Class InstallerForm
         Me.InputPqButton = New System.Windows.Forms.Button()
         Me.LogBox = New System.Windows.Forms.TextBox()
         Me.LogLabel = New System.Windows.Forms.Label()
-        Me.StatusBox = New System.Windows.Forms.TextBox()
-        Me.StatusLabel = New System.Windows.Forms.Label()
+        Me.ErrorBox = New System.Windows.Forms.TextBox()
+        Me.ErrorLabel = New System.Windows.Forms.Label()
         Me.Step3Button = New System.Windows.Forms.Button()
         Me.Step4Button = New System.Windows.Forms.Button()
         Me.ProgressTimer = New System.Windows.Forms.Timer(Me._components)
@@ -269,25 +269,25 @@ Partial Class InstallerForm
         Me.LogLabel.TabIndex = 21
         Me.LogLabel.Text = "Info"
         '
-        'StatusBox
+        'ErrorBox
         '
-        Me.StatusBox.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.StatusBox.Location = New System.Drawing.Point(16, 421)
-        Me.StatusBox.Multiline = True
-        Me.StatusBox.Name = "UPI_Error"
-        Me.StatusBox.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
-        Me.StatusBox.Size = New System.Drawing.Size(981, 115)
-        Me.StatusBox.TabIndex = 22
+        Me.ErrorBox.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ErrorBox.Location = New System.Drawing.Point(16, 421)
+        Me.ErrorBox.Multiline = True
+        Me.ErrorBox.Name = "UPI_Error"
+        Me.ErrorBox.ScrollBars = System.Windows.Forms.ScrollBars.Vertical
+        Me.ErrorBox.Size = New System.Drawing.Size(981, 115)
+        Me.ErrorBox.TabIndex = 22
         '
-        'StatusLabel
+        'ErrorLabel
         '
-        Me.StatusLabel.AutoSize = True
-        Me.StatusLabel.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.StatusLabel.Location = New System.Drawing.Point(13, 402)
-        Me.StatusLabel.Name = "Label4"
-        Me.StatusLabel.Size = New System.Drawing.Size(37, 16)
-        Me.StatusLabel.TabIndex = 23
-        Me.StatusLabel.Text = "Error"
+        Me.ErrorLabel.AutoSize = True
+        Me.ErrorLabel.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.ErrorLabel.Location = New System.Drawing.Point(13, 402)
+        Me.ErrorLabel.Name = "Label4"
+        Me.ErrorLabel.Size = New System.Drawing.Size(37, 16)
+        Me.ErrorLabel.TabIndex = 23
+        Me.ErrorLabel.Text = "Error"
         '
         'Step3Button
         '
@@ -798,8 +798,8 @@ Partial Class InstallerForm
         Me.ClientSize = New System.Drawing.Size(1598, 548)
         Me.Controls.Add(Me.MainTabs)
         Me.Controls.Add(Me.CurrentStepBox)
-        Me.Controls.Add(Me.StatusLabel)
-        Me.Controls.Add(Me.StatusBox)
+        Me.Controls.Add(Me.ErrorLabel)
+        Me.Controls.Add(Me.ErrorBox)
         Me.Controls.Add(Me.LogLabel)
         Me.Controls.Add(Me.LogBox)
         Me.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
@@ -846,8 +846,8 @@ Partial Class InstallerForm
     Friend WithEvents InputPqButton As System.Windows.Forms.Button
     Friend WithEvents LogBox As System.Windows.Forms.TextBox
     Friend WithEvents LogLabel As System.Windows.Forms.Label
-    Friend WithEvents StatusBox As System.Windows.Forms.TextBox
-    Friend WithEvents StatusLabel As System.Windows.Forms.Label
+    Friend WithEvents ErrorBox As System.Windows.Forms.TextBox
+    Friend WithEvents ErrorLabel As System.Windows.Forms.Label
     Friend WithEvents Step3Button As System.Windows.Forms.Button
     Friend WithEvents Step4Button As System.Windows.Forms.Button
     Friend WithEvents ProgressTimer As System.Windows.Forms.Timer

@@ -25,7 +25,7 @@ Partial Public Class InstallerForm
     ''' Used with Invoke to hand one line from a reader thread to the UI thread.
     ''' </summary>
     Public OutputWriter As New LineHandler(AddressOf AppendLog)
-    Public ErrorWriter As New LineHandler(AddressOf AppendStatus)
+    Public ErrorWriter As New LineHandler(AddressOf AppendError)
 
     Public Sub New()
 
@@ -278,7 +278,7 @@ Partial Public Class InstallerForm
         Dim password As String = CredentialStore.Read(".db-password")
 
         Me.LogBox.Clear()
-        Me.StatusBox.Clear()
+        Me.ErrorBox.Clear()
         Me.CurrentStepBox.Clear()
 
         database = ConfigFile.ReadValue(_dataRoot, "[database]", "[database]", "")
@@ -374,7 +374,7 @@ Partial Public Class InstallerForm
         host = ServerNameBox.Text
         Dim port As String = PortBox.Text
 
-        ' Nothing is started without a password. The message goes to StatusBox and the function
+        ' Nothing is started without a password. The message goes to ErrorBox and the function
         ' returns False.
         If Me.PasswordBox.Text.Length > 0 Then
 
@@ -383,7 +383,7 @@ Partial Public Class InstallerForm
             workingDirectory = System.IO.Path.GetDirectoryName(ConfigFileBox.Text) & "\tf\FODs"
 
             Me.LogBox.Clear()
-            Me.StatusBox.Clear()
+            Me.ErrorBox.Clear()
             Me.CurrentStepBox.Clear()
 
             With startInfo
@@ -439,7 +439,7 @@ Partial Public Class InstallerForm
             result = True
 
         Else
-            Me.StatusBox.Text = "Kein Password angegeben!"
+            Me.ErrorBox.Text = "Kein Password angegeben!"
 
             result = False
 
@@ -457,11 +457,11 @@ Partial Public Class InstallerForm
 
     End Sub
 
-    Public Sub AppendStatus(ByVal text As String)
+    Public Sub AppendError(ByVal text As String)
 
-        Me.StatusBox.AppendText(text & vbCrLf)
-        Me.StatusBox.SelectionStart = Me.StatusBox.Text.Length
-        Me.StatusBox.ScrollToCaret()
+        Me.ErrorBox.AppendText(text & vbCrLf)
+        Me.ErrorBox.SelectionStart = Me.ErrorBox.Text.Length
+        Me.ErrorBox.ScrollToCaret()
 
     End Sub
 
@@ -481,14 +481,14 @@ Partial Public Class InstallerForm
     End Sub
 
     ''' <summary>
-    ''' Same marshalling as OnOutputReceived, for standard error into StatusBox.
+    ''' Same marshalling as OnOutputReceived, for standard error into ErrorBox.
     ''' </summary>
     Public Sub OnErrorReceived(ByVal sender As Object, ByVal e As System.Diagnostics.DataReceivedEventArgs)
 
         If Me.InvokeRequired Then
             Me.Invoke(ErrorWriter, e.Data)
         Else
-            AppendStatus(e.Data)
+            AppendError(e.Data)
         End If
 
     End Sub
@@ -527,7 +527,7 @@ Partial Public Class InstallerForm
                     ConfigFile.WriteValue(_configPath, "[migration]", "cms_to", yearTo)
 
                     Me.LogBox.Clear()
-                    Me.StatusBox.Clear()
+                    Me.ErrorBox.Clear()
                     Me.CurrentStepBox.Clear()
 
                     Me.ExecuteCommandPair(yearFrom, yearTo)
@@ -799,7 +799,7 @@ Partial Public Class InstallerForm
                 Me.CurrentStepBox.Text = "OK"
 
             Catch ex As Exception
-                Me.AppendStatus("Fehler: " & ex.Message)
+                Me.AppendError("Fehler: " & ex.Message)
             End Try
 
             ' Close and Dispose run only for an open connection.
@@ -842,7 +842,7 @@ Partial Public Class InstallerForm
         connection = New OdbcConnection
 
         Me.LogBox.Clear()
-        Me.StatusBox.Clear()
+        Me.ErrorBox.Clear()
         Me.CurrentStepBox.Clear()
 
         If connection.State <> System.Data.ConnectionState.Open Then
@@ -901,7 +901,7 @@ Partial Public Class InstallerForm
                 Me.CurrentStepBox.Text = "OK"
 
             Catch ex As Exception
-                Me.AppendStatus("Fehler: " & ex.Message)
+                Me.AppendError("Fehler: " & ex.Message)
             End Try
 
             If connection.State.ToString() = "Open" Then
@@ -942,7 +942,7 @@ Partial Public Class InstallerForm
         Dim pattern As New Regex("""([^""]+)"":.+?path=""(.+?(<datum_start>)[^""]*)""", options)
 
         Me.LogBox.Clear()
-        Me.StatusBox.Clear()
+        Me.ErrorBox.Clear()
         Me.CurrentStepBox.Clear()
 
         matches = pattern.Matches(content)
@@ -1070,7 +1070,7 @@ Partial Public Class InstallerForm
                 Me.CurrentStepBox.Text = "OK"
 
             Catch ex As Exception
-                Me.AppendStatus("Fehler: " & ex.Message)
+                Me.AppendError("Fehler: " & ex.Message)
             End Try
 
             If connection.State.ToString() = "Open" Then

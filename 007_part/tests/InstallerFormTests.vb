@@ -98,14 +98,14 @@ Public Class InstallerFormTests
         Dim library As String = _form.ConfigFileBox.Text
         _form.ConfigFileBox.Text = ""
         Click(_form.SqlTab, _form.Step3Button)
-        Assert.Equal("Kein Password angegeben!", _form.StatusBox.Text)
+        Assert.Equal("Kein Password angegeben!", _form.ErrorBox.Text)
         Assert.Equal("", _form.LogBox.Text)
 
         _form.ConfigFileBox.Text = library
         _form.PasswordBox.Text = "postgres"
         Click(_form.SqlTab, _form.Step3Button)
 
-        WaitFor(Function() _form.LogBox.Text.Contains("connected to postgres") And _form.StatusBox.Text.Contains("flow 'init_database' not run"))
+        WaitFor(Function() _form.LogBox.Text.Contains("connected to postgres") And _form.ErrorBox.Text.Contains("flow 'init_database' not run"))
         Assert.Contains("runPostgresQLfod: flow 'init_database'", _form.LogBox.Text)
     End Sub
 
@@ -117,7 +117,7 @@ Public Class InstallerFormTests
         Click(_form.SqlTab, _form.PrepareButton)
 
         ' The given psql command carries --encoding=UTF8, which psql does not know.
-        WaitFor(Function() _form.StatusBox.Text.Contains("unrecognized option '--encoding=UTF8'"))
+        WaitFor(Function() _form.ErrorBox.Text.Contains("unrecognized option '--encoding=UTF8'"))
         Assert.Contains("psql -d cms_dev -a -f /tf/cms_to_postgresql_schema.sql --encoding=UTF8", _form.LogBox.Text)
         Assert.True(_form.ApplyButton.Enabled)
     End Sub
@@ -141,7 +141,7 @@ Public Class InstallerFormTests
         Click(_form.FinalizeTab, _form.FinalizeButton)
 
         Assert.Equal("begin" & vbCrLf, _form.LogBox.Text)
-        Assert.Contains("syntax error", _form.StatusBox.Text)
+        Assert.Contains("syntax error", _form.ErrorBox.Text)
         Assert.Equal("", _form.CurrentStepBox.Text)
     End Sub
 
@@ -156,7 +156,7 @@ Public Class InstallerFormTests
         _form.YearFromBox.Text = "2019"
         Assert.Equal({"Sind Sie sicher?"}, Answer(Sub() Click(_form.GeneralTab, _form.ValidateYearsButton)))
         Assert.Equal("begin" & vbCrLf, _form.LogBox.Text)
-        Assert.Contains("syntax error", _form.StatusBox.Text)
+        Assert.Contains("syntax error", _form.ErrorBox.Text)
     End Sub
 
     <Fact>
@@ -233,7 +233,7 @@ Public Class InstallerFormTests
             Threading.Thread.Sleep(20)
             Application.DoEvents()
         Loop
-        Assert.True(condition(), _form.LogBox.Text & "|" & _form.StatusBox.Text)
+        Assert.True(condition(), _form.LogBox.Text & "|" & _form.ErrorBox.Text)
     End Sub
 
     Private Function Sample(ByVal name As String) As String
