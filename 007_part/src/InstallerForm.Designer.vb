@@ -35,9 +35,9 @@ Partial Class InstallerForm
         Me.DefaultFlowButton = New System.Windows.Forms.Button()
         Me.Step1Button = New System.Windows.Forms.Button()
         Me.Step2Button = New System.Windows.Forms.Button()
-        Me.ConfigFileBox = New System.Windows.Forms.TextBox()
-        Me.BrowseConfigButton = New System.Windows.Forms.Button()
-        Me.ConfigFileLabel = New System.Windows.Forms.Label()
+        Me.LibraryPathBox = New System.Windows.Forms.TextBox()
+        Me.BrowseLibraryButton = New System.Windows.Forms.Button()
+        Me.LibraryPathLabel = New System.Windows.Forms.Label()
         Me.InputPqButton = New System.Windows.Forms.Button()
         Me.LogBox = New System.Windows.Forms.TextBox()
         Me.LogLabel = New System.Windows.Forms.Label()
@@ -208,35 +208,35 @@ Partial Class InstallerForm
         Me.Step2Button.Text = "Ausführen (ins fod2c-Verzeichnis)"
         Me.Step2Button.UseVisualStyleBackColor = True
         '
-        'ConfigFileBox
+        'LibraryPathBox
         '
-        Me.ConfigFileBox.BackColor = System.Drawing.SystemColors.ButtonFace
-        Me.ConfigFileBox.Enabled = False
-        Me.ConfigFileBox.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ConfigFileBox.Location = New System.Drawing.Point(194, 37)
-        Me.ConfigFileBox.Name = "UPI_pq_input"
-        Me.ConfigFileBox.Size = New System.Drawing.Size(534, 22)
-        Me.ConfigFileBox.TabIndex = 16
+        Me.LibraryPathBox.BackColor = System.Drawing.SystemColors.ButtonFace
+        Me.LibraryPathBox.Enabled = False
+        Me.LibraryPathBox.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LibraryPathBox.Location = New System.Drawing.Point(194, 37)
+        Me.LibraryPathBox.Name = "UPI_pq_input"
+        Me.LibraryPathBox.Size = New System.Drawing.Size(534, 22)
+        Me.LibraryPathBox.TabIndex = 16
         '
-        'BrowseConfigButton
+        'BrowseLibraryButton
         '
-        Me.BrowseConfigButton.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.BrowseConfigButton.Location = New System.Drawing.Point(796, 29)
-        Me.BrowseConfigButton.Name = "Button2"
-        Me.BrowseConfigButton.Size = New System.Drawing.Size(134, 38)
-        Me.BrowseConfigButton.TabIndex = 9
-        Me.BrowseConfigButton.Text = "&durchsuchen ..."
-        Me.BrowseConfigButton.UseVisualStyleBackColor = True
+        Me.BrowseLibraryButton.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.BrowseLibraryButton.Location = New System.Drawing.Point(796, 29)
+        Me.BrowseLibraryButton.Name = "Button2"
+        Me.BrowseLibraryButton.Size = New System.Drawing.Size(134, 38)
+        Me.BrowseLibraryButton.TabIndex = 9
+        Me.BrowseLibraryButton.Text = "&durchsuchen ..."
+        Me.BrowseLibraryButton.UseVisualStyleBackColor = True
         '
-        'ConfigFileLabel
+        'LibraryPathLabel
         '
-        Me.ConfigFileLabel.AutoSize = True
-        Me.ConfigFileLabel.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
-        Me.ConfigFileLabel.Location = New System.Drawing.Point(40, 40)
-        Me.ConfigFileLabel.Name = "UPI_pq_text"
-        Me.ConfigFileLabel.Size = New System.Drawing.Size(122, 16)
-        Me.ConfigFileLabel.TabIndex = 18
-        Me.ConfigFileLabel.Text = "PostgreSQL-DLL:"
+        Me.LibraryPathLabel.AutoSize = True
+        Me.LibraryPathLabel.Font = New System.Drawing.Font("Tahoma", 9.75!, System.Drawing.FontStyle.Regular, System.Drawing.GraphicsUnit.Point, CType(0, Byte))
+        Me.LibraryPathLabel.Location = New System.Drawing.Point(40, 40)
+        Me.LibraryPathLabel.Name = "UPI_pq_text"
+        Me.LibraryPathLabel.Size = New System.Drawing.Size(122, 16)
+        Me.LibraryPathLabel.TabIndex = 18
+        Me.LibraryPathLabel.Text = "PostgreSQL-DLL:"
         '
         'InputPqButton
         '
@@ -714,9 +714,9 @@ Partial Class InstallerForm
         Me.SqlTab.Controls.Add(Me.Step2Button)
         Me.SqlTab.Controls.Add(Me.Step4Button)
         Me.SqlTab.Controls.Add(Me.Step3Button)
-        Me.SqlTab.Controls.Add(Me.BrowseConfigButton)
-        Me.SqlTab.Controls.Add(Me.ConfigFileBox)
-        Me.SqlTab.Controls.Add(Me.ConfigFileLabel)
+        Me.SqlTab.Controls.Add(Me.BrowseLibraryButton)
+        Me.SqlTab.Controls.Add(Me.LibraryPathBox)
+        Me.SqlTab.Controls.Add(Me.LibraryPathLabel)
         Me.SqlTab.Controls.Add(Me.DefaultFlowButton)
         Me.SqlTab.Controls.Add(Me.InputPqButton)
         Me.SqlTab.Location = New System.Drawing.Point(4, 25)
@@ -840,9 +840,9 @@ Partial Class InstallerForm
     Friend WithEvents DefaultFlowButton As System.Windows.Forms.Button
     Friend WithEvents Step1Button As System.Windows.Forms.Button
     Friend WithEvents Step2Button As System.Windows.Forms.Button
-    Friend WithEvents ConfigFileBox As System.Windows.Forms.TextBox
-    Friend WithEvents BrowseConfigButton As System.Windows.Forms.Button
-    Friend WithEvents ConfigFileLabel As System.Windows.Forms.Label
+    Friend WithEvents LibraryPathBox As System.Windows.Forms.TextBox
+    Friend WithEvents BrowseLibraryButton As System.Windows.Forms.Button
+    Friend WithEvents LibraryPathLabel As System.Windows.Forms.Label
     Friend WithEvents InputPqButton As System.Windows.Forms.Button
     Friend WithEvents LogBox As System.Windows.Forms.TextBox
     Friend WithEvents LogLabel As System.Windows.Forms.Label

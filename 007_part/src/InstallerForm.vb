@@ -6,7 +6,7 @@ Imports System.Text.RegularExpressions
 Partial Public Class InstallerForm
 
     ''' <summary>
-    ''' Filled by LoadConfigFile, one entry per ENV_ line. A later line with the same key overwrites
+    ''' Filled by LoadEnvironmentVariables, one entry per ENV_ line. A later line with the same key overwrites
     ''' an earlier one. Every process started by StartProcess gets these entries.
     ''' </summary>
     Private _environmentVariables As New Dictionary(Of String, String)
@@ -145,18 +145,18 @@ Partial Public Class InstallerForm
 
         End If
 
-        ConfigFileBox.Text = value
+        LibraryPathBox.Text = value
 
         RunButton.Enabled = TargetFolderBox.Text.Length > 0 And SourceFileBox.Text.Length > 0
         ' This needs the DLL path as well as both conditions for RunButton.
-        Me.InputPqButton.Enabled = ConfigFileBox.Text.Length > 0 And RunButton.Enabled
+        Me.InputPqButton.Enabled = LibraryPathBox.Text.Length > 0 And RunButton.Enabled
         Me.ValidateYearsButton.Enabled = True
 
         ' This runs before host and port are read from the configuration below, so the
         ' configuration values replace any FOD_POSTGRESQL_HOST and FOD_POSTGRESQL_PORT taken from
         ' this file.
-        If ConfigFileBox.Text.Length > 0 Then
-            Me.LoadConfigFile(ConfigFileBox.Text)
+        If LibraryPathBox.Text.Length > 0 Then
+            Me.LoadEnvironmentVariables(LibraryPathBox.Text)
         End If
 
         YearFromBox.Text = ConfigFile.ReadValue(_configPath, "[migration]", "cms_from", "2020")
@@ -201,7 +201,7 @@ Partial Public Class InstallerForm
 
     End Function
 
-    Private Function LoadConfigFile(ByVal fileName As String) As Boolean
+    Private Function LoadEnvironmentVariables(ByVal fileName As String) As Boolean
 
         Dim parts() As String
         Dim line As String
@@ -248,7 +248,7 @@ Partial Public Class InstallerForm
             TargetFolderBox.Text = Me.FolderDialog.SelectedPath
 
             Me.RunButton.Enabled = TargetFolderBox.Text.Length > 0 And SourceFileBox.Text.Length > 0
-            Me.InputPqButton.Enabled = ConfigFileBox.Text.Length > 0 And RunButton.Enabled
+            Me.InputPqButton.Enabled = LibraryPathBox.Text.Length > 0 And RunButton.Enabled
             Me.ValidateYearsButton.Enabled = Not System.IO.File.Exists(AppDomain.CurrentDomain.BaseDirectory & "\tf\cms_to_postgresql_pdi.bat") And Me.RunButton.Enabled
 
         End If
@@ -263,7 +263,7 @@ Partial Public Class InstallerForm
 
         ConfigFile.WriteValue(_configPath, "[fod]", "postgresql_path", TargetFolderBox.Text)
         ConfigFile.WriteValue(_configPath, "[fod]", "pdi_path", SourceFileBox.Text)
-        ConfigFile.WriteValue(_configPath, "[fod]", "postgresql80_path", ConfigFileBox.Text)
+        ConfigFile.WriteValue(_configPath, "[fod]", "postgresql80_path", LibraryPathBox.Text)
 
         ConfigFile.WriteValue(_configPath, "[database]", "database", Me.DatabaseNameBox.Text)
 
@@ -314,14 +314,14 @@ Partial Public Class InstallerForm
 
     End Sub
 
-    Private Sub BrowseConfigFile(ByVal sender As Object, ByVal e As EventArgs) Handles BrowseConfigButton.Click
+    Private Sub BrowseLibrary(ByVal sender As Object, ByVal e As EventArgs) Handles BrowseLibraryButton.Click
 
         Dim dialog As New OpenFileDialog
         Dim initialDirectory As String
         Dim result As System.Windows.Forms.DialogResult
 
-        If ConfigFileBox.Text.Length > 0 Then
-            initialDirectory = IO.Path.GetDirectoryName(ConfigFileBox.Text)
+        If LibraryPathBox.Text.Length > 0 Then
+            initialDirectory = IO.Path.GetDirectoryName(LibraryPathBox.Text)
         Else
             initialDirectory = AppDomain.CurrentDomain.BaseDirectory
         End If
@@ -338,10 +338,10 @@ Partial Public Class InstallerForm
 
         If result = System.Windows.Forms.DialogResult.OK Then
 
-            ConfigFileBox.Text = dialog.FileName
+            LibraryPathBox.Text = dialog.FileName
 
             Me.InputPqButton.Enabled = RunButton.Enabled
-            Me.LoadConfigFile(ConfigFileBox.Text)
+            Me.LoadEnvironmentVariables(LibraryPathBox.Text)
 
         End If
 
@@ -378,9 +378,9 @@ Partial Public Class InstallerForm
         ' returns False.
         If Me.PasswordBox.Text.Length > 0 Then
 
-            ' This needs a path in ConfigFileBox. The batch file and its working directory are located
+            ' This needs a path in LibraryPathBox. The batch file and its working directory are located
             ' relative to the folder of the selected DLL.
-            workingDirectory = System.IO.Path.GetDirectoryName(ConfigFileBox.Text) & "\tf\FODs"
+            workingDirectory = System.IO.Path.GetDirectoryName(LibraryPathBox.Text) & "\tf\FODs"
 
             Me.LogBox.Clear()
             Me.ErrorBox.Clear()

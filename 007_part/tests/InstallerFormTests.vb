@@ -69,7 +69,7 @@ Public Class InstallerFormTests
     Public Sub EditsAndCloseAreWrittenBack()
         Show()
         _form.DatabaseNameBox.Text = "cms_2021"
-        _form.ConfigFileBox.Text = "other.dll"
+        _form.LibraryPathBox.Text = "other.dll"
         _form.Close()
 
         Dim text As String = File.ReadAllText(Path.Combine(_dataRoot, "migration", "config.toml"))
@@ -95,13 +95,13 @@ Public Class InstallerFormTests
         ' HandleDmlFiles enables the step buttons; it stops at its hidden file name here.
         _form.Step3Button.Enabled = True
         ' With no library path set, the missing password is still what is reported.
-        Dim library As String = _form.ConfigFileBox.Text
-        _form.ConfigFileBox.Text = ""
+        Dim library As String = _form.LibraryPathBox.Text
+        _form.LibraryPathBox.Text = ""
         Click(_form.SqlTab, _form.Step3Button)
         Assert.Equal("Kein Password angegeben!", _form.ErrorBox.Text)
         Assert.Equal("", _form.LogBox.Text)
 
-        _form.ConfigFileBox.Text = library
+        _form.LibraryPathBox.Text = library
         _form.PasswordBox.Text = "postgres"
         Click(_form.SqlTab, _form.Step3Button)
 
