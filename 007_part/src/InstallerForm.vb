@@ -269,7 +269,7 @@ Partial Public Class InstallerForm
 
     End Sub
 
-    Private Sub RunInstaller(ByVal sender As Object, ByVal e As EventArgs) Handles RunButton.Click
+    Private Sub RunKitchen(ByVal sender As Object, ByVal e As EventArgs) Handles RunButton.Click
 
         Dim runner As New Process
         Dim startInfo As New ProcessStartInfo

@@ -1,6 +1,6 @@
 #!/usr/bin/env bash
 # Stand-in for Kitchen.bat, the command-line job runner of the data-integration tool that
-# 007_part's Kitchen button (InstallerForm.RunInstaller) starts; that tool is not on this machine.
+# 007_part's Kitchen button (InstallerForm.RunKitchen) starts; that tool is not on this machine.
 # It reads the arguments the window passes (/file:"job" -rep="a/b/;c/d/;password" /silent /norep
 # folder), reports each on standard output, and fails on standard error when the job is missing.
 # Place it (or a link to it) where the config's [fod] pdi_path points; it must stay executable.
