@@ -13,7 +13,7 @@ Partial Public Class InstallerForm
 
     Private _dataRoot As String
     Private _configPath As String
-    Private _savedTargetPath As Object
+    Private _serverPassword As Object
 
     ''' <summary>
     ''' Filled by LoadSqlStatements in key order; each entry has the form "name;schema".
@@ -87,9 +87,9 @@ Partial Public Class InstallerForm
         End If
 
         If ConfigFile.ReadValue(_configPath, "[database]", "password", "dev.user") = "dev.user" Then
-            _savedTargetPath = ConfigFile.ReadValue(_dataRoot, "[database]", "[database]", "dev.user")
-            ConfigFile.WriteValue(_configPath, "[database]", "password", CStr(_savedTargetPath))
-            ServerPasswordBox.Text = CStr(_savedTargetPath)
+            _serverPassword = ConfigFile.ReadValue(_dataRoot, "[database]", "[database]", "dev.user")
+            ConfigFile.WriteValue(_configPath, "[database]", "password", CStr(_serverPassword))
+            ServerPasswordBox.Text = CStr(_serverPassword)
         End If
 
         ' Setting the text fires SaveServerPassword, which writes the value straight back under
@@ -102,13 +102,13 @@ Partial Public Class InstallerForm
         ' load never runs.
         If ConfigFile.ReadValue(_dataRoot, "[database]", "database", "") = "postgres" Then
 
-            _savedTargetPath = ConfigFile.ReadValue(_configPath, "[database]", "password", "dev.user")
+            _serverPassword = ConfigFile.ReadValue(_configPath, "[database]", "password", "dev.user")
 
             message = "Um die Datenbank für das von Ihnen nicht genutzte DBM-System"
             message &= vbCrLf
             message &= "anzulegen, rufe die Datei tf\create_empty_postgres_db.bat auf!"
             message &= vbCrLf
-            message &= "Verwenden Sie Username 'nornevia' und Password '" & _savedTargetPath & "'." & vbCrLf
+            message &= "Verwenden Sie Username 'nornevia' und Password '" & _serverPassword & "'." & vbCrLf
             message &= "Datenbankname 'cms_dev' verwenden!"
 
             MsgBox(message)
