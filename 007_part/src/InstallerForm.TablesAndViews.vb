@@ -96,7 +96,7 @@ Partial Public NotInheritable Class InstallerForm
                 Else
 
                     'view
-                    Debug.WriteLine(StringTable.gu(1143026908) & myMatch.Groups(1).Value.ToString & StringTable.gu(1143026888) & myMatch.Groups(2).Value.ToString)
+                    Debug.WriteLine(StringTable.gu(1143026908) & myMatch.Groups(1).Value & StringTable.gu(1143026888) & myMatch.Groups(2).Value)
 
                 End If
 

@@ -13,7 +13,7 @@ Partial Public Class InstallerForm
 
     Private _dataRoot As String
     Private _configPath As String
-    Private _serverPassword As Object
+    Private _serverPassword As String
 
     ''' <summary>
     ''' Filled by LoadSqlStatements in key order; each entry has the form "name;schema".
@@ -88,8 +88,8 @@ Partial Public Class InstallerForm
 
         If ConfigFile.ReadValue(_configPath, "[database]", "password", "dev.user") = "dev.user" Then
             _serverPassword = ConfigFile.ReadValue(_dataRoot, "[database]", "[database]", "dev.user")
-            ConfigFile.WriteValue(_configPath, "[database]", "password", CStr(_serverPassword))
-            ServerPasswordBox.Text = CStr(_serverPassword)
+            ConfigFile.WriteValue(_configPath, "[database]", "password", _serverPassword)
+            ServerPasswordBox.Text = _serverPassword
         End If
 
         ' Setting the text fires SaveServerPassword, which writes the value straight back under
@@ -722,7 +722,7 @@ Partial Public Class InstallerForm
 
     End Sub
 
-    Private Function ExecuteCommandPair(ByVal first As Object, ByVal second As Object) As Boolean
+    Private Function ExecuteCommandPair(ByVal first As String, ByVal second As String) As Boolean
 
         Dim attempts As Integer
         Dim connection As OdbcConnection
@@ -775,11 +775,11 @@ Partial Public Class InstallerForm
 
             Try
 
-                ' first and second are Object; & turns them into strings before the ';' is added.
+                ' first and second each get their ';' before they go into the statements below.
                 first = first & ";"
                 second = second & ";"
 
-                sql = CStr("use " & first)
+                sql = "use " & first
 
                 command = New OdbcCommand(sql, connection)
 
@@ -787,7 +787,7 @@ Partial Public Class InstallerForm
                 box.Text = box.Text & "begin" & vbCrLf
                 command.ExecuteNonQuery()
 
-                sql = CStr("DROP SCHEMA IF EXISTS  " & second)
+                sql = "DROP SCHEMA IF EXISTS  " & second
 
                 command.CommandText = sql
 
@@ -803,7 +803,7 @@ Partial Public Class InstallerForm
             End Try
 
             ' Close and Dispose run only for an open connection.
-            If connection.State.ToString() = "Open" Then
+            If connection.State = System.Data.ConnectionState.Open Then
 
                 connection.Close()
                 connection.Dispose()
@@ -904,7 +904,7 @@ Partial Public Class InstallerForm
                 Me.AppendError("Fehler: " & ex.Message)
             End Try
 
-            If connection.State.ToString() = "Open" Then
+            If connection.State = System.Data.ConnectionState.Open Then
 
                 connection.Close()
                 connection.Dispose()
@@ -1073,7 +1073,7 @@ Partial Public Class InstallerForm
                 Me.AppendError("Fehler: " & ex.Message)
             End Try
 
-            If connection.State.ToString() = "Open" Then
+            If connection.State = System.Data.ConnectionState.Open Then
 
                 connection.Close()
                 connection.Dispose()
