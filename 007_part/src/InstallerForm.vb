@@ -273,7 +273,6 @@ Partial Public Class InstallerForm
 
         Dim runner As New Process
         Dim startInfo As New ProcessStartInfo
-        Dim baseDirectory As String = AppDomain.CurrentDomain.BaseDirectory
         Dim database As String
         Dim password As String = CredentialStore.Read(".db-password")
 
@@ -495,9 +494,6 @@ Partial Public Class InstallerForm
 
     Private Sub ValidateYears(ByVal sender As Object, ByVal e As EventArgs) Handles ValidateYearsButton.Click
 
-        Dim runner As New Process
-        Dim startInfo As New ProcessStartInfo
-        Dim baseDirectory As String = AppDomain.CurrentDomain.BaseDirectory
         Dim password As String = CredentialStore.Read(".db-password")
 
         Dim yearFrom As String
@@ -563,13 +559,12 @@ Partial Public Class InstallerForm
 
     ''' <summary>
     ''' Exited is raised on a thread-pool thread because no SynchronizingObject is set. Invoke
-    ''' passes the array elements as the arguments of SetCurrentStep.
+    ''' passes the text on as the argument of SetCurrentStep.
     ''' </summary>
     Private Sub OnProcessExited(ByVal sender As Object, ByVal e As EventArgs)
 
         If Me.InvokeRequired Then
-            Dim arguments As String() = New String() {"Tool 'kitchen' freigegeben!"}
-            Me.Invoke(New System.Action(Of String)(AddressOf SetCurrentStep), arguments)
+            Me.Invoke(New System.Action(Of String)(AddressOf SetCurrentStep), "Tool 'kitchen' freigegeben!")
         Else
             SetCurrentStep("Tool 'kitchen' freigegeben!")
         End If
@@ -730,7 +725,6 @@ Partial Public Class InstallerForm
         Dim password As String = String.Empty
         Dim sql As String
         Dim command As OdbcCommand
-        Dim box As TextBox
         Dim errorText As String
 
         Dim driver As String = "{PostgreSQL UNICODE(x64)}"
@@ -783,16 +777,14 @@ Partial Public Class InstallerForm
 
                 command = New OdbcCommand(sql, connection)
 
-                box = Me.LogBox
-                box.Text = box.Text & "begin" & vbCrLf
+                Me.LogBox.Text &= "begin" & vbCrLf
                 command.ExecuteNonQuery()
 
                 sql = "DROP SCHEMA IF EXISTS  " & second
 
                 command.CommandText = sql
 
-                box = Me.LogBox
-                box.Text = box.Text & "commit" & vbCrLf
+                Me.LogBox.Text &= "commit" & vbCrLf
 
                 command.ExecuteNonQuery()
 
@@ -831,7 +823,6 @@ Partial Public Class InstallerForm
         Dim parts() As String
         Dim statement As String
         Dim sql As String
-        Dim box As TextBox
 
         Dim driver As String = "{PostgreSQL UNICODE(x64)}"
         Dim user As String = "postgres"
@@ -892,8 +883,7 @@ Partial Public Class InstallerForm
 
                     command.CommandText = sql
 
-                    box = Me.LogBox
-                    box.Text = box.Text & vbTab & "drop schema " & sourceName & " from " & schema & vbCrLf
+                    Me.LogBox.Text &= vbTab & "drop schema " & sourceName & " from " & schema & vbCrLf
                     command.ExecuteNonQuery()
 
                 Next
@@ -933,7 +923,6 @@ Partial Public Class InstallerForm
         content = System.IO.File.ReadAllText(fileName)
 
         Dim matches As MatchCollection
-        Dim box As TextBox
         Dim entryName As String
         Dim entry As System.Text.RegularExpressions.Match
 
@@ -970,15 +959,13 @@ Partial Public Class InstallerForm
                 ' The third test matches whenever either of the first two does, so any occurrence
                 ' of #logtxt" marks the file.
                 If content.IndexOf("#logtxt"" level") > -1 Or content.IndexOf("#logtxt"" append") > -1 Or content.IndexOf("#logtxt""") > -1 Then
-                    box = Me.LogBox
-                    box.Text = box.Text & entryName & ": AK wird in Datei '" & fileName & "' geWABt." & vbCrLf
+                    Me.LogBox.Text &= entryName & ": AK wird in Datei '" & fileName & "' geWABt." & vbCrLf
                 End If
 
                 ' This test is independent of the one above, so both lines can be logged for the
                 ' same file.
                 If content.IndexOf("<datum_start>") > -1 Then
-                    box = Me.LogBox
-                    box.Text = box.Text & entryName & ": AK wird in Datei '" & fileName & "' NICHT geWABt!" & vbCrLf
+                    Me.LogBox.Text &= entryName & ": AK wird in Datei '" & fileName & "' NICHT geWABt!" & vbCrLf
                 End If
 
             Next
@@ -994,7 +981,6 @@ Partial Public Class InstallerForm
         Dim connected As Boolean
         Dim sql As String
         Dim command As OdbcCommand
-        Dim box As TextBox
         Dim password As String = String.Empty
         Dim errorText As String
 
@@ -1041,16 +1027,14 @@ Partial Public Class InstallerForm
 
                 command = New OdbcCommand(sql, connection)
 
-                box = Me.LogBox
-                box.Text = box.Text & "begin" & vbCrLf
+                Me.LogBox.Text &= "begin" & vbCrLf
                 command.ExecuteNonQuery()
 
                 sql = "DROP SCHEMA IF EXISTS  ein_ig cascade"
 
                 command.CommandText = sql
 
-                box = Me.LogBox
-                box.Text = box.Text & "commit" & vbCrLf
+                Me.LogBox.Text &= "commit" & vbCrLf
 
                 command.ExecuteNonQuery()
 
@@ -1062,8 +1046,7 @@ Partial Public Class InstallerForm
 
                 command.CommandText = sql
 
-                box = Me.LogBox
-                box.Text = box.Text & "bla" & vbCrLf
+                Me.LogBox.Text &= "bla" & vbCrLf
 
                 command.ExecuteNonQuery()
 
