@@ -52,7 +52,7 @@ Partial Public NotInheritable Class InstallerForm
             Next
 
             Dim tablename As String
-            Dim filter As String
+            Dim filepath As String
 
             For Each myMatch As Match In matches
 
@@ -74,18 +74,18 @@ Partial Public NotInheritable Class InstallerForm
 
                     Else
 
-                        filter = TargetFolderBox.Text & StringTable.gu(1143027456) & myMatch.Groups(2).Value & StringTable.gu(1143027532)
-                        filetext = IO.File.ReadAllText(filter)
+                        filepath = TargetFolderBox.Text & StringTable.gu(1143027456) & myMatch.Groups(2).Value & StringTable.gu(1143027532)
+                        filetext = IO.File.ReadAllText(filepath)
 
                         filetext = filetext.Replace(StringTable.gu(1143027575), StringTable.gu(1143027553))
 
-                        filter = TargetFolderBox.Text & StringTable.gu(1143027456) & myMatch.Groups(2).Value & StringTable.gu(1143027563)
+                        filepath = TargetFolderBox.Text & StringTable.gu(1143027456) & myMatch.Groups(2).Value & StringTable.gu(1143027563)
 
-                        If System.IO.File.Exists(filter) Then
-                            System.IO.File.Delete(filter)
+                        If System.IO.File.Exists(filepath) Then
+                            System.IO.File.Delete(filepath)
                         End If
 
-                        System.IO.File.WriteAllText(filter,
+                        System.IO.File.WriteAllText(filepath,
                                                     filetext)
 
                         regextext = regextext & StringTable.gu(1143027685) & tablename & StringTable.gu(1143027474) & TargetFolderBox.Text _
@@ -156,7 +156,7 @@ Partial Public NotInheritable Class InstallerForm
 
         Dim reg As New Regex(StringTable.gu(1143026760), matchstyle)
         ' Case-insensitive, like the key check below, which lowercases the body.
-        Dim regvb As New Regex(StringTable.gu(1143027096), RegexOptions.IgnoreCase)
+        Dim keyRegex As New Regex(StringTable.gu(1143027096), RegexOptions.IgnoreCase)
 
         matchtext = IO.File.ReadAllText(TargetFolderBox.Text _
                                         & StringTable.gu(1143027628))
@@ -188,17 +188,17 @@ Partial Public NotInheritable Class InstallerForm
                 file_lines(ii) = StringTable.gu(1143027662) & file_lines(ii).ToLower & StringTable.gu(1143027662)
             Next
 
-            Dim pk As String ' table name
+            Dim tablename As String ' table name
 
             Dim has_PK As Boolean
 
             Dim column_pk As String
-            Dim regvborg As Match
+            Dim keyMatch As Match
 
             For Each myMatch As Match In matches
 
                 ' The name is lowercased to match the lowercased list entries.
-                pk = myMatch.Groups(2).Value.ToLower
+                tablename = myMatch.Groups(2).Value.ToLower
 
                 body = myMatch.Groups(1).Value
 
@@ -211,7 +211,7 @@ Partial Public NotInheritable Class InstallerForm
                 ' yes - its a table
                 ' no - its a view
 
-                If Array.IndexOf(file_lines, StringTable.gu(1143027662) & pk & StringTable.gu(1143027662)) > -1 Then
+                If Array.IndexOf(file_lines, StringTable.gu(1143027662) & tablename & StringTable.gu(1143027662)) > -1 Then
 
                     If body.ToLower.Contains(StringTable.gu(1143027106)) Then
 
@@ -219,10 +219,10 @@ Partial Public NotInheritable Class InstallerForm
                         ' The key column is read before the replacements below change the body. If
                         ' this match fails, has_PK stays True and the key text is built with an
                         ' empty column.
-                        regvborg = regvb.Match(body)
+                        keyMatch = keyRegex.Match(body)
 
-                        If regvborg.Success Then
-                            column_pk = regvborg.Groups(1).Value
+                        If keyMatch.Success Then
+                            column_pk = keyMatch.Groups(1).Value
                         End If
 
                         regextext = StringTable.gu(1143027167)
@@ -233,43 +233,43 @@ Partial Public NotInheritable Class InstallerForm
 
                     ' Table-specific rewrites run before the shared cleanup below, which works on
                     ' their result. Several names share one pattern.
-                    If pk = StringTable.gu(1143027035) Then
+                    If tablename = StringTable.gu(1143027035) Then
                         regextext = StringTable.gu(1143027018)
                         body = Regex.Replace(body, regextext, StringTable.gu(1143027071), matchstyle)
                     End If
-                    If pk = StringTable.gu(1143028206) Then
+                    If tablename = StringTable.gu(1143028206) Then
                         regextext = StringTable.gu(1143026322)
                         body = Regex.Replace(body, regextext, StringTable.gu(1143026312), matchstyle)
                     End If
-                    If pk = StringTable.gu(1143026364) Then
+                    If tablename = StringTable.gu(1143026364) Then
                         regextext = StringTable.gu(1143026342)
                         body = Regex.Replace(body, regextext, StringTable.gu(1143026395), matchstyle)
                     End If
-                    If pk = StringTable.gu(1143026382) Then
+                    If tablename = StringTable.gu(1143026382) Then
                         regextext = StringTable.gu(1143026342)
                         body = Regex.Replace(body, regextext, StringTable.gu(1143026395), matchstyle)
                     End If
-                    If pk = StringTable.gu(1143026402) Then
+                    If tablename = StringTable.gu(1143026402) Then
                         regextext = StringTable.gu(1143027018)
                         body = Regex.Replace(body, regextext, StringTable.gu(1143027071), matchstyle)
                     End If
-                    If pk = StringTable.gu(1143026206) Then
+                    If tablename = StringTable.gu(1143026206) Then
                         regextext = StringTable.gu(1143026226)
                         body = Regex.Replace(body, regextext, StringTable.gu(1143026260), matchstyle)
                     End If
-                    If pk = StringTable.gu(1143026247) Then
+                    If tablename = StringTable.gu(1143026247) Then
                         regextext = StringTable.gu(1143026293)
                         body = Regex.Replace(body, regextext, StringTable.gu(1143026260), matchstyle)
                     End If
-                    If pk = StringTable.gu(1143028210) Then
+                    If tablename = StringTable.gu(1143028210) Then
                         regextext = StringTable.gu(1143026282)
                         body = Regex.Replace(body, regextext, StringTable.gu(1143026590), matchstyle)
                     End If
-                    If pk = StringTable.gu(1143026609) Then
+                    If tablename = StringTable.gu(1143026609) Then
                         regextext = StringTable.gu(1143026600)
                         body = Regex.Replace(body, regextext, StringTable.gu(1143026653), matchstyle)
                     End If
-                    If pk = StringTable.gu(1143026672) Then
+                    If tablename = StringTable.gu(1143026672) Then
                         regextext = StringTable.gu(1143027018)
                         body = Regex.Replace(body, regextext, StringTable.gu(1143026668), matchstyle)
                     End If
@@ -309,24 +309,24 @@ Partial Public NotInheritable Class InstallerForm
                     regextext = StringTable.gu(1143025979)
                     ' The table name is put into the body here, after all cleanup, so the cleanup
                     ' patterns never see it.
-                    body = Regex.Replace(body, regextext, StringTable.gu(1143025964) & pk & StringTable.gu(1143027908), matchstyle)
+                    body = Regex.Replace(body, regextext, StringTable.gu(1143025964) & tablename & StringTable.gu(1143027908), matchstyle)
 
                     ' Tables are appended in the order they were matched in the statement file.
                     text_create_table = text_create_table & body & StringTable.gu(1143026010)
-                    text_create_table = text_create_table & StringTable.gu(1143025988) & pk & StringTable.gu(1143026046)
+                    text_create_table = text_create_table & StringTable.gu(1143025988) & tablename & StringTable.gu(1143026046)
 
                     If has_PK Then
 
-                        text_with_pk_seq = text_with_pk_seq & StringTable.gu(1143025310) & pk.ToLower & StringTable.gu(1143025332) _
+                        text_with_pk_seq = text_with_pk_seq & StringTable.gu(1143025310) & tablename.ToLower & StringTable.gu(1143025332) _
                                     & column_pk.ToLower & StringTable.gu(1143025340) & column_pk.ToLower _
-                                    & StringTable.gu(1143025366) & pk.ToLower & StringTable.gu(1143025348)
+                                    & StringTable.gu(1143025366) & tablename.ToLower & StringTable.gu(1143025348)
 
                     End If
 
                 Else
 
                     'view
-                    Debug.WriteLine(StringTable.gu(1143026908) & pk & StringTable.gu(1143027908))
+                    Debug.WriteLine(StringTable.gu(1143026908) & tablename & StringTable.gu(1143027908))
 
                 End If
 
