@@ -118,7 +118,7 @@ Public NotInheritable Class IniReader
     Public Shared Function ReadIniValue(ByVal str As String, ByVal aC1 As String, ByVal aC2 As String, ByVal aC As String) As String
         Dim sb As New System.Text.StringBuilder(500)
         Dim compLen As Integer
-        compLen = IniNative.DeCompress(aC1, aC2, "", sb, sb.Capacity, str)
+        compLen = IniNative.GetPrivateProfileString(aC1, aC2, "", sb, sb.Capacity, str)
         Dim res As String = sb.ToString()
         If Len(res) = 0 Then res = aC
         Return res
@@ -128,7 +128,7 @@ Public NotInheritable Class IniReader
         Try
             Dim compLen As Integer
             ' Returns False only when this call throws. compLen is never checked.
-            compLen = IniNative.DeCompress(aC1, aC2, aC, str)
+            compLen = IniNative.WritePrivateProfileString(aC1, aC2, aC, str)
             ret = True
         Catch ex As Exception
             ret = False

@@ -2,7 +2,7 @@ Imports System.IO
 
 Public Class IniTests
     ''' <summary>
-    ''' IniReader's write and read go through IniNative.DeCompress to the kernel32 stand-in; a key
+    ''' IniReader's write and read go through IniNative's kernel32 calls to the stand-in; a key
     ''' that is not there gives the caller's default.
     ''' </summary>
     <Fact>
