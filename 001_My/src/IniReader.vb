@@ -1,22 +1,20 @@
 Public NotInheritable Class IniReader
     ''' <summary>
-    ''' Reads into a 500-character buffer. An empty result returns aC, so a missing key and an empty
-    ''' value both give aC.
+    ''' Reads into a 500-character buffer. An empty result returns defaultValue, so a missing key and
+    ''' an empty value both give defaultValue.
     ''' </summary>
-    Public Shared Function ReadIniValue(ByVal str As String, ByVal aC1 As String, ByVal aC2 As String, ByVal aC As String) As String
+    Public Shared Function ReadIniValue(ByVal fileName As String, ByVal section As String, ByVal key As String, ByVal defaultValue As String) As String
         Dim sb As New System.Text.StringBuilder(500)
-        Dim compLen As Integer
-        compLen = IniNative.GetPrivateProfileString(aC1, aC2, "", sb, sb.Capacity, str)
+        IniNative.GetPrivateProfileString(section, key, "", sb, sb.Capacity, fileName)
         Dim res As String = sb.ToString()
-        If Len(res) = 0 Then res = aC
+        If Len(res) = 0 Then res = defaultValue
         Return res
     End Function
-    Public Shared Function TryReadIniValue(ByVal str As String, ByVal aC1 As String, ByVal aC2 As String, ByVal aC As String) As Boolean
+    Public Shared Function TryWriteIniValue(ByVal fileName As String, ByVal section As String, ByVal key As String, ByVal value As String) As Boolean
         Dim ret As Boolean
         Try
-            Dim compLen As Integer
-            ' Returns False only when this call throws. compLen is never checked.
-            compLen = IniNative.WritePrivateProfileString(aC1, aC2, aC, str)
+            ' Returns False only when this call throws. Its return value is never checked.
+            IniNative.WritePrivateProfileString(section, key, value, fileName)
             ret = True
         Catch ex As Exception
             ret = False
@@ -24,23 +22,23 @@ Public NotInheritable Class IniReader
         Return ret
     End Function
     ''' <summary>
-    ''' Moves each character across the 128 boundary, so 65 becomes 193 and 193 becomes 65. aC is
+    ''' Moves each character across the 128 boundary, so 65 becomes 193 and 193 becomes 65. text is
     ''' passed ByVal, so the caller's string is left unchanged.
     ''' </summary>
-    Public Shared Function FlipHighBit(ByVal aC As String) As String
-        Dim ak As String = String.Empty
+    Public Shared Function FlipHighBit(ByVal text As String) As String
+        Dim code As String = String.Empty
         Dim i, length As Integer
         'dit is meer een encryptie dan een compressie
-        length = Len(aC)
+        length = Len(text)
         For i = 1 To length
-            If Asc(Mid(aC, i, 1)) < 128 Then
-                ak = Asc(Mid(aC, i, 1)) + 128
-            ElseIf Asc(Mid(aC, i, 1)) > 128 Then
-                ak = Asc(Mid(aC, i, 1)) - 128
+            If Asc(Mid(text, i, 1)) < 128 Then
+                code = Asc(Mid(text, i, 1)) + 128
+            ElseIf Asc(Mid(text, i, 1)) > 128 Then
+                code = Asc(Mid(text, i, 1)) - 128
             End If
             ' The Mid statement overwrites the character in place in the local copy.
-            Mid(aC, i, 1) = Chr(CInt(ak))
+            Mid(text, i, 1) = Chr(CInt(code))
         Next i
-        Return aC
+        Return text
     End Function
 End Class

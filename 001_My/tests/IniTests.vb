@@ -9,7 +9,7 @@ Public Class IniTests
     Public Sub WritesThenReadsBackAndFallsBackToDefault()
         Dim file As String = Path.Combine(Path.GetTempPath(), Guid.NewGuid().ToString("N") & ".ini")
         Try
-            Assert.True(IniReader.TryReadIniValue(file, "Database", "Server", "pg01"))
+            Assert.True(IniReader.TryWriteIniValue(file, "Database", "Server", "pg01"))
             Assert.Contains("Server=pg01", IO.File.ReadAllText(file))
             Assert.Equal("pg01", IniReader.ReadIniValue(file, "Database", "Server", "none"))
             Assert.Equal("none", IniReader.ReadIniValue(file, "Database", "Port", "none"))
