@@ -22,104 +22,104 @@ Partial Public NotInheritable Class DebtorDataAccess
 
     End Function
 
-    Private Function pi(as_EntityId As Long) As BankAccountRequest
+    Private Function ReadBankAccountRequest(as_EntityId As Long) As BankAccountRequest
 
-        pi = New BankAccountRequest
+        ReadBankAccountRequest = New BankAccountRequest
         If FillCaseTable("loan_case", "SELECT has_co_debtor, bank_account_number, bank_account_owner, license_plate, vin_number FROM loan_case WHERE case_id = ?", as_EntityId) Then
-            pi.hasCoDebtor = GetRowValue(Of Boolean)("loan_case", "has_co_debtor", 0)
-            pi.bankAccountNumber = GetRowText("loan_case", "bank_account_number", 0, Nothing)
-            pi.bankAccountOwner = GetRowText("loan_case", "bank_account_owner", 0, Nothing)
-            pi.licensePlate = GetRowText("loan_case", "license_plate", 0, Nothing)
-            pi.vinNumber = GetRowText("loan_case", "vin_number", 0, String.Empty)
+            ReadBankAccountRequest.hasCoDebtor = GetRowValue(Of Boolean)("loan_case", "has_co_debtor", 0)
+            ReadBankAccountRequest.bankAccountNumber = GetRowText("loan_case", "bank_account_number", 0, Nothing)
+            ReadBankAccountRequest.bankAccountOwner = GetRowText("loan_case", "bank_account_owner", 0, Nothing)
+            ReadBankAccountRequest.licensePlate = GetRowText("loan_case", "license_plate", 0, Nothing)
+            ReadBankAccountRequest.vinNumber = GetRowText("loan_case", "vin_number", 0, String.Empty)
         End If
-        Return pi
+        Return ReadBankAccountRequest
 
     End Function
 
-    Private Function pi(as_EntityId As Long, ai_Applicant As Integer) As ContactDetails
+    Private Function ReadContactDetails(as_EntityId As Long, ai_Applicant As Integer) As ContactDetails
 
-        pi = New ContactDetails
+        ReadContactDetails = New ContactDetails
         If FillCaseTable("applicant", "SELECT gender, prefix, name, first_name, email, phone FROM applicant WHERE case_id = ? AND seq_no = ?", as_EntityId, ai_Applicant) Then
-            pi.gender = GetRowText("applicant", "gender", 0, Nothing)
-            pi.prefix = GetRowText("applicant", "prefix", 0, Nothing)
-            pi.name = GetRowText("applicant", "name", 0, Nothing)
-            pi.firstName = GetRowText("applicant", "first_name", 0, Nothing)
-            pi.email = GetRowText("applicant", "email", 0, Nothing)
-            pi.phone = GetRowText("applicant", "phone", 0, Nothing)
+            ReadContactDetails.gender = GetRowText("applicant", "gender", 0, Nothing)
+            ReadContactDetails.prefix = GetRowText("applicant", "prefix", 0, Nothing)
+            ReadContactDetails.name = GetRowText("applicant", "name", 0, Nothing)
+            ReadContactDetails.firstName = GetRowText("applicant", "first_name", 0, Nothing)
+            ReadContactDetails.email = GetRowText("applicant", "email", 0, Nothing)
+            ReadContactDetails.phone = GetRowText("applicant", "phone", 0, Nothing)
         End If
-        Return pi
+        Return ReadContactDetails
 
     End Function
 
-    Private Function sk(as_EntityId As Long, ai_Applicant As Integer) As DebtorRecord
+    Private Function ReadDebtorRecord(as_EntityId As Long, ai_Applicant As Integer) As DebtorRecord
 
-        sk = New DebtorRecord
+        ReadDebtorRecord = New DebtorRecord
         If FillCaseTable("applicant", "SELECT * FROM applicant WHERE case_id = ? AND seq_no = ?", as_EntityId, ai_Applicant) Then
-            sk.civilStatus = GetRowText("applicant", "civil_status", 0, Nothing)
-            sk.nationality = GetRowText("applicant", "nationality", 0, Nothing)
-            sk.idCardType = GetRowText("applicant", "id_card_type", 0, Nothing)
-            sk.idCardNumber = GetRowText("applicant", "id_card_number", 0, Nothing)
-            sk.idCardExpeditionDate = GetRowDate("applicant", "id_card_expedition_date", 0, Nothing)
-            sk.idCardExpirationDate = GetRowDate("applicant", "id_card_expiration_date", 0, Nothing)
-            sk.idCardExpeditionPlace = GetRowText("applicant", "id_card_expedition_place", 0, Nothing)
-            sk.birthDate = GetRowDate("applicant", "birth_date", 0, Nothing)
-            sk.birthPlace = GetRowText("applicant", "birth_place", 0, Nothing)
-            sk.debtorType = GetRowText("applicant", "debtor_type", 0, Nothing)
-            sk.languageCode = GetRowText("applicant", "language_code", 0, Nothing)
-            sk.address = New PostalAddress
-            sk.address.street = GetRowText("applicant", "street", 0, Nothing)
-            sk.address.number = GetRowText("applicant", "house_number", 0, Nothing)
-            sk.address.mailbox = GetRowValue(Of Object)("applicant", "mailbox", 0)
-            sk.address.zip = GetRowText("applicant", "zip", 0, Nothing)
-            sk.address.locality = GetRowText("applicant", "locality", 0, Nothing)
-            sk.address.countryCode = GetRowText("applicant", "country_code", 0, Nothing)
-            sk.dateSinceAtCurrentAddress = GetRowDate("applicant", "date_since_at_current_address", 0, Nothing)
+            ReadDebtorRecord.civilStatus = GetRowText("applicant", "civil_status", 0, Nothing)
+            ReadDebtorRecord.nationality = GetRowText("applicant", "nationality", 0, Nothing)
+            ReadDebtorRecord.idCardType = GetRowText("applicant", "id_card_type", 0, Nothing)
+            ReadDebtorRecord.idCardNumber = GetRowText("applicant", "id_card_number", 0, Nothing)
+            ReadDebtorRecord.idCardExpeditionDate = GetRowDate("applicant", "id_card_expedition_date", 0, Nothing)
+            ReadDebtorRecord.idCardExpirationDate = GetRowDate("applicant", "id_card_expiration_date", 0, Nothing)
+            ReadDebtorRecord.idCardExpeditionPlace = GetRowText("applicant", "id_card_expedition_place", 0, Nothing)
+            ReadDebtorRecord.birthDate = GetRowDate("applicant", "birth_date", 0, Nothing)
+            ReadDebtorRecord.birthPlace = GetRowText("applicant", "birth_place", 0, Nothing)
+            ReadDebtorRecord.debtorType = GetRowText("applicant", "debtor_type", 0, Nothing)
+            ReadDebtorRecord.languageCode = GetRowText("applicant", "language_code", 0, Nothing)
+            ReadDebtorRecord.address = New PostalAddress
+            ReadDebtorRecord.address.street = GetRowText("applicant", "street", 0, Nothing)
+            ReadDebtorRecord.address.number = GetRowText("applicant", "house_number", 0, Nothing)
+            ReadDebtorRecord.address.mailbox = GetRowValue(Of Object)("applicant", "mailbox", 0)
+            ReadDebtorRecord.address.zip = GetRowText("applicant", "zip", 0, Nothing)
+            ReadDebtorRecord.address.locality = GetRowText("applicant", "locality", 0, Nothing)
+            ReadDebtorRecord.address.countryCode = GetRowText("applicant", "country_code", 0, Nothing)
+            ReadDebtorRecord.dateSinceAtCurrentAddress = GetRowDate("applicant", "date_since_at_current_address", 0, Nothing)
         End If
-        Return sk
+        Return ReadDebtorRecord
 
     End Function
 
-    Private Function sl(as_EntityId As Long, ai_Applicant As Integer) As ProfessionalDetails
+    Private Function ReadProfessionalDetails(as_EntityId As Long, ai_Applicant As Integer) As ProfessionalDetails
 
-        sl = New ProfessionalDetails
+        ReadProfessionalDetails = New ProfessionalDetails
         If FillCaseTable("applicant", "SELECT profession FROM applicant WHERE case_id = ? AND seq_no = ?", as_EntityId, ai_Applicant) Then
-            sl.profession = GetRowText("applicant", "profession", 0, Nothing)
+            ReadProfessionalDetails.profession = GetRowText("applicant", "profession", 0, Nothing)
         End If
-        Return sl
+        Return ReadProfessionalDetails
 
     End Function
 
-    Private Function sm(as_EntityId As Long, ai_Applicant As Integer) As FinancialProfile
+    Private Function ReadFinancialProfile(as_EntityId As Long, ai_Applicant As Integer) As FinancialProfile
 
-        sm = New FinancialProfile
+        ReadFinancialProfile = New FinancialProfile
         If FillCaseTable("applicant_finance", "SELECT * FROM applicant_finance WHERE case_id = ? AND seq_no = ?", as_EntityId, ai_Applicant) Then
-            sm.salary = GetRowValue(Of Integer)("applicant_finance", "salary", 0)
-            sm.otherIncomes = GetRowValue(Of Integer)("applicant_finance", "other_incomes", 0)
-            sm.childrenCount = GetRowValue(Of Object)("applicant_finance", "children_count", 0)
-            sm.propertyOwnerType = GetRowText("applicant_finance", "property_owner_type", 0, Nothing)
-            sm.rent = GetRowValue(Of Object)("applicant_finance", "rent", 0)
-            sm.mortgage = GetRowValue(Of Object)("applicant_finance", "mortgage", 0)
-            sm.rentAllowance = GetRowValue(Of Object)("applicant_finance", "rent_allowance", 0)
-            sm.alimonyChild = GetRowValue(Of Object)("applicant_finance", "alimony_child", 0)
-            sm.alimony = GetRowValue(Of Object)("applicant_finance", "alimony", 0)
-            sm.hasDuoLoan = GetRowValue(Of Boolean)("applicant_finance", "has_duo_loan", 0)
-            sm.startDateDuoLoan = GetRowDate("applicant_finance", "start_date_duo_loan", 0, Nothing)
-            sm.statusDuoLoan = GetRowText("applicant_finance", "status_duo_loan", 0, Nothing)
-            sm.amountDuoLoan = GetRowValue(Of Object)("applicant_finance", "amount_duo_loan", 0)
-            sm.installmentDuoLoan = GetRowValue(Of Object)("applicant_finance", "installment_duo_loan", 0)
-            sm.childCare = GetRowValue(Of Object)("applicant_finance", "child_care", 0)
-            sm.childCareAllowance = GetRowValue(Of Object)("applicant_finance", "child_care_allowance", 0)
-            sm.otherCosts = GetRowValue(Of Object)("applicant_finance", "other_costs", 0)
-            sm.otherCostsCode = GetRowValue(Of Object)("applicant_finance", "other_costs_code", 0)
-            sm.otherCostsDescription = GetRowValue(Of Object)("applicant_finance", "other_costs_description", 0)
-            sm.hasPension = GetRowValue(Of Boolean)("applicant_finance", "has_pension", 0)
-            sm.hasThirteenthMonth = GetRowValue(Of Boolean)("applicant_finance", "has_thirteenth_month", 0)
-            sm.hasOtherIncome = GetRowValue(Of Boolean)("applicant_finance", "has_other_income", 0)
-            sm.boardLodgingFee = GetRowValue(Of Object)("applicant_finance", "board_lodging_fee", 0)
-            sm.comments = GetRowText("applicant_finance", "comments", 0, Nothing)
+            ReadFinancialProfile.salary = GetRowValue(Of Integer)("applicant_finance", "salary", 0)
+            ReadFinancialProfile.otherIncomes = GetRowValue(Of Integer)("applicant_finance", "other_incomes", 0)
+            ReadFinancialProfile.childrenCount = GetRowValue(Of Object)("applicant_finance", "children_count", 0)
+            ReadFinancialProfile.propertyOwnerType = GetRowText("applicant_finance", "property_owner_type", 0, Nothing)
+            ReadFinancialProfile.rent = GetRowValue(Of Object)("applicant_finance", "rent", 0)
+            ReadFinancialProfile.mortgage = GetRowValue(Of Object)("applicant_finance", "mortgage", 0)
+            ReadFinancialProfile.rentAllowance = GetRowValue(Of Object)("applicant_finance", "rent_allowance", 0)
+            ReadFinancialProfile.alimonyChild = GetRowValue(Of Object)("applicant_finance", "alimony_child", 0)
+            ReadFinancialProfile.alimony = GetRowValue(Of Object)("applicant_finance", "alimony", 0)
+            ReadFinancialProfile.hasDuoLoan = GetRowValue(Of Boolean)("applicant_finance", "has_duo_loan", 0)
+            ReadFinancialProfile.startDateDuoLoan = GetRowDate("applicant_finance", "start_date_duo_loan", 0, Nothing)
+            ReadFinancialProfile.statusDuoLoan = GetRowText("applicant_finance", "status_duo_loan", 0, Nothing)
+            ReadFinancialProfile.amountDuoLoan = GetRowValue(Of Object)("applicant_finance", "amount_duo_loan", 0)
+            ReadFinancialProfile.installmentDuoLoan = GetRowValue(Of Object)("applicant_finance", "installment_duo_loan", 0)
+            ReadFinancialProfile.childCare = GetRowValue(Of Object)("applicant_finance", "child_care", 0)
+            ReadFinancialProfile.childCareAllowance = GetRowValue(Of Object)("applicant_finance", "child_care_allowance", 0)
+            ReadFinancialProfile.otherCosts = GetRowValue(Of Object)("applicant_finance", "other_costs", 0)
+            ReadFinancialProfile.otherCostsCode = GetRowValue(Of Object)("applicant_finance", "other_costs_code", 0)
+            ReadFinancialProfile.otherCostsDescription = GetRowValue(Of Object)("applicant_finance", "other_costs_description", 0)
+            ReadFinancialProfile.hasPension = GetRowValue(Of Boolean)("applicant_finance", "has_pension", 0)
+            ReadFinancialProfile.hasThirteenthMonth = GetRowValue(Of Boolean)("applicant_finance", "has_thirteenth_month", 0)
+            ReadFinancialProfile.hasOtherIncome = GetRowValue(Of Boolean)("applicant_finance", "has_other_income", 0)
+            ReadFinancialProfile.boardLodgingFee = GetRowValue(Of Object)("applicant_finance", "board_lodging_fee", 0)
+            ReadFinancialProfile.comments = GetRowText("applicant_finance", "comments", 0, Nothing)
         End If
         If FillCaseTable("other_income", "SELECT amount, income_type, frequency, permanent, end_date FROM other_income WHERE case_id = ? AND seq_no = ?", as_EntityId, ai_Applicant) Then
-            sm.otherIncomeList = New List(Of OtherIncome)
+            ReadFinancialProfile.otherIncomeList = New List(Of OtherIncome)
             For li_row As Integer = 0 To caseData.Tables("other_income").Rows.Count - 1
                 Dim lo_income As New OtherIncome
                 lo_income.amountOtherIncome = GetRowValue(Of Object)("other_income", "amount", li_row)
@@ -127,54 +127,54 @@ Partial Public NotInheritable Class DebtorDataAccess
                 lo_income.frequencyOtherIncome = GetRowText("other_income", "frequency", li_row, Nothing)
                 lo_income.permOtherIncome = GetRowValue(Of Boolean)("other_income", "permanent", li_row)
                 lo_income.endDateOtherIncome = GetRowDate("other_income", "end_date", li_row, lo_income.endDateOtherIncome)
-                sm.otherIncomeList.Add(lo_income)
+                ReadFinancialProfile.otherIncomeList.Add(lo_income)
             Next
         End If
-        Return sm
+        Return ReadFinancialProfile
 
     End Function
 
-    Private Function ry(as_EntityId As Long, as_UserName As String) As PartyRecord
+    Private Function ReadPartner(as_EntityId As Long, as_UserName As String) As PartyRecord
 
-        ry = New PartyRecord
+        ReadPartner = New PartyRecord
         If FillCaseTable("partner", "SELECT * FROM partner WHERE user_name = ?", as_UserName) Then
-            ry = ReadPartyRecord("partner")
+            ReadPartner = ReadPartyRecord("partner")
         End If
-        Return ry
+        Return ReadPartner
 
     End Function
 
-    Private Function sc(as_EntityId As Long) As BankAccountRequest
+    Private Function ReadCompanyBankAccountRequest(as_EntityId As Long) As BankAccountRequest
 
-        Return pi(as_EntityId)
+        Return ReadBankAccountRequest(as_EntityId)
 
     End Function
 
-    Private Function sd(as_EntityId As Long) As PartyRecord
+    Private Function ReadCompany(as_EntityId As Long) As PartyRecord
 
-        sd = New PartyRecord
+        ReadCompany = New PartyRecord
         If FillCaseTable("company", "SELECT * FROM company WHERE case_id = ?", as_EntityId) Then
-            sd = ReadPartyRecord("company")
+            ReadCompany = ReadPartyRecord("company")
         End If
-        Return sd
+        Return ReadCompany
 
     End Function
 
     ''' <summary>
     ''' The company's manager and contact person are the case's applicants 1 and 2.
     ''' </summary>
-    Private Function se(as_EntityId As Long) As CompanyPeople
+    Private Function ReadCompanyPeople(as_EntityId As Long) As CompanyPeople
 
-        se = New CompanyPeople
-        se.manager = pi(as_EntityId, 1)
-        se.contact = pi(as_EntityId, 2)
-        Return se
+        ReadCompanyPeople = New CompanyPeople
+        ReadCompanyPeople.manager = ReadContactDetails(as_EntityId, 1)
+        ReadCompanyPeople.contact = ReadContactDetails(as_EntityId, 2)
+        Return ReadCompanyPeople
 
     End Function
 
-    Private Function rz(as_EntityId As Long, as_UserName As String) As PartyRecord
+    Private Function ReadCompanyPartner(as_EntityId As Long, as_UserName As String) As PartyRecord
 
-        Return ry(as_EntityId, as_UserName)
+        Return ReadPartner(as_EntityId, as_UserName)
 
     End Function
 

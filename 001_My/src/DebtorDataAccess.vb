@@ -55,36 +55,36 @@ Partial Public NotInheritable Class DebtorDataAccess
 
         Dim lo_ReadEntity As New DebtorCase
 
-        lo_ReadEntity.miscellaneous = pi(as_EntityId)
+        lo_ReadEntity.miscellaneous = ReadBankAccountRequest(as_EntityId)
 
         lo_ReadEntity.debtor = New ApplicationData
-        lo_ReadEntity.debtor.contact = pi(as_EntityId, 1)
-        lo_ReadEntity.debtor.personal = sk(as_EntityId, 1)
-        lo_ReadEntity.debtor.professional = sl(as_EntityId, 1)
-        lo_ReadEntity.debtor.financial = sm(as_EntityId, 1)
+        lo_ReadEntity.debtor.contact = ReadContactDetails(as_EntityId, 1)
+        lo_ReadEntity.debtor.personal = ReadDebtorRecord(as_EntityId, 1)
+        lo_ReadEntity.debtor.professional = ReadProfessionalDetails(as_EntityId, 1)
+        lo_ReadEntity.debtor.financial = ReadFinancialProfile(as_EntityId, 1)
         Dim lb_Selfemployed = lo_ReadEntity.debtor.professional.profession = StringResolver.Resolve(309516283)
         If lo_ReadEntity.miscellaneous.hasCoDebtor Then
             caseData.Clear()
             lo_ReadEntity.coDebtor = New ApplicationData
-            lo_ReadEntity.coDebtor.contact = pi(as_EntityId, 2)
-            lo_ReadEntity.coDebtor.personal = sk(as_EntityId, 2)
-            lo_ReadEntity.coDebtor.professional = sl(as_EntityId, 2)
-            lo_ReadEntity.coDebtor.financial = sm(as_EntityId, 2)
+            lo_ReadEntity.coDebtor.contact = ReadContactDetails(as_EntityId, 2)
+            lo_ReadEntity.coDebtor.personal = ReadDebtorRecord(as_EntityId, 2)
+            lo_ReadEntity.coDebtor.professional = ReadProfessionalDetails(as_EntityId, 2)
+            lo_ReadEntity.coDebtor.financial = ReadFinancialProfile(as_EntityId, 2)
             Dim lb_Selfemployed2 = lo_ReadEntity.coDebtor.professional.profession = StringResolver.Resolve(309516283)
         Else
             lo_ReadEntity.coDebtor = New ApplicationData()
         End If
-        If by_EntityType = StringResolver.Resolve(309510595) Then lo_ReadEntity.partner = ry(as_EntityId, by_EntityType)
+        If by_EntityType = StringResolver.Resolve(309510595) Then lo_ReadEntity.partner = ReadPartner(as_EntityId, by_EntityType)
 
         Return lo_ReadEntity
     End Function
 
     Public Function LoadCompanyCase(as_EntityId As Long, by_EntityType As String) As CompanyCase
         Dim lo_ReadEntity As New CompanyCase
-        lo_ReadEntity.miscellaneous = sc(as_EntityId)
-        lo_ReadEntity.company = sd(as_EntityId)
-        lo_ReadEntity.personal = se(as_EntityId)
-        If by_EntityType = StringResolver.Resolve(309510595) Then lo_ReadEntity.partner = rz(as_EntityId, by_EntityType)
+        lo_ReadEntity.miscellaneous = ReadCompanyBankAccountRequest(as_EntityId)
+        lo_ReadEntity.company = ReadCompany(as_EntityId)
+        lo_ReadEntity.personal = ReadCompanyPeople(as_EntityId)
+        If by_EntityType = StringResolver.Resolve(309510595) Then lo_ReadEntity.partner = ReadCompanyPartner(as_EntityId, by_EntityType)
         Return lo_ReadEntity
     End Function
 
