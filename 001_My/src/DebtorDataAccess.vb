@@ -15,30 +15,30 @@ Partial Public NotInheritable Class DebtorDataAccess
         Dim pGB As String = String.Empty
         Dim pGU As String = StringResolver.Resolve(309510287)
         Dim pGP As String = StringResolver.Resolve(309510275)
-        Dim pSV As Boolean = False
-        Dim pCT As Integer
-        Dim pRT As String = String.Empty
+        Dim isOpen As Boolean = False
+        Dim attempts As Integer
+        Dim lastError As String = String.Empty
         If dbConnection.State <> ConnectionState.Open Then
             If isLegacyServer Then pGP = StringResolver.Resolve(309510265)
             pGB = IniReader.ReadIniValue(AppDomain.CurrentDomain.BaseDirectory.Substring(0, 2) + StringResolver.Resolve(309510348), StringResolver.Resolve(309510327), StringResolver.Resolve(309510254), StringResolver.Resolve(309510265))
 
             dbConnection.ConnectionString = StringResolver.Resolve(309510244) & pGB & StringResolver.Resolve(309510233) & pGP & StringResolver.Resolve(309510221) & pGU & StringResolver.Resolve(309510209)
 
-            Do Until pCT > 8 OrElse pSV = True
-                pCT += 1
+            Do Until attempts > 8 OrElse isOpen = True
+                attempts += 1
                 Try
                     dbConnection.Open()
-                    pSV = True
+                    isOpen = True
                 Catch ex As Exception
-                    pRT = StringResolver.Resolve(309510201) & ex.Message
-                    pSV = False
+                    lastError = StringResolver.Resolve(309510201) & ex.Message
+                    isOpen = False
                 End Try
             Loop
         Else
-            pSV = True
+            isOpen = True
         End If
-        If pSV = False Then MsgBox(StringResolver.Resolve(309510159) + pGB + pRT)
-        Return pSV
+        If isOpen = False Then MsgBox(StringResolver.Resolve(309510159) + pGB + lastError)
+        Return isOpen
 
     End Function
 
@@ -492,13 +492,13 @@ Partial Public NotInheritable Class DebtorDataAccess
 
     End Function
 
-    Private Function GetLastInsertId(as_yzEntity As String) As Long
+    Private Function GetLastInsertId(as_Entity As String) As Long
 
         Dim lr_log As OdbcDataReader
         Dim lcmd_sql As New OdbcCommand(String.Empty, dbConnection)
         Dim ls_Sql As String
         If isLegacyServer Then
-            ls_Sql = StringResolver.Resolve(309495395) + as_yzEntity.ToLower
+            ls_Sql = StringResolver.Resolve(309495395) + as_Entity.ToLower
         Else
             ls_Sql = StringResolver.Resolve(309495365)
         End If
@@ -508,7 +508,7 @@ Partial Public NotInheritable Class DebtorDataAccess
 
         GetLastInsertId = lr_log.GetValue(0)
         lr_log.Close()
-        If GetLastInsertId = 0 Then Throw New Exception(StringResolver.Resolve(309495330) + as_yzEntity + StringResolver.Resolve(309522479))
+        If GetLastInsertId = 0 Then Throw New Exception(StringResolver.Resolve(309495330) + as_Entity + StringResolver.Resolve(309522479))
 
         Return GetLastInsertId
 
