@@ -113,7 +113,6 @@ Partial Public NotInheritable Class DebtorDataAccess
 
     Private Function GetRowValue(Of T)(as_Table As String, as_Field As String, ai_reqdocindex As Integer) As T
 
-        Dim li_LO_REQUESTs = caseData.Tables(as_Table).Rows.Count
         If IsDBNull(caseData.Tables(as_Table).Rows(ai_reqdocindex)(as_Field)) Then Return Nothing
 
         GetRowValue = CType(caseData.Tables(as_Table).Rows(ai_reqdocindex)(as_Field), T)
@@ -126,7 +125,6 @@ Partial Public NotInheritable Class DebtorDataAccess
 
     Private Function GetRowText(as_Table As String, as_Field As String, ai_reqdocindex As Integer, as_default As String) As String
 
-        Dim li_LO_REQUESTs = caseData.Tables(as_Table).Rows.Count
         If IsDBNull(caseData.Tables(as_Table).Rows(ai_reqdocindex)(as_Field)) Then Return as_default
 
         GetRowText = CType(caseData.Tables(as_Table).Rows(ai_reqdocindex)(as_Field), String)
@@ -139,7 +137,6 @@ Partial Public NotInheritable Class DebtorDataAccess
 
     Private Function GetRowDate(as_Table As String, as_Field As String, ai_reqdocindex As Integer, as_default As String) As String
 
-        Dim li_LO_REQUESTs = caseData.Tables(as_Table).Rows.Count
         If IsDBNull(caseData.Tables(as_Table).Rows(ai_reqdocindex)(as_Field)) Then Return as_default
 
         GetRowDate = CDate(caseData.Tables(as_Table).Rows(ai_reqdocindex)(as_Field)).ToString(StringResolver.Resolve(309516889))
