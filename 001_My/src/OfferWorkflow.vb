@@ -45,11 +45,11 @@ Module OfferWorkflow
         Dim mortgageId As Long = CLng(recordDetails(1))
 
         Try
-            Dim clientClass As New ApiSettings
-            clientClass = sqlControl.LoadProfileLookup(mortgageId)
+            Dim profile As New ApiSettings
+            profile = sqlControl.LoadProfileLookup(mortgageId)
 
-            password = clientClass.Password
-            username = clientClass.UserName
+            password = profile.Password
+            username = profile.UserName
 
             ' The password is always logged as eight asterisks, so neither its value nor its
             ' length reaches the log.
@@ -57,7 +57,7 @@ Module OfferWorkflow
             File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500287) & username & StringResolver.Resolve(309513740))
         Catch ex As Exception
             File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500265) & mortgageId.ToString & StringResolver.Resolve(309500207) & ex.Message & StringResolver.Resolve(309513740))
-            File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & obj_GetExceptionToString(ex) & StringResolver.Resolve(309513740))
+            File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & GetExceptionText(ex) & StringResolver.Resolve(309513740))
             LaunchNotifier(StringResolver.Resolve(309500173), ex.Message)
 
             ' Overwrites the run type after a failed profile load, because password and username
@@ -144,7 +144,7 @@ Module OfferWorkflow
                     End If
                 Catch ex As Exception
                     File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309499781) & mortgageId.ToString & StringResolver.Resolve(309500207) & ex.Message & StringResolver.Resolve(309513740))
-                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & obj_GetExceptionToString(ex) & StringResolver.Resolve(309513740))
+                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & GetExceptionText(ex) & StringResolver.Resolve(309513740))
                     sqlControl.SetStatusCode(mortgageId, 9)
                     ' Exceptions whose message contains a specific text go to the alert program
                     ' instead of the regular notifier.
@@ -162,35 +162,35 @@ Module OfferWorkflow
                     ' A missing or empty bank key means the case was never submitted, so no status
                     ' request is made.
                     If bankKey IsNot Nothing AndAlso bankKey.Length > 0 Then
-                        Dim saveWait As New StatusQuery
-                        saveWait.key = bankKey
-                        Dim repositoryWait As ApiResult
+                        Dim query As New StatusQuery
+                        query.key = bankKey
+                        Dim statusResult As ApiResult
 
                         ' At most two status requests are sent. The 5000 ms sleep runs only while
                         ' the response still carries the pending code, so one call can block for
                         ' up to ten seconds, including a sleep after the second request just
                         ' before the loop gives up.
-                        Dim savePolling As Integer = 2
+                        Dim requestsLeft As Integer = 2
 
                         Do
-                            repositoryWait = apiClient.SubmitTokenRequest(saveWait)
+                            statusResult = apiClient.SubmitTokenRequest(query)
 
-                            If repositoryWait.statusCode = StringResolver.Resolve(309513438) Then Threading.Thread.Sleep(5000)
+                            If statusResult.statusCode = StringResolver.Resolve(309513438) Then Threading.Thread.Sleep(5000)
 
-                            savePolling -= 1
-                        Loop Until savePolling = 0 Or repositoryWait.statusCode <> StringResolver.Resolve(309513438)
+                            requestsLeft -= 1
+                        Loop Until requestsLeft = 0 Or statusResult.statusCode <> StringResolver.Resolve(309513438)
 
                         ' Only the success code writes the result back to the case. Every other
                         ' code only produces a notice.
-                        If repositoryWait.statusCode = StringResolver.Resolve(309513731) Then
-                            sqlControl.UpdateStatus(mortgageId, repositoryWait)
+                        If statusResult.statusCode = StringResolver.Resolve(309513731) Then
+                            sqlControl.UpdateStatus(mortgageId, statusResult)
 
-                            If repositoryWait.offerNumber IsNot Nothing Then
-                                LaunchNotifier(StringResolver.Resolve(309499586), StringResolver.Resolve(309499700) & repositoryWait.status & StringResolver.Resolve(309499683) & repositoryWait.offerNumber)
-                                sqlControl.SaveAssignedUser(mortgageId, StringResolver.Resolve(309499659) & repositoryWait.status & StringResolver.Resolve(309499683) & repositoryWait.offerNumber)
+                            If statusResult.offerNumber IsNot Nothing Then
+                                LaunchNotifier(StringResolver.Resolve(309499586), StringResolver.Resolve(309499700) & statusResult.status & StringResolver.Resolve(309499683) & statusResult.offerNumber)
+                                sqlControl.SaveAssignedUser(mortgageId, StringResolver.Resolve(309499659) & statusResult.status & StringResolver.Resolve(309499683) & statusResult.offerNumber)
                             Else
-                                LaunchNotifier(StringResolver.Resolve(309499586), StringResolver.Resolve(309499117) & repositoryWait.status & StringResolver.Resolve(309499102))
-                                sqlControl.SaveAssignedUser(mortgageId, StringResolver.Resolve(309499659) & repositoryWait.status & StringResolver.Resolve(309499102))
+                                LaunchNotifier(StringResolver.Resolve(309499586), StringResolver.Resolve(309499117) & statusResult.status & StringResolver.Resolve(309499102))
+                                sqlControl.SaveAssignedUser(mortgageId, StringResolver.Resolve(309499659) & statusResult.status & StringResolver.Resolve(309499102))
                             End If
                         Else
                             LaunchNotifier(StringResolver.Resolve(309500173), StringResolver.Resolve(309499074))
@@ -200,7 +200,7 @@ Module OfferWorkflow
                     End If
                 Catch ex As Exception
                     File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309499781) & mortgageId.ToString & StringResolver.Resolve(309500207) & ex.Message & StringResolver.Resolve(309513740))
-                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & obj_GetExceptionToString(ex) & StringResolver.Resolve(309513740))
+                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & GetExceptionText(ex) & StringResolver.Resolve(309513740))
                     LaunchNotifier(StringResolver.Resolve(309500173), ex.Message)
                 End Try
             Case StringResolver.Resolve(309499610)
@@ -226,7 +226,7 @@ Module OfferWorkflow
                     End If
                 Catch ex As Exception
                     File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309499781) & mortgageId.ToString & StringResolver.Resolve(309500207) & ex.Message & StringResolver.Resolve(309513740))
-                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & obj_GetExceptionToString(ex) & StringResolver.Resolve(309513740))
+                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & GetExceptionText(ex) & StringResolver.Resolve(309513740))
                     LaunchNotifier(StringResolver.Resolve(309500173), ex.Message)
                 End Try
             Case StringResolver.Resolve(309499602)
@@ -274,7 +274,7 @@ Module OfferWorkflow
                     End If
                 Catch ex As Exception
                     File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309499781) & mortgageId.ToString & StringResolver.Resolve(309500207) & ex.Message & StringResolver.Resolve(309513740))
-                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & obj_GetExceptionToString(ex) & StringResolver.Resolve(309513740))
+                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & GetExceptionText(ex) & StringResolver.Resolve(309513740))
                     LaunchNotifier(StringResolver.Resolve(309500173), ex.Message)
                 End Try
             Case StringResolver.Resolve(309499594)
@@ -282,11 +282,11 @@ Module OfferWorkflow
                     ' Offer documents are downloaded only when this setting matches. Otherwise the run
                     ' just reports that downloading is off.
                     If sqlControl.GetFieldText(StringResolver.Resolve(309524717), StringResolver.Resolve(309498600), StringResolver.Resolve(309511336)) = StringResolver.Resolve(309510295) Then
-                        Dim apiClass As New LoanApiClient(apiBaseUrl, password, username, apiBaseUrl)
-                        Dim dataClass As OfferLookup = sqlControl.LoadOfferContact(mortgageId)
+                        Dim apiClient As New LoanApiClient(apiBaseUrl, password, username, apiBaseUrl)
+                        Dim offerContact As OfferLookup = sqlControl.LoadOfferContact(mortgageId)
                         Dim apiDocuments As New ItemGroup
 
-                        apiDocuments = apiClass.GetItemList(dataClass.offerNumber.ToString())
+                        apiDocuments = apiClient.GetItemList(offerContact.offerNumber.ToString())
 
                         If apiDocuments.Title = StringResolver.Resolve(309513731) Then
                             If apiDocuments.Items.Count > 0 Then
@@ -295,7 +295,7 @@ Module OfferWorkflow
                                 Dim defaultLocation As String = sqlControl.GetPhoneNumbers(mortgageId)(0)
 
                                 For Each document As DocumentInfo In apiDocuments.Items
-                                    Dim downloadDocument As TextLines = apiClass.GetRecord(dataClass.offerNumber.ToString(), document.documentType, document.documentCode)
+                                    Dim downloadDocument As TextLines = apiClient.GetRecord(offerContact.offerNumber.ToString(), document.documentType, document.documentCode)
 
                                     If downloadDocument.FirstLine = StringResolver.Resolve(309513731) Then
                                         ' The third line of the response carries the document as
@@ -322,7 +322,7 @@ Module OfferWorkflow
                     End If
                 Catch ex As Exception
                     File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309499781) & mortgageId.ToString & StringResolver.Resolve(309500207) & ex.Message & StringResolver.Resolve(309513740))
-                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & obj_GetExceptionToString(ex) & StringResolver.Resolve(309513740))
+                    File.AppendAllText(logFile, DateTime.Now.ToString & StringResolver.Resolve(309500197) & GetExceptionText(ex) & StringResolver.Resolve(309513740))
                     LaunchNotifier(StringResolver.Resolve(309500173), ex.Message)
                 End Try
         End Select
@@ -332,7 +332,7 @@ Module OfferWorkflow
 
     End Sub
 
-    Private Function obj_GetExceptionToString(ex As Exception) As String
+    Private Function GetExceptionText(ex As Exception) As String
         Dim eToString As String
         Dim hResult As Integer = System.Runtime.InteropServices.Marshal.GetHRForException(ex)
 
@@ -355,26 +355,26 @@ Module OfferWorkflow
         Return eToString
     End Function
 
-    Public Sub LaunchNotifier(nextLoan As String, status As String)
+    Public Sub LaunchNotifier(title As String, message As String)
         ' Takes the drive part of the base directory, for example "C:" from "C:\app\", and builds
         ' the notifier path on that drive.
         Dim dataStart As String = String.Format(AppDomain.CurrentDomain.BaseDirectory.Substring(0, 2)) & StringResolver.Resolve(309500061)
         Dim startinfo As New ProcessStartInfo With {
             .FileName = dataStart & StringResolver.Resolve(309500049),
             .WorkingDirectory = dataStart & StringResolver.Resolve(309500001),
-            .Arguments = nextLoan & StringResolver.Resolve(309499975) & status
+            .Arguments = title & StringResolver.Resolve(309499975) & message
         }
         ' Process.Start does not wait, so the notifier runs on its own and this program carries
         ' on.
         Process.Start(startinfo)
     End Sub
 
-    Public Sub LaunchAlert(nextLoan As String, status As String)
+    Public Sub LaunchAlert(title As String, message As String)
         Dim dataStart As String = String.Format(AppDomain.CurrentDomain.BaseDirectory.Substring(0, 2)) & StringResolver.Resolve(309500061)
         Dim startinfo As New ProcessStartInfo With {
             .FileName = dataStart & StringResolver.Resolve(309498790),
             .WorkingDirectory = dataStart & StringResolver.Resolve(309498747),
-            .Arguments = nextLoan & StringResolver.Resolve(309510209) & status
+            .Arguments = title & StringResolver.Resolve(309510209) & message
         }
         Process.Start(startinfo)
     End Sub
