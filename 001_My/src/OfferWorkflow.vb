@@ -45,8 +45,7 @@ Module OfferWorkflow
         Dim mortgageId As Long = CLng(recordDetails(1))
 
         Try
-            Dim profile As New ApiSettings
-            profile = sqlControl.LoadProfileLookup(mortgageId)
+            Dim profile As ApiSettings = sqlControl.LoadProfileLookup(mortgageId)
 
             password = profile.Password
             username = profile.UserName
@@ -236,7 +235,7 @@ Module OfferWorkflow
                     Dim apiClient As New LoanApiClient(AppConfig.Current.ApiUploadUrl, password, username, apiBaseUrl)
 
                     Dim documentPath As String
-                    Dim documents As New List(Of FileUpload)
+                    Dim documents As List(Of FileUpload)
                     Dim documentErrors As String = String.Empty
 
                     documents = sqlControl.LoadDocuments(mortgageId, username)
@@ -284,9 +283,7 @@ Module OfferWorkflow
                     If sqlControl.GetFieldText(StringResolver.Resolve(309524717), StringResolver.Resolve(309498600), StringResolver.Resolve(309511336)) = StringResolver.Resolve(309510295) Then
                         Dim apiClient As New LoanApiClient(apiBaseUrl, password, username, apiBaseUrl)
                         Dim offerContact As OfferLookup = sqlControl.LoadOfferContact(mortgageId)
-                        Dim apiDocuments As New ItemGroup
-
-                        apiDocuments = apiClient.GetItemList(offerContact.offerNumber.ToString())
+                        Dim apiDocuments As ItemGroup = apiClient.GetItemList(offerContact.offerNumber.ToString())
 
                         If apiDocuments.Title = StringResolver.Resolve(309513731) Then
                             If apiDocuments.Items.Count > 0 Then
