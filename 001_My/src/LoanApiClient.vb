@@ -141,14 +141,14 @@ Friend NotInheritable Class LoanApiClient
 
         ' Debug logging serialises the request a second time, with the token masked. The response
         ' body is logged as received.
-        If AppConfig.rl.Debug Then
+        If My.Settings.Debug Then
             File.AppendAllText(apicallJSONLog, MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.ri))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514111))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309514069))
         End If
         Select Case response.StatusCode
             Case StringResolver.Resolve(309513731)
-                If AppConfig.rl.Debug Then
+                If My.Settings.Debug Then
                     File.AppendAllText(apicallJSONResponse, response.Content)
                 End If
                 If response.Content.IndexOf(StringResolver.Resolve(309514233)) < 0 Then
@@ -160,7 +160,7 @@ Friend NotInheritable Class LoanApiClient
                 End If
 
             Case StringResolver.Resolve(309514158)
-                If AppConfig.rl.Debug Then
+                If My.Settings.Debug Then
                     File.AppendAllText(apicallJSONResponse, response.Content)
                 End If
                 Dim myerror As String = String.Empty
@@ -199,7 +199,7 @@ Friend NotInheritable Class LoanApiClient
         request.AddParameter(StringResolver.Resolve(309513814), JsonConvert.SerializeObject(param1, _sets), ParameterType.RequestBody)
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
-        If AppConfig.rl.Debug Then
+        If My.Settings.Debug Then
             File.AppendAllText(apicallJSONLog, MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.ri))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.ri) & StringResolver.Resolve(309514069))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309514069))
@@ -213,7 +213,7 @@ Friend NotInheritable Class LoanApiClient
                     Throw New Exception(StringResolver.Resolve(309514196))
                 End If
             Case StringResolver.Resolve(309514158)
-                If AppConfig.rl.Debug Then
+                If My.Settings.Debug Then
                     File.AppendAllText(apicallJSONResponse, response.Content)
                 End If
                 Dim myerror As String = String.Empty
@@ -250,7 +250,7 @@ Friend NotInheritable Class LoanApiClient
         request.AddParameter(StringResolver.Resolve(309513814), JsonConvert.SerializeObject(param1, _sets), ParameterType.RequestBody)
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
-        If AppConfig.rl.Debug Then
+        If My.Settings.Debug Then
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.ri) & StringResolver.Resolve(309513740))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
         End If
@@ -289,7 +289,7 @@ Friend NotInheritable Class LoanApiClient
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
 
-        If AppConfig.rl.Debug Then
+        If My.Settings.Debug Then
             ' The lookup values are logged as given, without masking.
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & JsonConvert.SerializeObject(param1, _sets) & StringResolver.Resolve(309513740))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
@@ -331,7 +331,7 @@ Friend NotInheritable Class LoanApiClient
         ' server receives. Passing Nothing leaves the content type to RestSharp.
         request.AddFile(StringResolver.Resolve(309513248), param1.Content, param1.Description, Nothing)
         Dim response As IRestResponse = client.Execute(request)
-        If AppConfig.rl.Debug Then
+        If My.Settings.Debug Then
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513237) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
         End If
         Return CType(response.StatusCode, String)
@@ -354,7 +354,7 @@ Friend NotInheritable Class LoanApiClient
         System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513546) & param1.Hash & StringResolver.Resolve(309513740))
 
         Dim response As IRestResponse = client.Execute(request)
-        If AppConfig.rl.Debug Then
+        If My.Settings.Debug Then
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513511) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
         End If
         ' Same contract as UploadDocument: the numeric status as text, and no exception for HTTP
@@ -378,7 +378,7 @@ Friend NotInheritable Class LoanApiClient
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
 
-        If AppConfig.rl.Debug Then
+        If My.Settings.Debug Then
             ' SerializeObject on a string wraps it in JSON quotes, so abc is logged as "abc".
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & JsonConvert.SerializeObject(param1.ToString, _sets) & StringResolver.Resolve(309513740))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
@@ -417,7 +417,7 @@ Friend NotInheritable Class LoanApiClient
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
 
-        If AppConfig.rl.Debug Then
+        If My.Settings.Debug Then
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & JsonConvert.SerializeObject(param1.ToString, _sets) & StringResolver.Resolve(309513740))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
         End If

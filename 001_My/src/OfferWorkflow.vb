@@ -20,7 +20,7 @@ Module OfferWorkflow
         Dim password As String
         Dim username As String
         Dim cmdArgs As String = Command()
-        Dim apiBaseUrl As String = AppConfig.Current.ApiBaseUrl
+        Dim apiBaseUrl As String = My.Settings.ApiBaseUrl
 
         ' With no arguments, only one specific machine and user pair gets a built-in command line.
         ' Every other caller gets a notice and End stops the process at once.
@@ -232,7 +232,7 @@ Module OfferWorkflow
                 Try
                     ' Uploads use the separate upload URL as the client's base, while the regular base
                     ' URL is still passed as the last argument.
-                    Dim apiClient As New LoanApiClient(AppConfig.Current.ApiUploadUrl, password, username, apiBaseUrl)
+                    Dim apiClient As New LoanApiClient(My.Settings.ApiUploadUrl, password, username, apiBaseUrl)
 
                     Dim documentPath As String
                     Dim documents As List(Of FileUpload)
