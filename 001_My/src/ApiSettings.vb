@@ -1,22 +1,10 @@
 ''' <summary>
-''' Connection values of LoanApiClient: mo the base URL, mp and mq the two sign-in values, mr the
-''' token URL. Password and UserName hand back mp and mq, which LoadProfileLookup sets.
+''' Connection values of LoanApiClient: the base URL, the two sign-in values and the token URL.
+''' LoadProfileLookup sets Password and UserName.
 ''' </summary>
 Public NotInheritable Class ApiSettings
-    Public mo As String
-    Public mp As String
-    Public mq As String
-    Public mr As String
-
-    Public ReadOnly Property Password As String
-        Get
-            Return mp
-        End Get
-    End Property
-
-    Public ReadOnly Property UserName As String
-        Get
-            Return mq
-        End Get
-    End Property
+    Public BaseUrl As String
+    Public Password As String
+    Public UserName As String
+    Public TokenUrl As String
 End Class

@@ -1,6 +1,6 @@
 ''' <summary>
-''' ri holds the token text as the sign-in call returned it.
+''' Value holds the token text as the sign-in call returned it.
 ''' </summary>
 Public NotInheritable Class AuthToken
-    Public ri As String
+    Public Value As String
 End Class

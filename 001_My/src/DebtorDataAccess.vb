@@ -267,7 +267,7 @@ Partial Public NotInheritable Class DebtorDataAccess
         Dim ls_Sql As String
         Dim ls_Array As New List(Of String)
         Dim lb_hasProof As Boolean
-        If ao_report.mz.requests(0).evidences IsNot Nothing AndAlso ao_report.mz.requests(0).evidences.Count > 0 Then
+        If ao_report.Requests.requests(0).evidences IsNot Nothing AndAlso ao_report.Requests.requests(0).evidences.Count > 0 Then
             If OpenConnection() Then
                 Dim lcmd_sql As New OdbcCommand(String.Empty, dbConnection)
                 Dim lcmd_sql2 As New OdbcCommand(String.Empty, dbConnection)
@@ -279,7 +279,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                     ll_REQUESTId = lr_log.GetValue(0)
                 End If
                 lr_log.Close()
-                For Each lo_claim As LabelKeyEntry In ao_report.mz.requests(0).evidences
+                For Each lo_claim As LabelKeyEntry In ao_report.Requests.requests(0).evidences
                     li_ClaimStatus = 1
                     ls_Sql = StringResolver.Resolve(309522688) & as_EntityId.ToString & StringResolver.Resolve(309497389) & EscapeLiteral(lo_claim.key) & StringResolver.Resolve(309497850) & li_ClaimStatus.ToString
                     lcmd_sql.CommandText = ls_Sql
@@ -617,14 +617,14 @@ Partial Public NotInheritable Class DebtorDataAccess
                                 Exit For
                             End If
                         Next
-                        LoadProfileLookup.mp = ls_lastname
-                        LoadProfileLookup.mq = ls_firstname
+                        LoadProfileLookup.Password = ls_lastname
+                        LoadProfileLookup.UserName = ls_firstname
                     End If
                 End If
             End If
             lr_log.Close()
 
-            If LoadProfileLookup.mp Is Nothing Then
+            If LoadProfileLookup.Password Is Nothing Then
                 ls_Sql = StringResolver.Resolve(309494743) & as_entityId.ToString
                 lcmd_sql.CommandText = ls_Sql
                 lr_log = lcmd_sql.ExecuteReader()
@@ -640,15 +640,15 @@ Partial Public NotInheritable Class DebtorDataAccess
                                     Exit For
                                 End If
                             Next
-                            LoadProfileLookup.mp = ls_lastname
-                            LoadProfileLookup.mq = ls_firstname
+                            LoadProfileLookup.Password = ls_lastname
+                            LoadProfileLookup.UserName = ls_firstname
                         End If
                     End If
                 End If
                 lr_log.Close()
             End If
 
-            If LoadProfileLookup.mp Is Nothing Then Throw New Exception(StringResolver.Resolve(309493977))
+            If LoadProfileLookup.Password Is Nothing Then Throw New Exception(StringResolver.Resolve(309493977))
         End If
 
         Return LoadProfileLookup

@@ -25,12 +25,12 @@ Friend NotInheritable Class LoanApiClient
     Private apicallJSONLog As String = String.Format(AppDomain.CurrentDomain.BaseDirectory & StringResolver.Resolve(309513939), Date.Now.ToString(StringResolver.Resolve(309513914)))
     Private apicallJSONResponse As String = String.Format(AppDomain.CurrentDomain.BaseDirectory & StringResolver.Resolve(309513886), Date.Now.ToString(StringResolver.Resolve(309513914)))
 
-    Public Sub New(apiurl As String, notificationemailto As String, fromemail As String, bearertoken As String)
+    Public Sub New(baseUrl As String, password As String, userName As String, tokenUrl As String)
         _settings = New ApiSettings
-        _settings.mo = apiurl
-        _settings.mp = notificationemailto
-        _settings.mq = fromemail
-        _settings.mr = bearertoken
+        _settings.BaseUrl = baseUrl
+        _settings.Password = password
+        _settings.UserName = userName
+        _settings.TokenUrl = tokenUrl
     End Sub
 
     ''' <summary>
@@ -51,10 +51,10 @@ Friend NotInheritable Class LoanApiClient
         ' A new token is fetched on every call. A failed sign-in throws before the simulation
         ' request is built.
         Dim __Token As AuthToken = GetAuthToken()
-        Dim client As New RestClient(_settings.mo)
+        Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309513853), Method.POST)
         Dim pageObj As New SimulationLoanRequest2
-        pageObj.token = __Token.ri
+        pageObj.token = __Token.Value
         pageObj.SimulationLoanData = param1
         Dim _sets As New Newtonsoft.Json.JsonSerializerSettings
         _sets.NullValueHandling = NullValueHandling.Ignore
@@ -122,13 +122,13 @@ Friend NotInheritable Class LoanApiClient
     ''' </summary>
     Public Function ValidateLoan(ByVal param1 As DebtorCase) As LoanResponse
         Dim __Token As AuthToken = GetAuthToken()
-        Dim client As New RestClient(_settings.mo)
+        Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309514148), Method.POST)
 
         ' The token is written into the caller's object, which keeps it after the call.
         ' simulationLoanRequest must not be Nothing, or this throws before the main request is
         ' sent.
-        param1.simulationLoanRequest.token = __Token.ri
+        param1.simulationLoanRequest.token = __Token.Value
 
         Dim _sets As New Newtonsoft.Json.JsonSerializerSettings
         _sets.NullValueHandling = NullValueHandling.Ignore
@@ -142,7 +142,7 @@ Friend NotInheritable Class LoanApiClient
         ' Debug logging serialises the request a second time, with the token masked. The response
         ' body is logged as received.
         If My.Settings.Debug Then
-            File.AppendAllText(apicallJSONLog, MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.ri))
+            File.AppendAllText(apicallJSONLog, MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.Value))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514111))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309514069))
         End If
@@ -188,11 +188,11 @@ Friend NotInheritable Class LoanApiClient
     Public Function ValidateSimulation(ByVal param1 As CompanyCase) As ValidationResult
         Dim __Token As AuthToken = GetAuthToken()
 
-        Dim client As New RestClient(_settings.mo)
+        Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309514058), Method.POST)
         ' The token is written into the caller's object. simulationLoanRequest must not be
         ' Nothing.
-        param1.simulationLoanRequest.token = __Token.ri
+        param1.simulationLoanRequest.token = __Token.Value
         Dim _sets As New Newtonsoft.Json.JsonSerializerSettings
         _sets.NullValueHandling = NullValueHandling.Ignore
 
@@ -200,8 +200,8 @@ Friend NotInheritable Class LoanApiClient
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
         If My.Settings.Debug Then
-            File.AppendAllText(apicallJSONLog, MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.ri))
-            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.ri) & StringResolver.Resolve(309514069))
+            File.AppendAllText(apicallJSONLog, MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.Value))
+            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.Value) & StringResolver.Resolve(309514069))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309514069))
         End If
         Select Case response.StatusCode
@@ -240,10 +240,10 @@ Friend NotInheritable Class LoanApiClient
         Dim outp As New ApiResult
         Dim __Token As AuthToken = GetAuthToken()
 
-        Dim client As New RestClient(_settings.mo)
+        Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309513994), Method.POST)
         ' The token is stored on the caller's object and stays there after the call.
-        param1.token = __Token.ri
+        param1.token = __Token.Value
 
         Dim _sets As New Newtonsoft.Json.JsonSerializerSettings
         _sets.NullValueHandling = NullValueHandling.Ignore
@@ -251,7 +251,7 @@ Friend NotInheritable Class LoanApiClient
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
         If My.Settings.Debug Then
-            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.ri) & StringResolver.Resolve(309513740))
+            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.Value) & StringResolver.Resolve(309513740))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
         End If
         Select Case response.StatusCode
@@ -280,7 +280,7 @@ Friend NotInheritable Class LoanApiClient
     ''' Sends no token. The three lookup values are placed in the path in this order.
     ''' </summary>
     Public Function LookupOffer(ByVal param1 As OfferLookup) As EvidenceBatch
-        Dim client As New RestClient(_settings.mo)
+        Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309513428) & param1.emailaddress & StringResolver.Resolve(309513386) & param1.birthdate & StringResolver.Resolve(309513386) & param1.offerNumber.ToString, Method.GET)
         Dim _errors As New EvidenceBatch
 
@@ -297,14 +297,14 @@ Friend NotInheritable Class LoanApiClient
 
         ' The status code is stored for every outcome. The parsed list is set only in the first
         ' case and otherwise keeps its default.
-        _errors.mx = CType(response.StatusCode, String)
+        _errors.ResultCode = CType(response.StatusCode, String)
         Select Case response.StatusCode
             Case StringResolver.Resolve(309513731)
-                _errors.mz = JsonConvert.DeserializeObject(Of RequestList)(response.Content)
+                _errors.Requests = JsonConvert.DeserializeObject(Of RequestList)(response.Content)
             Case StringResolver.Resolve(309514158)
-                _errors.my = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
+                _errors.Message = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
             Case Else
-                _errors.my = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
+                _errors.Message = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
         End Select
 
         Return _errors
@@ -317,7 +317,7 @@ Friend NotInheritable Class LoanApiClient
     Public Function UploadDocument(ByVal param1 As FileUpload) As String
 
         ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
-        Dim client As New RestClient(_settings.mo)
+        Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309513378), Method.POST)
         ' With a file attached, RestSharp sends these parameters and the file together as
         ' multipart form data.
@@ -341,14 +341,14 @@ Friend NotInheritable Class LoanApiClient
 
         ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
 
-        Dim client As New RestClient(_settings.mo)
+        Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309513723), Method.POST)
         request.AddParameter(StringResolver.Resolve(309513333), param1.FileSize.ToString)
         request.AddParameter(StringResolver.Resolve(309513298), param1.DateFormat)
         request.AddParameter(StringResolver.Resolve(309513695), param1.Hash)
         ' These four log lines are written on every call, not only in debug mode, and before the
         ' request is sent. An IO error here stops the call before anything is posted.
-        System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513677) & _settings.mo & StringResolver.Resolve(309513645))
+        System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513677) & _settings.BaseUrl & StringResolver.Resolve(309513645))
         System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513615) & CStr(param1.FileSize) & StringResolver.Resolve(309513740))
         System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513580) & param1.DateFormat & StringResolver.Resolve(309513740))
         System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513546) & param1.Hash & StringResolver.Resolve(309513740))
@@ -365,10 +365,10 @@ Friend NotInheritable Class LoanApiClient
     Public Function GetItemList(ByVal param1 As String) As ItemGroup
         Dim __Token As AuthToken = GetAuthToken()
 
-        Dim client As New RestClient(_settings.mo)
+        Dim client As New RestClient(_settings.BaseUrl)
         ' The token travels in the path. The debug log below writes only param1, not the full
         ' address.
-        Dim request As New RestRequest(StringResolver.Resolve(309513484) & param1.ToString & StringResolver.Resolve(309513386) & __Token.ri, Method.GET)
+        Dim request As New RestRequest(StringResolver.Resolve(309513484) & param1.ToString & StringResolver.Resolve(309513386) & __Token.Value, Method.GET)
 
         Dim _response As New ItemGroup
         Dim _outp As List(Of DocumentInfo) = New List(Of DocumentInfo)
@@ -404,11 +404,11 @@ Friend NotInheritable Class LoanApiClient
     Public Function GetRecord(ByVal param1 As String, ByVal param2 As String, ByVal param3 As String) As TextLines
         Dim __Token As AuthToken = GetAuthToken()
 
-        Dim client As New RestClient(_settings.mo)
+        Dim client As New RestClient(_settings.BaseUrl)
 
         ' The token sits between param1 and param2 in the path, so the segment order matters to
         ' the service.
-        Dim request As New RestRequest(StringResolver.Resolve(309512924) & param1.ToString & StringResolver.Resolve(309513386) & __Token.ri & StringResolver.Resolve(309513386) & param2 & StringResolver.Resolve(309513386) & param3, Method.GET)
+        Dim request As New RestRequest(StringResolver.Resolve(309512924) & param1.ToString & StringResolver.Resolve(309513386) & __Token.Value & StringResolver.Resolve(309513386) & param2 & StringResolver.Resolve(309513386) & param3, Method.GET)
 
         Dim _offer As New TextLines
         Dim _sets As New Newtonsoft.Json.JsonSerializerSettings
@@ -445,11 +445,11 @@ Friend NotInheritable Class LoanApiClient
 
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
 
-        Dim client As New RestClient(_settings.mr)
+        Dim client As New RestClient(_settings.TokenUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309512885), Method.POST)
         request.Parameters.Clear()
         ' The two settings values are inserted into the body text as they stand.
-        Dim _body As String = StringResolver.Resolve(309512847) & _settings.mp & StringResolver.Resolve(309512828) & _settings.mq & StringResolver.Resolve(309512805)
+        Dim _body As String = StringResolver.Resolve(309512847) & _settings.Password & StringResolver.Resolve(309512828) & _settings.UserName & StringResolver.Resolve(309512805)
         request.AddParameter(StringResolver.Resolve(309513814), _body, ParameterType.RequestBody)
         request.AddHeader(StringResolver.Resolve(309512796), StringResolver.Resolve(309513814))
 
@@ -457,7 +457,7 @@ Friend NotInheritable Class LoanApiClient
         Dim _token As New AuthToken
         If response.StatusCode = StringResolver.Resolve(309513731) Then
             ' The whole response body becomes the token, unparsed and untrimmed.
-            _token.ri = response.Content
+            _token.Value = response.Content
         Else
             Throw New Exception(StringResolver.Resolve(309512777))
         End If
