@@ -592,8 +592,8 @@ Partial Public NotInheritable Class DebtorDataAccess
 
         Dim lr_log As OdbcDataReader
         Dim ls_Sql As String
-        Dim ls_firstname As String = String.Empty
-        Dim ls_lastname As String = String.Empty
+        Dim ls_username As String = String.Empty
+        Dim ls_password As String = String.Empty
         Dim ls_lknsystem As String = GetFieldText(StringResolver.Resolve(309494795), StringResolver.Resolve(309494784), StringResolver.Resolve(309511336))
         Dim ls_LKNPOSTALCODES As String = GetFieldText(StringResolver.Resolve(309494795), StringResolver.Resolve(309495279), StringResolver.Resolve(309511336))
         Dim ls_Array() As String
@@ -608,17 +608,17 @@ Partial Public NotInheritable Class DebtorDataAccess
             If lr_log.HasRows Then
                 lr_log.Read()
                 If Not IsDBNull(lr_log.GetValue(0)) Then
-                    ls_firstname = lr_log.GetValue(0)
+                    ls_username = lr_log.GetValue(0)
                     If Not IsDBNull(lr_log.GetValue(2)) Then
                         ls_Array = Split(lr_log.GetValue(2), StringResolver.Resolve(309510209))
                         For Each element In ls_Array
-                            If element.StartsWith(ls_firstname, StringComparison.Ordinal) Then
-                                ls_lastname = element.Substring(ls_firstname.Length + 1).Trim
+                            If element.StartsWith(ls_username, StringComparison.Ordinal) Then
+                                ls_password = element.Substring(ls_username.Length + 1).Trim
                                 Exit For
                             End If
                         Next
-                        LoadProfileLookup.Password = ls_lastname
-                        LoadProfileLookup.UserName = ls_firstname
+                        LoadProfileLookup.Password = ls_password
+                        LoadProfileLookup.UserName = ls_username
                     End If
                 End If
             End If
@@ -631,17 +631,17 @@ Partial Public NotInheritable Class DebtorDataAccess
                 If lr_log.HasRows Then
                     lr_log.Read()
                     If Not IsDBNull(lr_log.GetValue(0)) Then
-                        ls_firstname = lr_log.GetValue(0)
+                        ls_username = lr_log.GetValue(0)
                         If Not IsDBNull(lr_log.GetValue(2)) Then
                             ls_Array = Split(lr_log.GetValue(2), StringResolver.Resolve(309510209))
                             For Each element In ls_Array
-                                If element.StartsWith(ls_firstname, StringComparison.Ordinal) Then
-                                    ls_lastname = element.Substring(ls_firstname.Length + 1).Trim
+                                If element.StartsWith(ls_username, StringComparison.Ordinal) Then
+                                    ls_password = element.Substring(ls_username.Length + 1).Trim
                                     Exit For
                                 End If
                             Next
-                            LoadProfileLookup.Password = ls_lastname
-                            LoadProfileLookup.UserName = ls_firstname
+                            LoadProfileLookup.Password = ls_password
+                            LoadProfileLookup.UserName = ls_username
                         End If
                     End If
                 End If
