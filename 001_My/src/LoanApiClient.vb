@@ -47,19 +47,19 @@ Friend NotInheritable Class LoanApiClient
     ''' Returns the parsed response only when all three hold: the status matches the success case,
     ''' the body lacks the error marker, and a result object is present. Every other outcome throws.
     ''' </summary>
-    Public Function SimulateLoan(ByVal param1 As LoanSimulationData) As SimulationLoanResponse
+    Public Function SimulateLoan(ByVal simulationData As LoanSimulationData) As SimulationLoanResponse
         ' A new token is fetched on every call. A failed sign-in throws before the simulation
         ' request is built.
-        Dim __Token As AuthToken = GetAuthToken()
+        Dim token As AuthToken = GetAuthToken()
         Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309513853), Method.POST)
-        Dim pageObj As New SimulationLoanRequest2
-        pageObj.token = __Token.Value
-        pageObj.SimulationLoanData = param1
-        Dim _sets As New Newtonsoft.Json.JsonSerializerSettings
-        _sets.NullValueHandling = NullValueHandling.Ignore
+        Dim simulationRequest As New SimulationLoanRequest2
+        simulationRequest.token = token.Value
+        simulationRequest.SimulationLoanData = simulationData
+        Dim jsonSettings As New Newtonsoft.Json.JsonSerializerSettings
+        jsonSettings.NullValueHandling = NullValueHandling.Ignore
 
-        request.AddParameter(StringResolver.Resolve(309513814), JsonConvert.SerializeObject(pageObj, _sets), ParameterType.RequestBody)
+        request.AddParameter(StringResolver.Resolve(309513814), JsonConvert.SerializeObject(simulationRequest, jsonSettings), ParameterType.RequestBody)
         ' ServicePointManager is process-wide. This forces TLS 1.2 for every connection the
         ' application opens afterwards, not only for this client. It must run before Execute to
         ' apply to this call.
@@ -75,10 +75,10 @@ Friend NotInheritable Class LoanApiClient
                 ' counts as failed and throws a fixed message.
                 If response.Content.IndexOf(StringResolver.Resolve(309514233)) < 0 Then
                     'geen Errors
-                    Dim t1 As SimulationLoanResponse = JsonConvert.DeserializeObject(Of SimulationLoanResponse)(response.Content)
+                    Dim simulationResult As SimulationLoanResponse = JsonConvert.DeserializeObject(Of SimulationLoanResponse)(response.Content)
                     ' A success status without a result object is treated as a failure. The
                     ' returned messages are turned into text for the exception.
-                    If t1.simulationLoanResult Is Nothing Then
+                    If simulationResult.simulationLoanResult Is Nothing Then
                         'Probleem -> Vissen naar de fout
                         Dim myerror As String = String.Empty
                         Try
@@ -120,29 +120,29 @@ Friend NotInheritable Class LoanApiClient
     ''' <summary>
     ''' Throws on every outcome except a success status whose body lacks the error marker.
     ''' </summary>
-    Public Function ValidateLoan(ByVal param1 As DebtorCase) As LoanResponse
-        Dim __Token As AuthToken = GetAuthToken()
+    Public Function ValidateLoan(ByVal application As DebtorCase) As LoanResponse
+        Dim token As AuthToken = GetAuthToken()
         Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309514148), Method.POST)
 
         ' The token is written into the caller's object, which keeps it after the call.
         ' simulationLoanRequest must not be Nothing, or this throws before the main request is
         ' sent.
-        param1.simulationLoanRequest.token = __Token.Value
+        application.simulationLoanRequest.token = token.Value
 
-        Dim _sets As New Newtonsoft.Json.JsonSerializerSettings
-        _sets.NullValueHandling = NullValueHandling.Ignore
+        Dim jsonSettings As New Newtonsoft.Json.JsonSerializerSettings
+        jsonSettings.NullValueHandling = NullValueHandling.Ignore
 
         ' NullValueHandling.Ignore drops Nothing properties from the JSON body instead of sending
         ' them as null.
-        request.AddParameter(StringResolver.Resolve(309513814), JsonConvert.SerializeObject(param1, _sets), ParameterType.RequestBody)
+        request.AddParameter(StringResolver.Resolve(309513814), JsonConvert.SerializeObject(application, jsonSettings), ParameterType.RequestBody)
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
 
         ' Debug logging serialises the request a second time, with the token masked. The response
         ' body is logged as received.
         If My.Settings.Debug Then
-            File.AppendAllText(apicallJSONLog, MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.Value))
+            File.AppendAllText(apicallJSONLog, MaskToken(JsonConvert.SerializeObject(application, jsonSettings), token.Value))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514111))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309514069))
         End If
@@ -185,23 +185,23 @@ Friend NotInheritable Class LoanApiClient
     ''' Same contract as ValidateLoan. In debug mode the masked request is written twice: once to
     ''' the JSON log and once to the main log.
     ''' </summary>
-    Public Function ValidateSimulation(ByVal param1 As CompanyCase) As ValidationResult
-        Dim __Token As AuthToken = GetAuthToken()
+    Public Function ValidateSimulation(ByVal application As CompanyCase) As ValidationResult
+        Dim token As AuthToken = GetAuthToken()
 
         Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309514058), Method.POST)
         ' The token is written into the caller's object. simulationLoanRequest must not be
         ' Nothing.
-        param1.simulationLoanRequest.token = __Token.Value
-        Dim _sets As New Newtonsoft.Json.JsonSerializerSettings
-        _sets.NullValueHandling = NullValueHandling.Ignore
+        application.simulationLoanRequest.token = token.Value
+        Dim jsonSettings As New Newtonsoft.Json.JsonSerializerSettings
+        jsonSettings.NullValueHandling = NullValueHandling.Ignore
 
-        request.AddParameter(StringResolver.Resolve(309513814), JsonConvert.SerializeObject(param1, _sets), ParameterType.RequestBody)
+        request.AddParameter(StringResolver.Resolve(309513814), JsonConvert.SerializeObject(application, jsonSettings), ParameterType.RequestBody)
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
         If My.Settings.Debug Then
-            File.AppendAllText(apicallJSONLog, MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.Value))
-            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.Value) & StringResolver.Resolve(309514069))
+            File.AppendAllText(apicallJSONLog, MaskToken(JsonConvert.SerializeObject(application, jsonSettings), token.Value))
+            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & MaskToken(JsonConvert.SerializeObject(application, jsonSettings), token.Value) & StringResolver.Resolve(309514069))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309514069))
         End If
         Select Case response.StatusCode
@@ -236,22 +236,22 @@ Friend NotInheritable Class LoanApiClient
     ''' Never throws on an HTTP error; the status and message are returned in the result instead. It
     ''' still throws if sign-in fails.
     ''' </summary>
-    Public Function SubmitTokenRequest(ByVal param1 As StatusQuery) As ApiResult
+    Public Function SubmitTokenRequest(ByVal query As StatusQuery) As ApiResult
         Dim outp As New ApiResult
-        Dim __Token As AuthToken = GetAuthToken()
+        Dim token As AuthToken = GetAuthToken()
 
         Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309513994), Method.POST)
         ' The token is stored on the caller's object and stays there after the call.
-        param1.token = __Token.Value
+        query.token = token.Value
 
-        Dim _sets As New Newtonsoft.Json.JsonSerializerSettings
-        _sets.NullValueHandling = NullValueHandling.Ignore
-        request.AddParameter(StringResolver.Resolve(309513814), JsonConvert.SerializeObject(param1, _sets), ParameterType.RequestBody)
+        Dim jsonSettings As New Newtonsoft.Json.JsonSerializerSettings
+        jsonSettings.NullValueHandling = NullValueHandling.Ignore
+        request.AddParameter(StringResolver.Resolve(309513814), JsonConvert.SerializeObject(query, jsonSettings), ParameterType.RequestBody)
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
         If My.Settings.Debug Then
-            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & MaskToken(JsonConvert.SerializeObject(param1, _sets), __Token.Value) & StringResolver.Resolve(309513740))
+            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & MaskToken(JsonConvert.SerializeObject(query, jsonSettings), token.Value) & StringResolver.Resolve(309513740))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
         End If
         Select Case response.StatusCode
@@ -279,57 +279,57 @@ Friend NotInheritable Class LoanApiClient
     ''' <summary>
     ''' Sends no token. The three lookup values are placed in the path in this order.
     ''' </summary>
-    Public Function LookupOffer(ByVal param1 As OfferLookup) As EvidenceBatch
+    Public Function LookupOffer(ByVal lookup As OfferLookup) As EvidenceBatch
         Dim client As New RestClient(_settings.BaseUrl)
-        Dim request As New RestRequest(StringResolver.Resolve(309513428) & param1.emailaddress & StringResolver.Resolve(309513386) & param1.birthdate & StringResolver.Resolve(309513386) & param1.offerNumber.ToString, Method.GET)
-        Dim _errors As New EvidenceBatch
+        Dim request As New RestRequest(StringResolver.Resolve(309513428) & lookup.emailaddress & StringResolver.Resolve(309513386) & lookup.birthdate & StringResolver.Resolve(309513386) & lookup.offerNumber.ToString, Method.GET)
+        Dim batch As New EvidenceBatch
 
-        Dim _sets As New Newtonsoft.Json.JsonSerializerSettings
-        _sets.NullValueHandling = NullValueHandling.Ignore
+        Dim jsonSettings As New Newtonsoft.Json.JsonSerializerSettings
+        jsonSettings.NullValueHandling = NullValueHandling.Ignore
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
 
         If My.Settings.Debug Then
             ' The lookup values are logged as given, without masking.
-            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & JsonConvert.SerializeObject(param1, _sets) & StringResolver.Resolve(309513740))
+            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & JsonConvert.SerializeObject(lookup, jsonSettings) & StringResolver.Resolve(309513740))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
         End If
 
         ' The status code is stored for every outcome. The parsed list is set only in the first
         ' case and otherwise keeps its default.
-        _errors.ResultCode = CType(response.StatusCode, String)
+        batch.ResultCode = CType(response.StatusCode, String)
         Select Case response.StatusCode
             Case StringResolver.Resolve(309513731)
-                _errors.Requests = JsonConvert.DeserializeObject(Of RequestList)(response.Content)
+                batch.Requests = JsonConvert.DeserializeObject(Of RequestList)(response.Content)
             Case StringResolver.Resolve(309514158)
-                _errors.Message = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
+                batch.Message = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
             Case Else
-                _errors.Message = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
+                batch.Message = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
         End Select
 
-        Return _errors
+        Return batch
     End Function
 
     ''' <summary>
     ''' Returns only the numeric status code as text and never throws on an HTTP error, so callers
     ''' must check the code themselves. No token is requested.
     ''' </summary>
-    Public Function UploadDocument(ByVal param1 As FileUpload) As String
+    Public Function UploadDocument(ByVal document As FileUpload) As String
 
         ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309513378), Method.POST)
         ' With a file attached, RestSharp sends these parameters and the file together as
         ' multipart form data.
-        request.AddParameter(StringResolver.Resolve(309513352), param1.FileName)
-        request.AddParameter(StringResolver.Resolve(309513333), param1.FileSize.ToString)
-        request.AddParameter(StringResolver.Resolve(309513315), param1.MimeType)
-        request.AddParameter(StringResolver.Resolve(309513298), param1.DateFormat)
-        request.AddParameter(StringResolver.Resolve(309513281), param1.Path)
-        request.AddParameter(StringResolver.Resolve(309513270), param1.CurrencyCode)
+        request.AddParameter(StringResolver.Resolve(309513352), document.FileName)
+        request.AddParameter(StringResolver.Resolve(309513333), document.FileSize.ToString)
+        request.AddParameter(StringResolver.Resolve(309513315), document.MimeType)
+        request.AddParameter(StringResolver.Resolve(309513298), document.DateFormat)
+        request.AddParameter(StringResolver.Resolve(309513281), document.Path)
+        request.AddParameter(StringResolver.Resolve(309513270), document.CurrencyCode)
         ' The third argument is the file name of the uploaded part, so Description is the name the
         ' server receives. Passing Nothing leaves the content type to RestSharp.
-        request.AddFile(StringResolver.Resolve(309513248), param1.Content, param1.Description, Nothing)
+        request.AddFile(StringResolver.Resolve(309513248), document.Content, document.Description, Nothing)
         Dim response As IRestResponse = client.Execute(request)
         If My.Settings.Debug Then
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513237) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
@@ -337,21 +337,21 @@ Friend NotInheritable Class LoanApiClient
         Return CType(response.StatusCode, String)
     End Function
 
-    Public Function SubmitOfferDecision(ByVal param1 As FileUpload) As String
+    Public Function SubmitOfferDecision(ByVal document As FileUpload) As String
 
         ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
 
         Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309513723), Method.POST)
-        request.AddParameter(StringResolver.Resolve(309513333), param1.FileSize.ToString)
-        request.AddParameter(StringResolver.Resolve(309513298), param1.DateFormat)
-        request.AddParameter(StringResolver.Resolve(309513695), param1.Hash)
+        request.AddParameter(StringResolver.Resolve(309513333), document.FileSize.ToString)
+        request.AddParameter(StringResolver.Resolve(309513298), document.DateFormat)
+        request.AddParameter(StringResolver.Resolve(309513695), document.Hash)
         ' These four log lines are written on every call, not only in debug mode, and before the
         ' request is sent. An IO error here stops the call before anything is posted.
         System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513677) & _settings.BaseUrl & StringResolver.Resolve(309513645))
-        System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513615) & CStr(param1.FileSize) & StringResolver.Resolve(309513740))
-        System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513580) & param1.DateFormat & StringResolver.Resolve(309513740))
-        System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513546) & param1.Hash & StringResolver.Resolve(309513740))
+        System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513615) & CStr(document.FileSize) & StringResolver.Resolve(309513740))
+        System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513580) & document.DateFormat & StringResolver.Resolve(309513740))
+        System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513546) & document.Hash & StringResolver.Resolve(309513740))
 
         Dim response As IRestResponse = client.Execute(request)
         If My.Settings.Debug Then
@@ -362,79 +362,79 @@ Friend NotInheritable Class LoanApiClient
         Return CType(response.StatusCode, String)
     End Function
 
-    Public Function GetItemList(ByVal param1 As String) As ItemGroup
-        Dim __Token As AuthToken = GetAuthToken()
+    Public Function GetItemList(ByVal offerNumber As String) As ItemGroup
+        Dim token As AuthToken = GetAuthToken()
 
         Dim client As New RestClient(_settings.BaseUrl)
-        ' The token travels in the path. The debug log below writes only param1, not the full
+        ' The token travels in the path. The debug log below writes only offerNumber, not the full
         ' address.
-        Dim request As New RestRequest(StringResolver.Resolve(309513484) & param1.ToString & StringResolver.Resolve(309513386) & __Token.Value, Method.GET)
+        Dim request As New RestRequest(StringResolver.Resolve(309513484) & offerNumber.ToString & StringResolver.Resolve(309513386) & token.Value, Method.GET)
 
-        Dim _response As New ItemGroup
+        Dim documents As New ItemGroup
         Dim _outp As List(Of DocumentInfo) = New List(Of DocumentInfo)
-        Dim _sets As New Newtonsoft.Json.JsonSerializerSettings
-        _sets.NullValueHandling = NullValueHandling.Ignore
+        Dim jsonSettings As New Newtonsoft.Json.JsonSerializerSettings
+        jsonSettings.NullValueHandling = NullValueHandling.Ignore
 
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
 
         If My.Settings.Debug Then
             ' SerializeObject on a string wraps it in JSON quotes, so abc is logged as "abc".
-            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & JsonConvert.SerializeObject(param1.ToString, _sets) & StringResolver.Resolve(309513740))
+            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & JsonConvert.SerializeObject(offerNumber.ToString, jsonSettings) & StringResolver.Resolve(309513740))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
         End If
 
         ' Title always holds the numeric status. Items is filled only in the first case and Note
         ' only otherwise, so callers should check which one is set.
-        _response.Title = CType(response.StatusCode, String)
+        documents.Title = CType(response.StatusCode, String)
         Select Case response.StatusCode
             Case StringResolver.Resolve(309513731)
                 _outp = JsonConvert.DeserializeObject(Of List(Of DocumentInfo))(response.Content)
-                _response.Title = CType(response.StatusCode, String)
-                _response.Items = _outp
+                documents.Title = CType(response.StatusCode, String)
+                documents.Items = _outp
             Case StringResolver.Resolve(309514158)
-                _response.Note = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
+                documents.Note = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
             Case Else
-                _response.Note = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
+                documents.Note = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
         End Select
 
-        Return _response
+        Return documents
     End Function
 
-    Public Function GetRecord(ByVal param1 As String, ByVal param2 As String, ByVal param3 As String) As TextLines
-        Dim __Token As AuthToken = GetAuthToken()
+    Public Function GetRecord(ByVal offerNumber As String, ByVal documentType As String, ByVal documentCode As String) As TextLines
+        Dim token As AuthToken = GetAuthToken()
 
         Dim client As New RestClient(_settings.BaseUrl)
 
-        ' The token sits between param1 and param2 in the path, so the segment order matters to
-        ' the service.
-        Dim request As New RestRequest(StringResolver.Resolve(309512924) & param1.ToString & StringResolver.Resolve(309513386) & __Token.Value & StringResolver.Resolve(309513386) & param2 & StringResolver.Resolve(309513386) & param3, Method.GET)
+        ' The token sits between offerNumber and documentType in the path, so the segment order
+        ' matters to the service.
+        Dim request As New RestRequest(StringResolver.Resolve(309512924) & offerNumber.ToString & StringResolver.Resolve(309513386) & token.Value & StringResolver.Resolve(309513386) & documentType & StringResolver.Resolve(309513386) & documentCode, Method.GET)
 
-        Dim _offer As New TextLines
-        Dim _sets As New Newtonsoft.Json.JsonSerializerSettings
-        _sets.NullValueHandling = NullValueHandling.Ignore
+        Dim lines As New TextLines
+        Dim jsonSettings As New Newtonsoft.Json.JsonSerializerSettings
+        jsonSettings.NullValueHandling = NullValueHandling.Ignore
 
         System.Net.ServicePointManager.SecurityProtocol = System.Net.SecurityProtocolType.Tls12
         Dim response As IRestResponse = client.Execute(request)
 
         If My.Settings.Debug Then
-            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & JsonConvert.SerializeObject(param1.ToString, _sets) & StringResolver.Resolve(309513740))
+            File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309514013) & JsonConvert.SerializeObject(offerNumber.ToString, jsonSettings) & StringResolver.Resolve(309513740))
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
         End If
 
         ' FirstLine always holds the numeric status. ThirdLine gets the raw body on success, and
         ' SecondLine gets the message otherwise.
-        _offer.FirstLine = CType(response.StatusCode, String)
+        lines.FirstLine = CType(response.StatusCode, String)
         Select Case response.StatusCode
             Case StringResolver.Resolve(309513731)
-                _offer.ThirdLine = response.Content
+                lines.ThirdLine = response.Content
             Case StringResolver.Resolve(309514158)
-                _offer.SecondLine = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
+                lines.SecondLine = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
             Case Else
-                _offer.SecondLine = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
+                lines.SecondLine = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
         End Select
 
-        Return _offer
+        Return lines
     End Function
 
     ''' <summary>
@@ -471,10 +471,10 @@ Friend NotInheritable Class LoanApiClient
     ''' expected members throws and is skipped by the empty Catch. An empty string comes back when
     ''' nothing was found.
     ''' </summary>
-    Private Function DescribeCompanyApplication(ByVal param1 As FinancingRequest) As String
+    Private Function DescribeCompanyApplication(ByVal output As FinancingRequest) As String
         Dim result As String = String.Empty
         ' A Nothing argument throws here, outside the Try.
-        Dim objtype As Type = param1.GetType
+        Dim objtype As Type = output.GetType
 
         Dim fields As FieldInfo() = objtype.GetFields()
         For Each _info As FieldInfo In fields
@@ -482,10 +482,10 @@ Friend NotInheritable Class LoanApiClient
 
                 ' Only fields with a positive count produce output: the field name, then one entry
                 ' per message, then an extra separator.
-                If CallByName(CallByName(_info.GetValue(param1), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512705), CallType.Get)
-                        result &= CallByName(_info.GetValue(param1), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512705), CallType.Get)
+                        result &= CallByName(_info.GetValue(output), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -503,19 +503,19 @@ Friend NotInheritable Class LoanApiClient
     ''' Walks fixed sub-objects of the envelope in this order: miscellaneous, the debtor sections,
     ''' other incomes, then the co-debtor sections. The output follows the same order.
     ''' </summary>
-    Private Function DescribeCompanyApplication(ByVal param1 As SimulationEnvelope) As String
+    Private Function DescribeCompanyApplication(ByVal output As SimulationEnvelope) As String
         Dim result As String = String.Empty
-        Dim objtype As Type = param1.miscellaneous.GetType
+        Dim objtype As Type = output.miscellaneous.GetType
 
         Dim fields As FieldInfo() = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.miscellaneous), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.miscellaneous), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= _info.Name + StringResolver.Resolve(309512714)
                     ' The upper bound is count - 1, so a count of 3 yields items 0, 1 and 2.
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.miscellaneous), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.miscellaneous), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.miscellaneous), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.miscellaneous), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -528,17 +528,17 @@ Friend NotInheritable Class LoanApiClient
         ' is Nothing, the method throws and the text built so far is lost. Only otherIncomeList
         ' and coDebtor.personal.address are checked for Nothing. The callers in this class catch
         ' and ignore the exception.
-        objtype = param1.debtor.contact.GetType
+        objtype = output.debtor.contact.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.debtor.contact), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.debtor.contact), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     ' Each section puts its own prefix before the field name, so same-named fields
                     ' in different sections can be told apart.
                     result &= StringResolver.Resolve(309513165) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.debtor.contact), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.debtor.contact), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.debtor.contact), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.debtor.contact), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -547,15 +547,15 @@ Friend NotInheritable Class LoanApiClient
             End Try
         Next
 
-        objtype = param1.debtor.personal.GetType
+        objtype = output.debtor.personal.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.debtor.personal), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.debtor.personal), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309513131) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.debtor.personal), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.debtor.personal), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.debtor.personal), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.debtor.personal), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -564,15 +564,15 @@ Friend NotInheritable Class LoanApiClient
             End Try
         Next
 
-        objtype = param1.debtor.personal.address.GetType
+        objtype = output.debtor.personal.address.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.debtor.personal.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.debtor.personal.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309513096) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.debtor.personal.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.debtor.personal.address), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.debtor.personal.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.debtor.personal.address), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -581,15 +581,15 @@ Friend NotInheritable Class LoanApiClient
             End Try
         Next
 
-        objtype = param1.debtor.professional.GetType
+        objtype = output.debtor.professional.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.debtor.professional), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.debtor.professional), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309513062) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.debtor.professional), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.debtor.professional), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.debtor.professional), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.debtor.professional), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -598,15 +598,15 @@ Friend NotInheritable Class LoanApiClient
             End Try
         Next
 
-        objtype = param1.debtor.financial.GetType
+        objtype = output.debtor.financial.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.debtor.financial), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.debtor.financial), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309513023) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.debtor.financial), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.debtor.financial), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.debtor.financial), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.debtor.financial), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -617,18 +617,18 @@ Friend NotInheritable Class LoanApiClient
 
         ' A Nothing list is skipped. Every income item uses the same prefix and the text carries
         ' no item index, so messages from different items are not labelled apart.
-        If param1.debtor.financial.otherIncomeList IsNot Nothing Then
-            Dim counted = param1.debtor.financial.otherIncomeList.Count
+        If output.debtor.financial.otherIncomeList IsNot Nothing Then
+            Dim counted = output.debtor.financial.otherIncomeList.Count
             For i As Integer = 0 To counted - 1
-                objtype = param1.debtor.financial.otherIncomeList(i).GetType
+                objtype = output.debtor.financial.otherIncomeList(i).GetType
                 fields = objtype.GetFields()
                 For Each _info As FieldInfo In fields
                     Try
 
-                        If CallByName(CallByName(_info.GetValue(param1.debtor.financial.otherIncomeList(i)), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                        If CallByName(CallByName(_info.GetValue(output.debtor.financial.otherIncomeList(i)), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                             result &= StringResolver.Resolve(309512987) + _info.Name + StringResolver.Resolve(309512714)
-                            For ii = 0 To CallByName(CallByName(_info.GetValue(param1.debtor.financial.otherIncomeList(i)), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                                result &= CallByName(_info.GetValue(param1.debtor.financial.otherIncomeList(i)), StringResolver.Resolve(309512747), CallType.Get, ii) & StringResolver.Resolve(309513740)
+                            For ii = 0 To CallByName(CallByName(_info.GetValue(output.debtor.financial.otherIncomeList(i)), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                                result &= CallByName(_info.GetValue(output.debtor.financial.otherIncomeList(i)), StringResolver.Resolve(309512747), CallType.Get, ii) & StringResolver.Resolve(309513740)
                             Next
                             result &= StringResolver.Resolve(309513740)
                         End If
@@ -639,15 +639,15 @@ Friend NotInheritable Class LoanApiClient
             Next
         End If
 
-        objtype = param1.coDebtor.contact.GetType
+        objtype = output.coDebtor.contact.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.coDebtor.contact), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.coDebtor.contact), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512433) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.coDebtor.contact), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.coDebtor.contact), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.coDebtor.contact), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.coDebtor.contact), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -656,15 +656,15 @@ Friend NotInheritable Class LoanApiClient
             End Try
         Next
 
-        objtype = param1.coDebtor.personal.GetType
+        objtype = output.coDebtor.personal.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.coDebtor.personal), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.coDebtor.personal), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512399) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.coDebtor.personal), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.coDebtor.personal), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.coDebtor.personal), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.coDebtor.personal), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -674,16 +674,16 @@ Friend NotInheritable Class LoanApiClient
         Next
 
         ' Unlike the other co-debtor sections, the address may be Nothing and is then skipped.
-        If param1.coDebtor.personal.address IsNot Nothing Then
-            objtype = param1.coDebtor.personal.address.GetType
+        If output.coDebtor.personal.address IsNot Nothing Then
+            objtype = output.coDebtor.personal.address.GetType
             fields = objtype.GetFields()
             For Each _info As FieldInfo In fields
                 Try
 
-                    If CallByName(CallByName(_info.GetValue(param1.coDebtor.personal.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                    If CallByName(CallByName(_info.GetValue(output.coDebtor.personal.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                         result &= StringResolver.Resolve(309512364) + _info.Name + StringResolver.Resolve(309512714)
-                        For i = 0 To CallByName(CallByName(_info.GetValue(param1.coDebtor.personal.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                            result &= CallByName(_info.GetValue(param1.coDebtor.personal.address), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                        For i = 0 To CallByName(CallByName(_info.GetValue(output.coDebtor.personal.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                            result &= CallByName(_info.GetValue(output.coDebtor.personal.address), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                         Next
                         result &= StringResolver.Resolve(309513740)
                     End If
@@ -693,15 +693,15 @@ Friend NotInheritable Class LoanApiClient
             Next
         End If
 
-        objtype = param1.coDebtor.professional.GetType
+        objtype = output.coDebtor.professional.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.coDebtor.professional), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.coDebtor.professional), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512330) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.coDebtor.professional), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.coDebtor.professional), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.coDebtor.professional), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.coDebtor.professional), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -710,15 +710,15 @@ Friend NotInheritable Class LoanApiClient
             End Try
         Next
 
-        objtype = param1.coDebtor.financial.GetType
+        objtype = output.coDebtor.financial.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.coDebtor.financial), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.coDebtor.financial), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512291) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.coDebtor.financial), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.coDebtor.financial), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.coDebtor.financial), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.coDebtor.financial), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -735,18 +735,18 @@ Friend NotInheritable Class LoanApiClient
     ''' address and other, the manager, manager address and manager contact, then the partner
     ''' sections. Unlike the other two overloads, this one is Public.
     ''' </summary>
-    Public Function DescribeCompanyApplication(ByVal param1 As SimulationLoanResult) As String
+    Public Function DescribeCompanyApplication(ByVal output As SimulationLoanResult) As String
         Dim result As String = String.Empty
-        Dim objtype As Type = param1.miscellaneous.GetType
+        Dim objtype As Type = output.miscellaneous.GetType
 
         Dim fields As FieldInfo() = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.miscellaneous), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.miscellaneous), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.miscellaneous), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.miscellaneous), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.miscellaneous), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.miscellaneous), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -757,15 +757,15 @@ Friend NotInheritable Class LoanApiClient
 
         ' Not guarded by Try: a Nothing company or identifier throws out of the method, and the
         ' text gathered so far is lost.
-        objtype = param1.company.identifier.GetType
+        objtype = output.company.identifier.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.company.identifier), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.company.identifier), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512255) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.company.identifier), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.company.identifier), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.company.identifier), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.company.identifier), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -774,15 +774,15 @@ Friend NotInheritable Class LoanApiClient
             End Try
         Next
 
-        objtype = param1.company.address.GetType
+        objtype = output.company.address.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.company.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.company.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512239) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.company.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.company.address), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.company.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.company.address), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -791,15 +791,15 @@ Friend NotInheritable Class LoanApiClient
             End Try
         Next
 
-        objtype = param1.company.other.GetType
+        objtype = output.company.other.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.company.other), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.company.other), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512218) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.company.other), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.company.other), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.company.other), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.company.other), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -809,15 +809,15 @@ Friend NotInheritable Class LoanApiClient
         Next
 
         ' A Nothing personal or manager throws here, outside the Try.
-        objtype = param1.personal.manager.GetType
+        objtype = output.personal.manager.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.personal.manager), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.personal.manager), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512195) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.personal.manager), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.personal.manager), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.personal.manager), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.personal.manager), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -826,15 +826,15 @@ Friend NotInheritable Class LoanApiClient
             End Try
         Next
 
-        objtype = param1.personal.manager.address.GetType
+        objtype = output.personal.manager.address.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.personal.manager.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.personal.manager.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512691) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.personal.manager.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.personal.manager.address), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.personal.manager.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.personal.manager.address), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -843,15 +843,15 @@ Friend NotInheritable Class LoanApiClient
             End Try
         Next
 
-        objtype = param1.personal.contact.GetType
+        objtype = output.personal.contact.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.personal.contact), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.personal.contact), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512669) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.personal.contact), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.personal.contact), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.personal.contact), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.personal.contact), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -861,15 +861,15 @@ Friend NotInheritable Class LoanApiClient
         Next
 
         ' A Nothing partner throws here, outside the Try.
-        objtype = param1.partner.identifier.GetType
+        objtype = output.partner.identifier.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.partner.identifier), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.partner.identifier), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512653) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.partner.identifier), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.partner.identifier), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.partner.identifier), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.partner.identifier), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -878,15 +878,15 @@ Friend NotInheritable Class LoanApiClient
             End Try
         Next
 
-        objtype = param1.partner.address.GetType
+        objtype = output.partner.address.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.partner.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.partner.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512626) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.partner.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.partner.address), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.partner.address), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.partner.address), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
@@ -895,15 +895,15 @@ Friend NotInheritable Class LoanApiClient
             End Try
         Next
 
-        objtype = param1.partner.other.GetType
+        objtype = output.partner.other.GetType
         fields = objtype.GetFields()
         For Each _info As FieldInfo In fields
             Try
 
-                If CallByName(CallByName(_info.GetValue(param1.partner.other), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
+                If CallByName(CallByName(_info.GetValue(output.partner.other), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) > 0 Then
                     result &= StringResolver.Resolve(309512602) + _info.Name + StringResolver.Resolve(309512714)
-                    For i = 0 To CallByName(CallByName(_info.GetValue(param1.partner.other), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
-                        result &= CallByName(_info.GetValue(param1.partner.other), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
+                    For i = 0 To CallByName(CallByName(_info.GetValue(output.partner.other), StringResolver.Resolve(309512747), CallType.Get), StringResolver.Resolve(309512727), CallType.Get) - 1
+                        result &= CallByName(_info.GetValue(output.partner.other), StringResolver.Resolve(309512747), CallType.Get, i) & StringResolver.Resolve(309513740)
                     Next
                     result &= StringResolver.Resolve(309513740)
                 End If
