@@ -371,7 +371,6 @@ Friend NotInheritable Class LoanApiClient
         Dim request As New RestRequest(StringResolver.Resolve(309513484) & offerNumber.ToString & StringResolver.Resolve(309513386) & token.Value, Method.GET)
 
         Dim documents As New ItemGroup
-        Dim _outp As List(Of DocumentInfo) = New List(Of DocumentInfo)
         Dim jsonSettings As New Newtonsoft.Json.JsonSerializerSettings
         jsonSettings.NullValueHandling = NullValueHandling.Ignore
 
@@ -389,9 +388,8 @@ Friend NotInheritable Class LoanApiClient
         documents.Title = CType(response.StatusCode, String)
         Select Case response.StatusCode
             Case StringResolver.Resolve(309513731)
-                _outp = JsonConvert.DeserializeObject(Of List(Of DocumentInfo))(response.Content)
+                documents.Items = JsonConvert.DeserializeObject(Of List(Of DocumentInfo))(response.Content)
                 documents.Title = CType(response.StatusCode, String)
-                documents.Items = _outp
             Case StringResolver.Resolve(309514158)
                 documents.Note = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
             Case Else
