@@ -1,5 +1,5 @@
 ''' <summary>
-''' Status reply of an application; statusCode and errorMessage are set by SubmitTokenRequest.
+''' Status reply of an application; statusCode and errorMessage are set by RequestStatus.
 ''' </summary>
 Public NotInheritable Class ApiResult
     Public statusCode As String

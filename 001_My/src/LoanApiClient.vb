@@ -84,7 +84,7 @@ Friend NotInheritable Class LoanApiClient
                         Try
                             ' Any failure while describing the output is swallowed, so the
                             ' exception then carries only the fixed prefix.
-                            myerror = DescribeCompanyApplication(JsonConvert.DeserializeObject(Of SimulationLoanResponse)(response.Content).simulationLoanOutput)
+                            myerror = DescribeValidationOutput(JsonConvert.DeserializeObject(Of SimulationLoanResponse)(response.Content).simulationLoanOutput)
                         Catch ex As Exception
                         End Try
                         Throw New Exception(StringResolver.Resolve(309514210) & myerror)
@@ -99,7 +99,7 @@ Friend NotInheritable Class LoanApiClient
             Case StringResolver.Resolve(309514158)
                 Dim myerror As String = String.Empty
                 Try
-                    myerror = DescribeCompanyApplication(JsonConvert.DeserializeObject(Of SimulationLoanResponse)(response.Content).simulationLoanOutput)
+                    myerror = DescribeValidationOutput(JsonConvert.DeserializeObject(Of SimulationLoanResponse)(response.Content).simulationLoanOutput)
                 Catch ex As Exception
 
                 End Try
@@ -167,7 +167,7 @@ Friend NotInheritable Class LoanApiClient
                 Try
                     ' Both the exception and the parse result are discarded when describing fails.
                     ' The check below then falls back to the raw body.
-                    myerror = DescribeCompanyApplication(JsonConvert.DeserializeObject(Of LoanResponse)(response.Content).validationOutput)
+                    myerror = DescribeValidationOutput(JsonConvert.DeserializeObject(Of LoanResponse)(response.Content).validationOutput)
                 Catch ex As Exception
 
                 End Try
@@ -218,7 +218,7 @@ Friend NotInheritable Class LoanApiClient
                 End If
                 Dim myerror As String = String.Empty
                 Try
-                    myerror = DescribeCompanyApplication(JsonConvert.DeserializeObject(Of ValidationResult)(response.Content).validationOutput)
+                    myerror = DescribeValidationOutput(JsonConvert.DeserializeObject(Of ValidationResult)(response.Content).validationOutput)
                 Catch ex As Exception
 
                 End Try
@@ -236,7 +236,7 @@ Friend NotInheritable Class LoanApiClient
     ''' Never throws on an HTTP error; the status and message are returned in the result instead. It
     ''' still throws if sign-in fails.
     ''' </summary>
-    Public Function SubmitTokenRequest(ByVal query As StatusQuery) As ApiResult
+    Public Function RequestStatus(ByVal query As StatusQuery) As ApiResult
         Dim outp As New ApiResult
         Dim token As AuthToken = GetAuthToken()
 
@@ -469,7 +469,7 @@ Friend NotInheritable Class LoanApiClient
     ''' expected members throws and is skipped by the empty Catch. An empty string comes back when
     ''' nothing was found.
     ''' </summary>
-    Private Function DescribeCompanyApplication(ByVal output As FinancingRequest) As String
+    Private Function DescribeValidationOutput(ByVal output As FinancingRequest) As String
         Dim result As String = String.Empty
         ' A Nothing argument throws here, outside the Try.
         Dim objtype As Type = output.GetType
@@ -501,7 +501,7 @@ Friend NotInheritable Class LoanApiClient
     ''' Walks fixed sub-objects of the envelope in this order: miscellaneous, the debtor sections,
     ''' other incomes, then the co-debtor sections. The output follows the same order.
     ''' </summary>
-    Private Function DescribeCompanyApplication(ByVal output As SimulationEnvelope) As String
+    Private Function DescribeValidationOutput(ByVal output As SimulationEnvelope) As String
         Dim result As String = String.Empty
         Dim objtype As Type = output.miscellaneous.GetType
 
@@ -733,7 +733,7 @@ Friend NotInheritable Class LoanApiClient
     ''' address and other, the manager, manager address and manager contact, then the partner
     ''' sections. Unlike the other two overloads, this one is Public.
     ''' </summary>
-    Public Function DescribeCompanyApplication(ByVal output As SimulationLoanResult) As String
+    Public Function DescribeValidationOutput(ByVal output As SimulationLoanResult) As String
         Dim result As String = String.Empty
         Dim objtype As Type = output.miscellaneous.GetType
 

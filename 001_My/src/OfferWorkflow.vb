@@ -172,7 +172,7 @@ Module OfferWorkflow
                         Dim requestsLeft As Integer = 2
 
                         Do
-                            statusResult = apiClient.SubmitTokenRequest(query)
+                            statusResult = apiClient.RequestStatus(query)
 
                             If statusResult.statusCode = StringResolver.Resolve(309513438) Then Threading.Thread.Sleep(5000)
 

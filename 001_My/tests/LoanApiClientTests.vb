@@ -42,7 +42,7 @@ Public Class LoanApiClientTests
         Using signIn As New LocalListener(401, "no")
             Dim client As New LoanApiClient(signIn.Url, "secret", "broker", signIn.Url)
 
-            Dim refused = Assert.Throws(Of Exception)(Sub() client.SubmitTokenRequest(New StatusQuery With {.key = "bank-key"}))
+            Dim refused = Assert.Throws(Of Exception)(Sub() client.RequestStatus(New StatusQuery With {.key = "bank-key"}))
 
             signIn.WaitServed()
             Assert.Equal("309512777", refused.Message)
