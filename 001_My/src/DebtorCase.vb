@@ -6,6 +6,6 @@ Public NotInheritable Class DebtorCase
     Public debtor As ApplicationData
     Public coDebtor As ApplicationData
     Public partner As PartyRecord
-    Public simulationLoanRequest As SimulationLoanRequest2
+    Public simulationLoanRequest As SimulationLoanRequest
     Public simulationLoanResult As Object
 End Class

@@ -53,7 +53,7 @@ Friend NotInheritable Class LoanApiClient
         Dim token As AuthToken = GetAuthToken()
         Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309513853), Method.POST)
-        Dim simulationRequest As New SimulationLoanRequest2
+        Dim simulationRequest As New SimulationLoanRequest
         simulationRequest.token = token.Value
         simulationRequest.SimulationLoanData = simulationData
         Dim jsonSettings As New Newtonsoft.Json.JsonSerializerSettings

@@ -88,7 +88,7 @@ Module OfferWorkflow
                         ' ValidateSimulation.
                         If simulationData.creditUsage = StringResolver.Resolve(309511336) Then
                             Dim debtorData As DebtorCase = sqlControl.LoadDebtorCase(mortgageId, username)
-                            debtorData.simulationLoanRequest = New SimulationLoanRequest2
+                            debtorData.simulationLoanRequest = New SimulationLoanRequest
                             debtorData.simulationLoanRequest.SimulationLoanData = simulationData
                             debtorData.simulationLoanResult = simulationResult.simulationLoanResult
                             File_SerializeJson(debtorData, StringResolver.Resolve(309499529) & mortgageId.ToString, saveJsonFiles)

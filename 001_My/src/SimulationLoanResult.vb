@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Wraps the token and the loan data. It has the same shape as SimulationLoanReply.
 ''' </summary>
-Public NotInheritable Class SimulationLoanRequest2
+Public NotInheritable Class SimulationLoanRequest
     Public token As String
     Public SimulationLoanData As LoanSimulationData
 End Class
@@ -52,7 +52,7 @@ Public NotInheritable Class PanelStatus
 End Class
 
 ''' <summary>
-''' Has the same members as SimulationLoanRequest2, yet neither type converts to the other.
+''' Has the same members as SimulationLoanRequest, yet neither type converts to the other.
 ''' </summary>
 Public NotInheritable Class SimulationLoanReply
     Public token As String
