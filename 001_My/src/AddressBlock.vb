@@ -1,5 +1,5 @@
 ''' <summary>
-''' Address as per-field states for PersonalInfo; unlike PostalAddress2, it has no countryCode.
+''' Address as per-field states for PersonalInfo; unlike PostalAddressFields, it has no countryCode.
 ''' </summary>
 Public NotInheritable Class AddressBlock
     Public street As PersonalDataValidationState

@@ -66,7 +66,7 @@ Public NotInheritable Class AmountDuoLoanField
     Public errorMessages As Object()
 End Class
 
-Public NotInheritable Class AuthToken2
+Public NotInheritable Class TokenField
     Public usable As Boolean
     Public required As Boolean
     Public editable As Boolean

@@ -4,7 +4,7 @@
 ''' name.
 ''' </summary>
 Public NotInheritable Class FinancingRequest
-    Public token As AuthToken2
+    Public token As TokenField
     Public creditUsage As YearFieldState
     Public creditType As CreditTypeValidation
     Public creditObject As CreditObject

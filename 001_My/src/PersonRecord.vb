@@ -9,5 +9,5 @@ Public NotInheritable Class PersonRecord
     Public phone As PhoneNumber
     Public birthDate As FieldValidationState
     Public birthPlace As PersonBirthPlaceField
-    Public address As PostalAddress2
+    Public address As PostalAddressFields
 End Class

@@ -1,7 +1,7 @@
 ''' <summary>
 ''' Address made of per-field states, one type per part; PersonRecord.address uses it.
 ''' </summary>
-Public NotInheritable Class PostalAddress2
+Public NotInheritable Class PostalAddressFields
     Public street As PageStatus
     Public number As ColumnStatus
     Public mailbox As DownPaymentValidationState
