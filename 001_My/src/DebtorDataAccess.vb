@@ -756,7 +756,7 @@ Partial Public NotInheritable Class DebtorDataAccess
 
     End Function
 
-    Public Function LoadDocuments(as_EntityId As Long, as_Ref As String) As List(Of FileUpload)
+    Public Function LoadDocuments(as_EntityId As Long, as_UserName As String) As List(Of FileUpload)
 
         Dim lo_Filenames As New List(Of FileUpload)
         Dim lo_Offer As OfferLookup = LoadOfferContact(as_EntityId)
@@ -775,13 +775,13 @@ Partial Public NotInheritable Class DebtorDataAccess
                     If Not IsDBNull(lr_log.GetValue(3)) Then lo_cf.CreatedAt = lr_log.GetValue(3)
                     If Not IsDBNull(lr_log.GetValue(4)) Then lo_cf.ModifiedAt = lr_log.GetValue(4)
                     If Not IsDBNull(lr_log.GetValue(2)) Then
-                        lo_cf.Description = lr_log.GetValue(2)
-                        If IO.File.Exists(lo_cf.Description) Then
-                            lo_cf.Content = IO.File.ReadAllBytes(lo_cf.Description)
-                            lo_cf.FileSize = lo_Offer.offerNumber
-                            lo_cf.MimeType = as_Ref
+                        lo_cf.FilePath = lr_log.GetValue(2)
+                        If IO.File.Exists(lo_cf.FilePath) Then
+                            lo_cf.Content = IO.File.ReadAllBytes(lo_cf.FilePath)
+                            lo_cf.OfferNumber = lo_Offer.offerNumber
+                            lo_cf.UserName = as_UserName
                             lo_cf.Path = lo_cf.DateFormat & StringResolver.Resolve(309496987) & lo_cf.FileName & StringResolver.Resolve(309496987) & lo_Offer.offerNumber.ToString & StringResolver.Resolve(309496987) & ls_todatetime
-                            lo_cf.Hash = lo_cf.Path & IO.Path.GetExtension(lo_cf.Description)
+                            lo_cf.Hash = lo_cf.Path & IO.Path.GetExtension(lo_cf.FilePath)
                             lo_Filenames.Add(lo_cf)
                         End If
                     End If

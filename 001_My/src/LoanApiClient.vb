@@ -322,14 +322,14 @@ Friend NotInheritable Class LoanApiClient
         ' With a file attached, RestSharp sends these parameters and the file together as
         ' multipart form data.
         request.AddParameter(StringResolver.Resolve(309513352), document.FileName)
-        request.AddParameter(StringResolver.Resolve(309513333), document.FileSize.ToString)
-        request.AddParameter(StringResolver.Resolve(309513315), document.MimeType)
+        request.AddParameter(StringResolver.Resolve(309513333), document.OfferNumber.ToString)
+        request.AddParameter(StringResolver.Resolve(309513315), document.UserName)
         request.AddParameter(StringResolver.Resolve(309513298), document.DateFormat)
         request.AddParameter(StringResolver.Resolve(309513281), document.Path)
         request.AddParameter(StringResolver.Resolve(309513270), document.CurrencyCode)
-        ' The third argument is the file name of the uploaded part, so Description is the name the
+        ' The third argument is the file name of the uploaded part, so FilePath is the name the
         ' server receives. Passing Nothing leaves the content type to RestSharp.
-        request.AddFile(StringResolver.Resolve(309513248), document.Content, document.Description, Nothing)
+        request.AddFile(StringResolver.Resolve(309513248), document.Content, document.FilePath, Nothing)
         Dim response As IRestResponse = client.Execute(request)
         If My.Settings.Debug Then
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513237) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
@@ -343,13 +343,13 @@ Friend NotInheritable Class LoanApiClient
 
         Dim client As New RestClient(_settings.BaseUrl)
         Dim request As New RestRequest(StringResolver.Resolve(309513723), Method.POST)
-        request.AddParameter(StringResolver.Resolve(309513333), document.FileSize.ToString)
+        request.AddParameter(StringResolver.Resolve(309513333), document.OfferNumber.ToString)
         request.AddParameter(StringResolver.Resolve(309513298), document.DateFormat)
         request.AddParameter(StringResolver.Resolve(309513695), document.Hash)
         ' These four log lines are written on every call, not only in debug mode, and before the
         ' request is sent. An IO error here stops the call before anything is posted.
         System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513677) & _settings.BaseUrl & StringResolver.Resolve(309513645))
-        System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513615) & CStr(document.FileSize) & StringResolver.Resolve(309513740))
+        System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513615) & CStr(document.OfferNumber) & StringResolver.Resolve(309513740))
         System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513580) & document.DateFormat & StringResolver.Resolve(309513740))
         System.IO.File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513546) & document.Hash & StringResolver.Resolve(309513740))
 

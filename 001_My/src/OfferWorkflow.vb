@@ -255,11 +255,11 @@ Module OfferWorkflow
                                 statusCode = 70
                             Else
                                 statusCode = 200
-                                documentErrors &= document.Description & StringResolver.Resolve(309498534) & documentPath & StringResolver.Resolve(309513740)
+                                documentErrors &= document.FilePath & StringResolver.Resolve(309498534) & documentPath & StringResolver.Resolve(309513740)
                             End If
                         Else
                             statusCode = 200
-                            documentErrors &= document.Description & StringResolver.Resolve(309498534) & documentPath & StringResolver.Resolve(309513740)
+                            documentErrors &= document.FilePath & StringResolver.Resolve(309498534) & documentPath & StringResolver.Resolve(309513740)
                         End If
 
                         sqlControl.UpdateDocumentStatus(document, statusCode)

@@ -9,7 +9,7 @@ Public Class LoanApiClientTests
     Public Sub UploadDocumentPostsTheFileThenStopsOnTheDebugKey()
         Using lender As New LocalListener(200, String.Empty)
             Dim client As New LoanApiClient(lender.Url, "secret", "broker", lender.Url)
-            Dim document As New FileUpload With {.FileName = "42", .FileSize = 777, .MimeType = "broker", .Path = "p", .Description = "scan.pdf", .Content = Text.Encoding.ASCII.GetBytes("PDF-BYTES")}
+            Dim document As New FileUpload With {.FileName = "42", .OfferNumber = 777, .UserName = "broker", .Path = "p", .FilePath = "scan.pdf", .Content = Text.Encoding.ASCII.GetBytes("PDF-BYTES")}
 
             Dim stop_ = Assert.Throws(Of SettingsPropertyNotFoundException)(Sub() client.UploadDocument(document))
 
