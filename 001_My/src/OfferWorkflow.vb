@@ -234,7 +234,7 @@ Module OfferWorkflow
                     ' URL is still passed as the last argument.
                     Dim apiClient As New LoanApiClient(My.Settings.ApiUploadUrl, password, username, apiBaseUrl)
 
-                    Dim documentPath As String
+                    Dim responseStatus As String
                     Dim documents As List(Of FileUpload)
                     Dim documentErrors As String = String.Empty
 
@@ -243,23 +243,23 @@ Module OfferWorkflow
                     For Each document As FileUpload In documents
                         Dim statusCode As Integer
 
-                        documentPath = apiClient.UploadDocument(document)
+                        responseStatus = apiClient.UploadDocument(document)
 
                         ' Status 70 is recorded only when the upload returns the expected value and
                         ' the offer decision then returns the success code. Every other outcome
                         ' records 200.
-                        If documentPath = StringResolver.Resolve(309499231) Then
-                            documentPath = apiClient.SubmitOfferDecision(document)
+                        If responseStatus = StringResolver.Resolve(309499231) Then
+                            responseStatus = apiClient.SubmitOfferDecision(document)
 
-                            If documentPath = StringResolver.Resolve(309513731) Then
+                            If responseStatus = StringResolver.Resolve(309513731) Then
                                 statusCode = 70
                             Else
                                 statusCode = 200
-                                documentErrors &= document.FilePath & StringResolver.Resolve(309498534) & documentPath & StringResolver.Resolve(309513740)
+                                documentErrors &= document.FilePath & StringResolver.Resolve(309498534) & responseStatus & StringResolver.Resolve(309513740)
                             End If
                         Else
                             statusCode = 200
-                            documentErrors &= document.FilePath & StringResolver.Resolve(309498534) & documentPath & StringResolver.Resolve(309513740)
+                            documentErrors &= document.FilePath & StringResolver.Resolve(309498534) & responseStatus & StringResolver.Resolve(309513740)
                         End If
 
                         sqlControl.UpdateDocumentStatus(document, statusCode)
