@@ -680,14 +680,14 @@ Partial Public NotInheritable Class DebtorDataAccess
         Dim li_days As Integer = 0
         Dim li_months As Integer = 0
         Dim li_totalmonths As Integer = 0
-        Dim ld_entitybirthdate As Date = Today
-        Dim ld_currentdate As Date = Date.ParseExact(as_date, StringResolver.Resolve(309516889), Nothing)
+        Dim ld_today As Date = Today
+        Dim ld_birthdate As Date = Date.ParseExact(as_date, StringResolver.Resolve(309516889), Nothing)
 
-        If Not IsDBNull(ld_currentdate) Then
-            If ld_currentdate < ld_entitybirthdate Then
-                li_years = ld_entitybirthdate.Year - ld_currentdate.Year
-                li_months = ld_entitybirthdate.Month - ld_currentdate.Month
-                li_days = ld_entitybirthdate.Day - ld_currentdate.Day
+        If Not IsDBNull(ld_birthdate) Then
+            If ld_birthdate < ld_today Then
+                li_years = ld_today.Year - ld_birthdate.Year
+                li_months = ld_today.Month - ld_birthdate.Month
+                li_days = ld_today.Day - ld_birthdate.Day
                 If li_days < 0 Then li_months -= 1
                 If li_months < 0 Then
                     li_years -= 1
