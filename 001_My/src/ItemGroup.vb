@@ -1,8 +1,8 @@
 Public NotInheritable Class ItemGroup
-    Public Title As String
+    Public StatusCode As String
     ''' <summary>
     ''' Stays Nothing if the JSON has no items member, so check it before iterating.
     ''' </summary>
     Public Items As List(Of DocumentInfo)
-    Public Note As String
+    Public ErrorMessage As String
 End Class

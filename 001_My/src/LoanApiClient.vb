@@ -383,17 +383,17 @@ Friend NotInheritable Class LoanApiClient
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
         End If
 
-        ' Title always holds the numeric status. Items is filled only in the first case and Note
-        ' only otherwise, so callers should check which one is set.
-        documents.Title = CType(response.StatusCode, String)
+        ' StatusCode always holds the numeric status. Items is filled only in the first case and
+        ' ErrorMessage only otherwise, so callers should check which one is set.
+        documents.StatusCode = CType(response.StatusCode, String)
         Select Case response.StatusCode
             Case StringResolver.Resolve(309513731)
                 documents.Items = JsonConvert.DeserializeObject(Of List(Of DocumentInfo))(response.Content)
-                documents.Title = CType(response.StatusCode, String)
+                documents.StatusCode = CType(response.StatusCode, String)
             Case StringResolver.Resolve(309514158)
-                documents.Note = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
+                documents.ErrorMessage = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
             Case Else
-                documents.Note = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
+                documents.ErrorMessage = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
         End Select
 
         Return documents
@@ -408,7 +408,7 @@ Friend NotInheritable Class LoanApiClient
         ' matters to the service.
         Dim request As New RestRequest(StringResolver.Resolve(309512924) & offerNumber.ToString & StringResolver.Resolve(309513386) & token.Value & StringResolver.Resolve(309513386) & documentType & StringResolver.Resolve(309513386) & documentCode, Method.GET)
 
-        Dim lines As New TextLines
+        Dim record As New TextLines
         Dim jsonSettings As New Newtonsoft.Json.JsonSerializerSettings
         jsonSettings.NullValueHandling = NullValueHandling.Ignore
 
@@ -420,19 +420,19 @@ Friend NotInheritable Class LoanApiClient
             File.AppendAllText(apicallLog, DateTime.Now.ToString & StringResolver.Resolve(309513791) & response.StatusCode.ToString & StringResolver.Resolve(309513766) & response.Content & StringResolver.Resolve(309513740))
         End If
 
-        ' FirstLine always holds the numeric status. ThirdLine gets the raw body on success, and
-        ' SecondLine gets the message otherwise.
-        lines.FirstLine = CType(response.StatusCode, String)
+        ' StatusCode always holds the numeric status. Content gets the raw body on success, and
+        ' ErrorMessage gets the message otherwise.
+        record.StatusCode = CType(response.StatusCode, String)
         Select Case response.StatusCode
             Case StringResolver.Resolve(309513731)
-                lines.ThirdLine = response.Content
+                record.Content = response.Content
             Case StringResolver.Resolve(309514158)
-                lines.SecondLine = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
+                record.ErrorMessage = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
             Case Else
-                lines.SecondLine = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
+                record.ErrorMessage = response.StatusDescription & StringResolver.Resolve(309513740) & response.Content
         End Select
 
-        Return lines
+        Return record
     End Function
 
     ''' <summary>

@@ -285,7 +285,7 @@ Module OfferWorkflow
                         Dim offerContact As OfferLookup = sqlControl.LoadOfferContact(mortgageId)
                         Dim apiDocuments As ItemGroup = apiClient.GetItemList(offerContact.offerNumber.ToString())
 
-                        If apiDocuments.Title = StringResolver.Resolve(309513731) Then
+                        If apiDocuments.StatusCode = StringResolver.Resolve(309513731) Then
                             If apiDocuments.Items.Count > 0 Then
                                 ' The first entry returned for the case is the target folder. An empty
                                 ' result throws here.
@@ -294,25 +294,25 @@ Module OfferWorkflow
                                 For Each document As DocumentInfo In apiDocuments.Items
                                     Dim downloadDocument As TextLines = apiClient.GetRecord(offerContact.offerNumber.ToString(), document.documentType, document.documentCode)
 
-                                    If downloadDocument.FirstLine = StringResolver.Resolve(309513731) Then
-                                        ' The third line of the response carries the document as
+                                    If downloadDocument.StatusCode = StringResolver.Resolve(309513731) Then
+                                        ' The response Content carries the document as
                                         ' Base64. Text that is not valid Base64 throws
                                         ' FormatException.
-                                        Dim bytes As Byte() = Convert.FromBase64String(downloadDocument.ThirdLine)
+                                        Dim bytes As Byte() = Convert.FromBase64String(downloadDocument.Content)
 
                                         ' The file name is cleaned of invalid characters and then made
                                         ' unique, so an existing file in the folder is never
                                         ' overwritten.
                                         File.WriteAllBytes(defaultLocation & StringResolver.Resolve(309498575) & GetUniqueFileName(defaultLocation, StringResolver.Resolve(309498567) & ToFileNamePart(document.description) & StringResolver.Resolve(309498545)), bytes)
                                     Else
-                                        LaunchNotifier(StringResolver.Resolve(309500173), document.description & StringResolver.Resolve(309498534) & apiDocuments.Note)
+                                        LaunchNotifier(StringResolver.Resolve(309500173), document.description & StringResolver.Resolve(309498534) & apiDocuments.ErrorMessage)
                                     End If
                                 Next
                             Else
                                 LaunchNotifier(StringResolver.Resolve(309499586), StringResolver.Resolve(309498505))
                             End If
-                        ElseIf apiDocuments.Title <> StringResolver.Resolve(309498463) Then
-                            LaunchNotifier(StringResolver.Resolve(309500173), StringResolver.Resolve(309498453) & apiDocuments.Note)
+                        ElseIf apiDocuments.StatusCode <> StringResolver.Resolve(309498463) Then
+                            LaunchNotifier(StringResolver.Resolve(309500173), StringResolver.Resolve(309498453) & apiDocuments.ErrorMessage)
                         End If
                     Else
                         LaunchNotifier(StringResolver.Resolve(309499586), StringResolver.Resolve(309498416))

@@ -120,9 +120,9 @@ Public NotInheritable Class CardStatus
 End Class
 
 Public NotInheritable Class TextLines
-    Public FirstLine As String
-    Public SecondLine As String
-    Public ThirdLine As String
+    Public StatusCode As String
+    Public ErrorMessage As String
+    Public Content As String
 End Class
 
 Public NotInheritable Class NodeStatus
