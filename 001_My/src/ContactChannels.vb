@@ -4,7 +4,7 @@
 Public NotInheritable Class ContactChannels
     Public hasActivityMSC As ActivityMscStatus
     Public hasActivitySensitiveCountries As ActivitySensitiveCountries
-    Public email As FieldStatusB
+    Public email As ChannelEmailField
     Public phone As PhoneNumber
     Public bankAccountNumber As BankAccountNumberFieldState
 End Class

@@ -3,7 +3,7 @@
 ''' the JSON member read or written. errorMessages is Object() because its element type is left
 ''' open.
 ''' </summary>
-Public NotInheritable Class FieldStatusA
+Public NotInheritable Class IdCardExpeditionDateField
     Public usable As Boolean
     Public required As Boolean
     Public editable As Boolean
@@ -11,7 +11,7 @@ Public NotInheritable Class FieldStatusA
     Public errorMessages() As Object
 End Class
 
-Public NotInheritable Class FieldStatusB
+Public NotInheritable Class ChannelEmailField
     Public usable As Boolean
     Public required As Boolean
     Public editable As Boolean

@@ -6,7 +6,7 @@ Public NotInheritable Class PersonalInfo
     Public nationality As NationalityField
     Public idCardType As IdCardTypeField
     Public idCardNumber As IdCardNumberFieldState
-    Public idCardExpeditionDate As FieldStatusA
+    Public idCardExpeditionDate As IdCardExpeditionDateField
     Public idCardExpirationDate As IdCardExpirationFieldState
     Public idCardExpeditionPlace As VehicleValidationState
     Public birthDate As BirthDateField
