@@ -432,7 +432,7 @@ Module OfferWorkflow
     ''' The file name carries a timestamp and the given segment. The settings value decides whether
     ''' the indented JSON also passes through JsonFormatter.Transform. Always returns True.
     ''' </summary>
-    Private Function File_SerializeJson(Of T)(ByRef conToFile As T, exportStringSegment As String, bankRunType As String) As Boolean
+    Private Function File_SerializeJson(Of T)(ByRef value As T, exportStringSegment As String, saveJsonFiles As String) As Boolean
 
         'filename
         Dim fname As String = String.Format(AppDomain.CurrentDomain.BaseDirectory & StringResolver.Resolve(309498079) & Now.ToString(StringResolver.Resolve(309498059)) & StringResolver.Resolve(309496987) & exportStringSegment & StringResolver.Resolve(309498035))
@@ -441,12 +441,12 @@ Module OfferWorkflow
         ' Null members are left out of the dump rather than written as null.
         jss.NullValueHandling = Newtonsoft.Json.NullValueHandling.Ignore
 
-        If bankRunType = StringResolver.Resolve(309510295) Then
+        If saveJsonFiles = StringResolver.Resolve(309510295) Then
             ' Serialize, re-parse and print indented, so the file is readable regardless of how
             ' the object's JSON was produced.
-            File.WriteAllText(fname, JsonFormatter.Transform(Newtonsoft.Json.Linq.JToken.Parse(Newtonsoft.Json.JsonConvert.SerializeObject(conToFile, jss)).ToString(Newtonsoft.Json.Formatting.Indented)))
+            File.WriteAllText(fname, JsonFormatter.Transform(Newtonsoft.Json.Linq.JToken.Parse(Newtonsoft.Json.JsonConvert.SerializeObject(value, jss)).ToString(Newtonsoft.Json.Formatting.Indented)))
         Else
-            File.WriteAllText(fname, Newtonsoft.Json.Linq.JToken.Parse(Newtonsoft.Json.JsonConvert.SerializeObject(conToFile, jss)).ToString(Newtonsoft.Json.Formatting.Indented))
+            File.WriteAllText(fname, Newtonsoft.Json.Linq.JToken.Parse(Newtonsoft.Json.JsonConvert.SerializeObject(value, jss)).ToString(Newtonsoft.Json.Formatting.Indented))
         End If
         Return True
     End Function
