@@ -222,7 +222,7 @@ Partial Public NotInheritable Class DebtorDataAccess
 
     End Function
 
-    Public Function SaveAssignee(as_EntityId As Long, as_address As String) As Boolean
+    Public Function SaveAssignee(as_EntityId As Long, as_key As String) As Boolean
 
         Dim lr_log As OdbcDataReader
         Dim ls_Sql As String
@@ -237,7 +237,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                 ls_Sql = StringResolver.Resolve(309522922) & as_EntityId.ToString
                 lcmd_sql.CommandText = ls_Sql
                 lcmd_sql.Parameters.Clear()
-                lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309522858), as_address)
+                lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309522858), as_key)
                 lcmd_sql.ExecuteNonQuery()
             Else
                 lr_log.Close()
@@ -245,7 +245,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                 lcmd_sql.CommandText = ls_Sql
                 lcmd_sql.Parameters.Clear()
                 lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309522774), as_EntityId)
-                lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309522858), as_address)
+                lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309522858), as_key)
                 lcmd_sql.ExecuteNonQuery()
             End If
         End If
@@ -816,7 +816,7 @@ Partial Public NotInheritable Class DebtorDataAccess
 
     End Function
 
-    Public Function SaveAssignedUser(as_EntityId As Long, as_cf_id As String) As Boolean
+    Public Function SaveAssignedUser(as_EntityId As Long, as_note As String) As Boolean
 
         Dim ls_Sql As String
         Dim lr_log As OdbcDataReader
@@ -836,7 +836,7 @@ Partial Public NotInheritable Class DebtorDataAccess
                 lcmd_sql.CommandText = ls_Sql
                 lcmd_sql.Parameters.Clear()
                 lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309500974), ll_entityId)
-                lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309500951), as_cf_id)
+                lcmd_sql.Parameters.AddWithValue(StringResolver.Resolve(309500951), as_note)
                 SaveAssignedUser = lcmd_sql.ExecuteNonQuery() > 0
             End If
         End If
