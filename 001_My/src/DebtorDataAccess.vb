@@ -51,7 +51,7 @@ Partial Public NotInheritable Class DebtorDataAccess
 
     End Sub
 
-    Public Function LoadDebtorCase(as_EntityId As Long, by_EntityType As String) As DebtorCase
+    Public Function LoadDebtorCase(as_EntityId As Long, as_UserName As String) As DebtorCase
 
         Dim lo_ReadEntity As New DebtorCase
 
@@ -74,17 +74,17 @@ Partial Public NotInheritable Class DebtorDataAccess
         Else
             lo_ReadEntity.coDebtor = New ApplicationData()
         End If
-        If by_EntityType = StringResolver.Resolve(309510595) Then lo_ReadEntity.partner = ReadPartner(as_EntityId, by_EntityType)
+        If as_UserName = StringResolver.Resolve(309510595) Then lo_ReadEntity.partner = ReadPartner(as_EntityId, as_UserName)
 
         Return lo_ReadEntity
     End Function
 
-    Public Function LoadCompanyCase(as_EntityId As Long, by_EntityType As String) As CompanyCase
+    Public Function LoadCompanyCase(as_EntityId As Long, as_UserName As String) As CompanyCase
         Dim lo_ReadEntity As New CompanyCase
         lo_ReadEntity.miscellaneous = ReadCompanyBankAccountRequest(as_EntityId)
         lo_ReadEntity.company = ReadCompany(as_EntityId)
         lo_ReadEntity.personal = ReadCompanyPeople(as_EntityId)
-        If by_EntityType = StringResolver.Resolve(309510595) Then lo_ReadEntity.partner = ReadCompanyPartner(as_EntityId, by_EntityType)
+        If as_UserName = StringResolver.Resolve(309510595) Then lo_ReadEntity.partner = ReadCompanyPartner(as_EntityId, as_UserName)
         Return lo_ReadEntity
     End Function
 
