@@ -111,11 +111,11 @@ Partial Public NotInheritable Class DebtorDataAccess
 
     End Function
 
-    Private Function GetRowValue(Of T)(as_Table As String, as_Field As String, ai_reqdocindex As Integer) As T
+    Private Function GetRowValue(Of T)(as_Table As String, as_Field As String, ai_Row As Integer) As T
 
-        If IsDBNull(caseData.Tables(as_Table).Rows(ai_reqdocindex)(as_Field)) Then Return Nothing
+        If IsDBNull(caseData.Tables(as_Table).Rows(ai_Row)(as_Field)) Then Return Nothing
 
-        GetRowValue = CType(caseData.Tables(as_Table).Rows(ai_reqdocindex)(as_Field), T)
+        GetRowValue = CType(caseData.Tables(as_Table).Rows(ai_Row)(as_Field), T)
         If GetRowValue.GetType.ToString = StringResolver.Resolve(309523752) Then
             If GetRowValue.ToString.Trim.Length = 0 Then Return Nothing
         End If
@@ -123,11 +123,11 @@ Partial Public NotInheritable Class DebtorDataAccess
 
     End Function
 
-    Private Function GetRowText(as_Table As String, as_Field As String, ai_reqdocindex As Integer, as_default As String) As String
+    Private Function GetRowText(as_Table As String, as_Field As String, ai_Row As Integer, as_default As String) As String
 
-        If IsDBNull(caseData.Tables(as_Table).Rows(ai_reqdocindex)(as_Field)) Then Return as_default
+        If IsDBNull(caseData.Tables(as_Table).Rows(ai_Row)(as_Field)) Then Return as_default
 
-        GetRowText = CType(caseData.Tables(as_Table).Rows(ai_reqdocindex)(as_Field), String)
+        GetRowText = CType(caseData.Tables(as_Table).Rows(ai_Row)(as_Field), String)
         If GetRowText.GetType.ToString = StringResolver.Resolve(309523752) Then
             If GetRowText.ToString.Trim.Length = 0 Then GetRowText = as_default
         End If
@@ -135,11 +135,11 @@ Partial Public NotInheritable Class DebtorDataAccess
 
     End Function
 
-    Private Function GetRowDate(as_Table As String, as_Field As String, ai_reqdocindex As Integer, as_default As String) As String
+    Private Function GetRowDate(as_Table As String, as_Field As String, ai_Row As Integer, as_default As String) As String
 
-        If IsDBNull(caseData.Tables(as_Table).Rows(ai_reqdocindex)(as_Field)) Then Return as_default
+        If IsDBNull(caseData.Tables(as_Table).Rows(ai_Row)(as_Field)) Then Return as_default
 
-        GetRowDate = CDate(caseData.Tables(as_Table).Rows(ai_reqdocindex)(as_Field)).ToString(StringResolver.Resolve(309516889))
+        GetRowDate = CDate(caseData.Tables(as_Table).Rows(ai_Row)(as_Field)).ToString(StringResolver.Resolve(309516889))
 
         Return GetRowDate
     End Function
