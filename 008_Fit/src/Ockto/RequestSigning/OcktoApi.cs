@@ -21,10 +21,7 @@ namespace Ockto.RequestSigning
             // StringContent sends with UTF-8 encoding.
             using (var hash_algo = HttpSignatureHelpers.GetHashAlgorithm(algorithm))
             {
-                hash_algo.ComputeHash(Encoding.UTF8.GetBytes(body));
-
-                // Only this result is returned; the hash object is disposed when the using block
-                // ends.
+                // The hash object is disposed when the using block ends.
                 return System.Convert.ToBase64String(hash_algo.ComputeHash(Encoding.UTF8.GetBytes(body)));
             }
         }
